@@ -16,8 +16,8 @@ Module 递归读取文件
         Row = Form1.DG.Rows.Count
         If allfile.Length > 0 Then
             ' All files from one GetFiles call share a folder, so the first file's path up to its
-            ' last backslash serves as the folder for every row.
-            n = InStrRev(allfile(0), "\")
+            ' last separator serves as the folder for every row.
+            n = InStrRev(allfile(0), IO.Path.DirectorySeparatorChar)
             t = Microsoft.VisualBasic.Left(allfile(0), n)
         End If
         For gx = 0 To allfile.GetUpperBound(0)
@@ -39,7 +39,7 @@ Module 递归读取文件
                     CType(Form1, System.Windows.Forms.Form).Text = Form1.Tag & "  正在载入文件中..." & gx + 1 & "/" & i3
                     Form1.SBFC.Text = Fi
 
-                    n = InStrRev(allfile(gx), "\")
+                    n = InStrRev(allfile(gx), IO.Path.DirectorySeparatorChar)
                     Dim c As String
                     c = Microsoft.VisualBasic.Mid(allfile(gx), n + 1)
 

@@ -1,0 +1,39 @@
+' 008 RenSpclFname: the parent names a file with "?" for the characters it cannot write; the
+' helper renames the file that fits, each ? becoming a space, and clears Uni.
+Public Class RenSpclFnameTests
+
+    Private Shared Function Names(ByVal folder As String) As String()
+        Dim found As String() = IO.Directory.GetFiles(folder).Select(Function(f) IO.Path.GetFileName(f)).ToArray()
+        Array.Sort(found)
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub RenamesTheFileThatFitsAndClearsUni()
+        Dim folder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(folder, "a_b.txt"), "x")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "other.txt"), "y")
+        Dim output As String = RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\a?b.txt", "Uni=-1", "RenSpclFname.exe")
+        Assert.Equal({"a b.txt", "other.txt"}, Names(folder))
+        Assert.Contains("Uni=" & vbLf, output.Replace(vbCr, ""))
+    End Sub
+
+    <Fact>
+    Public Sub ANameThatFitsNothingLeavesTheFolderAsItWas()
+        Dim folder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(folder, "ab.txt"), "x")
+        RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\x?y.txt", "Uni=-1", "RenSpclFname.exe")
+        Assert.Equal({"ab.txt"}, Names(folder))
+    End Sub
+
+    <Fact>
+    Public Sub TakesThePicsCutSectionWhenFilesBatRenameHasNone()
+        Dim folder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(folder, "c#d.jpg"), "x")
+        RunParent("FilesBatRename", "NeedRenF=", "RenSpclFname.exe")
+        Dim output As String = RunParent("PicsCut", "NeedRenF=" & WinPath(folder) & "\c?d.jpg", "Uni=-1", "RenSpclFname.exe")
+        Assert.Equal({"c d.jpg"}, Names(folder))
+        Assert.Contains("Uni=" & vbLf, output.Replace(vbCr, ""))
+    End Sub
+
+End Class
