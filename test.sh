@@ -4,10 +4,11 @@ set -e
 cd "$(dirname "$0")"
 dotnet build Suite.sln -nologo -v q
 
-runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
+log=$(mktemp)
 export MONO_IOMAP=all
-xvfb-run -a mono "$runner" tests/bin/Tests.dll -noappdomain -parallel none "$@" | tee /tmp/suite-tests.log
-summary=$(grep -E '^=== TEST EXECUTION SUMMARY|Total: [0-9]+' /tmp/suite-tests.log | tail -1)
+xvfb-run -a mono "$runner" tests/bin/Tests.dll -noappdomain -parallel none "$@" | tee "$log"
+summary=$(grep -E '^=== TEST EXECUTION SUMMARY|Total: [0-9]+' "$log" | tail -1)
 total=$(echo "$summary" | sed -E 's/.*Total: ([0-9]+).*/\1/')
 failed=$(echo "$summary" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
 skipped=$(echo "$summary" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
