@@ -4,7 +4,7 @@
 ' writes each value with SaveSetting(<Section>, "Default", ...), starts <Program.exe> from this
 ' program's own folder with <job> as ONE argument, waits for it to end while it answers the two
 ' hand-shakes below, then prints every value of <Section>.
-' - Pros (004): once it holds 修改成功 or 修改失败, writes "over".
+' - Pros (004): once it holds 修改成功 or 修改失败, prints that reply and writes "over".
 ' - PicsCut/HighJPG (005): "<count>|<folder>[|ONLY]" asks for the folder's .bmp pictures as .jpg;
 '   writes "<done>|<folder>" as it goes, then "".
 ' It never writes a value that unlocks a registered version: PicCut, JpgToAvi and DV are written
@@ -61,7 +61,10 @@ Module StandIn
 
     Private Sub AnswerHandShakes(ByVal section As String)
         Dim pros As String = Read(section, "Pros")
-        If pros = "修改成功" Or pros = "修改失败" Then SaveSetting(section, "Default", "Pros", "over")
+        If pros = "修改成功" Or pros = "修改失败" Then
+            Console.WriteLine("Pros=" & pros)
+            SaveSetting(section, "Default", "Pros", "over")
+        End If
         Dim high() As String = Split(Read("PicsCut", "HighJPG"), "|")
         If high.Length < 2 OrElse Not IsNumeric(high(0)) Then Exit Sub
         Dim folder As String = high(1)
