@@ -90,7 +90,6 @@ Public Class PicsToAniGifTests
 
     <Fact>
     Public Sub WithoutAJobItEndsAndWritesNothing()
-        Dim folder As String = NewFolder()
         Dim output As String = RunParent("PicsCut", "PicsToGif=", "PicsToAniGif.exe")
         Assert.Contains("PicsToGif=" & vbLf, output.Replace(vbCr, ""))
     End Sub
