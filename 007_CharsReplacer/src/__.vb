@@ -37,7 +37,7 @@ Module 通用
     End Enum
     Public Function StrConv(inputStr As String, TargetLanguage As LanguageTo) As String
         StrConv = String.Empty
-        StrConv = Microsoft.VisualBasic.StrConv(inputStr, TargetLanguage, 1033)
+        StrConv = ChineseStrConv.StrConv(inputStr, TargetLanguage, 1033)
     End Function
     Public Function SimpOrTradChinese(StrToConvert As String, Optional ConvertToSimpleChinese As Boolean = True) As String
         Dim sString As String = StrToConvert
@@ -55,6 +55,21 @@ Module 通用
     End Function
 
     Public Sub WaitTime(ByVal Delay As Single)
+    End Sub
+
+    ''' <summary>
+    ''' Searches Text for the regular expression Pattern. Found tells whether it matched; on a match
+    ''' DoneSLine, loaded by the caller with the replacement, becomes Text with every match replaced.
+    ''' The replacement may name the groups $1 to $Groups.
+    ''' </summary>
+    Public Sub SearchStr(ByVal Text As String, ByVal Pattern As String, ByRef Found As Boolean, ByVal IgnoreCase As Boolean, ByVal MultiLine As Boolean, ByVal Groups As Integer)
+        Found = False
+        Dim Options As System.Text.RegularExpressions.RegexOptions = System.Text.RegularExpressions.RegexOptions.None
+        If IgnoreCase Then Options = Options Or System.Text.RegularExpressions.RegexOptions.IgnoreCase
+        If MultiLine Then Options = Options Or System.Text.RegularExpressions.RegexOptions.Multiline
+        Dim Rex As New System.Text.RegularExpressions.Regex(Pattern, Options)
+        Found = Rex.IsMatch(Text)
+        If Found Then DoneSLine = Rex.Replace(Text, DoneSLine)
     End Sub
 
     ''' <summary>
@@ -136,7 +151,7 @@ Module 通用
                 ' is already in Ops. Other lines need zero or one tab and must not already be
                 ' listed.
                 If InStr(Ops, strReadLine & vbCrLf) = 0 And InStr(strReadLine, vbTab) = InStrRev(strReadLine, vbTab) Or x = 3 Then
-                    Pos = InStr(strReadLine, vbNullChar)
+                    Pos = InStr(strReadLine, vbTab)
                     ' Skips pairs whose find half is empty or equals its replace half. Ops keeps
                     ' each accepted line plus CRLF so the InStr check above can spot repeats.
                     If Not Left(strReadLine, Pos - 1) = "" And Not Left(strReadLine, Pos - 1) = Mid(strReadLine, Pos + 1) Then
@@ -554,7 +569,7 @@ ReadDone:
         ElseIf FMain.OpAdd7.Checked Then
             ' Takes the file name of Outdir without its extension as the new first line. The name
             ' must contain a dot, or Left gets a negative length and raises an error.
-            Pos = InStrRev(Outdir, "\")
+            Pos = InStrRev(Outdir, IO.Path.DirectorySeparatorChar)
             HasDoneStr = Mid(Outdir, Pos + 1)
             Pos = InStrRev(HasDoneStr, ".")
             HasDoneStr = Left(HasDoneStr, Pos - 1) & vbCrLf
@@ -564,7 +579,7 @@ ReadDone:
                 HasDoneStr = HasDoneStr & TxtArr(i) & vbCrLf
             Next
         ElseIf FMain.OpAdd8.Checked Then
-            Pos = InStrRev(Outdir, "\")
+            Pos = InStrRev(Outdir, IO.Path.DirectorySeparatorChar)
             n = Mid(Outdir, Pos + 1)
             Pos = InStrRev(n, ".")
             n = Left(n, Pos - 1)
@@ -636,7 +651,7 @@ ReadDone:
         Dim FLS As Long = FileLen(Filename)
         Dim Fn As String = Filename
         i = 1
-        L = InStrRev(Filename, "\")
+        L = InStrRev(Filename, IO.Path.DirectorySeparatorChar)
         Filename = Mid(Filename, L + 1)
         If SplitTpye = 4 Then
             Outdir = Outdir & "\(按字数重新分段)" & Filename
@@ -644,9 +659,7 @@ ReadDone:
             L = InStrRev(Filename, ".")
             Filename = Left(Filename, L - 1)
             If Dir(Outdir & "\" & Filename, vbDirectory) = "" Then
-                ' MakeSureDirectoryPathExists treats the part after the last backslash as a file
-                ' name, so the trailing backslash is needed for the folder itself to be created.
-                MakeSureDirectoryPathExists(Outdir & "\" & Filename & "\")
+                IO.Directory.CreateDirectory(Outdir & "\" & Filename & "\")
             End If
             ' Pieces are named <name>_分割1.txt, <name>_分割2.txt and so on, inside a folder named
             ' after the source file.
