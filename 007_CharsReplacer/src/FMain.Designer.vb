@@ -250,7 +250,6 @@ Partial Class FMain
         'ChW
         '
         Me.ChW.AutoSize = True
-        Me.ChW.Checked = True
         Me.ChW.Name = "ChW"
         Me.ChW.Text = "替换行内全部"
         '

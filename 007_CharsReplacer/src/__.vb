@@ -69,7 +69,7 @@ Module 通用
         If MultiLine Then Options = Options Or System.Text.RegularExpressions.RegexOptions.Multiline
         Dim Rex As New System.Text.RegularExpressions.Regex(Pattern, Options)
         Found = Rex.IsMatch(Text)
-        If Found Then DoneSLine = Rex.Replace(Text, DoneSLine)
+        If Found Then DoneSLine = Rex.Replace(Text, If(DoneSLine, ""))
     End Sub
 
     ''' <summary>
@@ -414,7 +414,8 @@ ReadDone:
                 Loop
             End If
         Next
-
+        ' A last merged row with fewer than TRows lines is written too.
+        If Not ReturnLine = "" Then objWriter.WriteLine(ReturnLine)
 
         objWriter.Close()
         Return True
@@ -520,7 +521,7 @@ ReadDone:
                 End If
             Next
             If t < Val(FMain.TAdd4.Text) Then
-                HasDoneStr = FMain.TAdd1.Text & HasDoneStr & vbCrLf
+                HasDoneStr = FMain.TAdd1.Text & vbCrLf & HasDoneStr
             End If
         ElseIf FMain.OpAdd3.Checked Then
             For i = 0 To t
