@@ -27,10 +27,10 @@ Partial Class FMain
         Me.LFiles = New System.Windows.Forms.ListBox()
         Me.BAddFiles = New System.Windows.Forms.Button()
         Me.BOut = New System.Windows.Forms.Button()
-        Me.LOut = New System.Windows.Forms.Label()
         Me.LblMode = New System.Windows.Forms.Label()
         Me.CmbReplType = New System.Windows.Forms.ComboBox()
         Me.BRun = New System.Windows.Forms.Button()
+        Me.LOut = New System.Windows.Forms.Label()
         Me.GReplace = New System.Windows.Forms.GroupBox()
         Me.FlowReplace = New System.Windows.Forms.FlowLayoutPanel()
         Me.LV = New System.Windows.Forms.ListView()
@@ -144,10 +144,10 @@ Partial Class FMain
         Me.FlowFiles.Controls.Add(Me.LFiles)
         Me.FlowFiles.Controls.Add(Me.BAddFiles)
         Me.FlowFiles.Controls.Add(Me.BOut)
-        Me.FlowFiles.Controls.Add(Me.LOut)
         Me.FlowFiles.Controls.Add(Me.LblMode)
         Me.FlowFiles.Controls.Add(Me.CmbReplType)
         Me.FlowFiles.Controls.Add(Me.BRun)
+        Me.FlowFiles.Controls.Add(Me.LOut)
         Me.FlowFiles.Dock = System.Windows.Forms.DockStyle.Fill
         Me.FlowFiles.Name = "FlowFiles"
         '
@@ -169,12 +169,6 @@ Partial Class FMain
         Me.BOut.Size = New System.Drawing.Size(140, 26)
         Me.BOut.Text = "输出文件夹..."
         '
-        'LOut
-        '
-        Me.LOut.AutoSize = True
-        Me.LOut.Name = "LOut"
-        Me.LOut.Text = ""
-        '
         'LblMode
         '
         Me.LblMode.AutoSize = True
@@ -193,6 +187,12 @@ Partial Class FMain
         Me.BRun.Name = "BRun"
         Me.BRun.Size = New System.Drawing.Size(100, 26)
         Me.BRun.Text = "开始处理"
+        '
+        'LOut
+        '
+        Me.LOut.AutoSize = True
+        Me.LOut.Name = "LOut"
+        Me.LOut.Text = ""
         '
         'GReplace
         '
@@ -880,10 +880,10 @@ Partial Class FMain
     Friend WithEvents LFiles As System.Windows.Forms.ListBox
     Friend WithEvents BAddFiles As System.Windows.Forms.Button
     Friend WithEvents BOut As System.Windows.Forms.Button
-    Friend WithEvents LOut As System.Windows.Forms.Label
     Friend WithEvents LblMode As System.Windows.Forms.Label
     Friend WithEvents CmbReplType As System.Windows.Forms.ComboBox
     Friend WithEvents BRun As System.Windows.Forms.Button
+    Friend WithEvents LOut As System.Windows.Forms.Label
     Friend WithEvents GReplace As System.Windows.Forms.GroupBox
     Friend WithEvents FlowReplace As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents LV As System.Windows.Forms.ListView
