@@ -37,9 +37,9 @@ Namespace Aspose.Pdf
 
         ''' <summary>Conversion to PDF/A checks and mends a whole document: that engine is not
         ''' rebuilt here, so this stand-in refuses it.</summary>
-        Public Function Convert(ByVal outputFile As String, ByVal format As PdfFormat, ByVal action As ConvertErrorAction) As Boolean
+        Public Sub Convert(ByVal outputFile As String, ByVal format As PdfFormat, ByVal action As ConvertErrorAction)
             Throw New NotSupportedException("The Aspose.Pdf stand-in converts no document to " & format.ToString())
-        End Function
+        End Sub
 
         ''' <summary>A path as the callers write it ("\" under MONO_IOMAP), as this system takes it.</summary>
         Friend Shared Function LocalPath(ByVal fileName As String) As String
