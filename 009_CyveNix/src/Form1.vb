@@ -21,7 +21,7 @@ Public Class Form1
         FD.ShowNewFolderButton = True
         On Error Resume Next
         FD.ShowDialog()
-        LDir.Text = FD.SelectedPath
+        LDir.Text = FD.SelectedPath & Path.DirectorySeparatorChar
         ' OutPath gets a trailing backslash. If the dialog is cancelled, it keeps the previous
         ' folder.
         OutPath = LDir.Text & "\"
@@ -492,7 +492,7 @@ Public Class Form1
         SaveSetting("FilesBatRename", "Default", "DocOver", "")
 
         '''''''''''''''''''''''''''''''获取系统安装的字符列表'''''''''''''''''''''''''''''''''''''''''''''
-        Dim DriveStr As String = Strings.Left(Environ("windir"), 3)
+        Dim DriveStr As String = Path.GetPathRoot(Application.ExecutablePath)
         If Not Directory.Exists(DriveStr & "文档转换输出") Then
             Directory.CreateDirectory(DriveStr & "文档转换输出\")
         End If
@@ -711,12 +711,12 @@ Public Class Form1
                 ' Mystr is the source folder, including its trailing backslash, used when saving
                 ' next to the original.
                 If ChSituSave.Checked Then
-                    Sj = InStrRev(tFiles, "\")
+                    Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
                     Mystr = Strings.Left(tFiles, Sj)
                 End If
                 ' Splits the path into its parts. For example, "D:\a\report.docx" gives Ext
                 ' "report.docx", then MyName "report", sTmpf "docx", and Ext "report".
-                Sj = InStrRev(tFiles, "\")
+                Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
                 Ext = Mid(tFiles, Sj + 1)
                 Sj = InStrRev(Ext, ".")
                 MyName = Strings.Left(Ext, Sj - 1)
@@ -802,11 +802,10 @@ Public Class Form1
                 ElseIf RBDocToJpg.Checked Then
                     Dim fn As String = LDir.Text & "\" & MyName
                     ' Each source file gets its own image folder named after its base name.
-                    ' MakeSureDirectoryPathExists creates directories only up to the last
-                    ' backslash, hence the trailing "\".
-                    If PathFileExists(fn) = 0 Then
+                    ' CreateDirectory makes every missing folder of the path.
+                    If Not Directory.Exists(fn) Then
                         Dim fn1 As String = LDir.Text & "\" & MyName & "\"
-                        MakeSureDirectoryPathExists(fn1)
+                        Directory.CreateDirectory(fn1)
                     End If
                     If ChSituSave.Checked Then
                         tFile = Mystr & Ext & ".jpg"
@@ -855,7 +854,7 @@ Public Class Form1
                     Else
                         tFile = LDir.Text & Ext & ".xps"
                     End If
-                    DocToSvg(tFiles, tFile)
+                    DocToXps(tFiles, tFile)
                 ElseIf RBDocDocx.Checked Then
                     ' A .doc source becomes .docx, and any other extension becomes .doc.
                     If sTmpf = "doc" Then
@@ -871,7 +870,7 @@ Public Class Form1
                             tFile = LDir.Text & Ext & ".doc"
                         End If
                     End If
-                    Doc2Docx(tFiles, tFile, sTmpf)
+                    Doc2Docx(tFiles, tFile, If(sTmpf = "doc", "docx", "doc"))
                 End If
                 Application.DoEvents()
 LADD:
@@ -913,9 +912,9 @@ LADD:
             On Error Resume Next
             ' The failure list is written to the root of the drive the executable runs from, then
             ' shown in Notepad.
-            SubMain.SaveTxt(Strings.Left(Application.ExecutablePath, 3) & "失败的文档.txt", FailFiles, False, True)
+            SubMain.SaveTxt(Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", FailFiles, False, True)
             On Error Resume Next
-            Shell("notepad.exe " & Strings.Left(Application.ExecutablePath, 3) & "失败的文档.txt", AppWinStyle.MinimizedFocus)
+            Shell("notepad.exe " & Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", AppWinStyle.MinimizedFocus)
         End If
 lfF:
         ' Word is only shut down if it was started in this run. Its alerts are restored before

@@ -27,7 +27,7 @@ Module SubMain
     Public TC As Long
 
     Sub main()
-
+        Application.Run(Form1)
 
     End Sub
 
