@@ -591,7 +591,7 @@ Public Class Form1
             ' "*.html".
             jkl = "*" & Mid(Files(i), CInt(Fl)).ToLower
             ' In rename mode every file is accepted, whatever its extension.
-            If Not ((InStr(FO.Filter, jkl) And Err.Number = 0) Or RRename.Checked) Then
+            If Not ((InStr(FO.Filter, jkl) > 0 And Err.Number = 0) Or RRename.Checked) Then
             Else
                 ' Fi is shared with BCmdAdd_Click, so reading a folder adds to the files already
                 ' listed instead of starting from zero.

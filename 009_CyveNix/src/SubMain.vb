@@ -322,11 +322,11 @@ Module SubMain
         Next
 
         ' Paragraphs with an index above StartIndex are removed, so the keyword's own paragraph
-        ' stays with only its tail cut. With no hit, StartIndex stays at uBy, the last split
-        ' index.
+        ' stays with only its tail cut; with Between and DelTo found, only those below P1. With no
+        ' hit, StartIndex stays at uBy, the last split index.
         By = 0
         For Each para As Node In doc.GetChildNodes(NodeType.Paragraph, True)
-            If By > StartIndex Then
+            If By > StartIndex And (P1 = 0 Or By < P1) Then
                 para.Remove()
             End If
             By = By + 1

@@ -99,11 +99,11 @@ Namespace Aspose.Words
         End Sub
 
         Private Sub SavePicture(ByVal doc As Document, ByVal pages As List(Of List(Of String)), ByVal fileName As String, ByVal format As Imaging.ImageFormat)
-            Using picture As New Bitmap(794, 1123 * pages.Count)
+            Using picture As New Bitmap(794, 1123 * pages.Count, Imaging.PixelFormat.Format24bppRgb)
                 picture.SetResolution(96, 96)
-                Using g As Graphics = Graphics.FromImage(picture), font As New Drawing.Font(FontFamily.GenericSansSerif, FontSize, GraphicsUnit.Point)
+                Using g As Graphics = Graphics.FromImage(picture), font As New Drawing.Font(FontFamily.GenericSansSerif, FontSize, GraphicsUnit.Pixel)
                     g.Clear(Color.White)
-                    g.PageUnit = GraphicsUnit.Point
+                    g.ScaleTransform(96 / 72, 96 / 72)
                     g.TextRenderingHint = Text.TextRenderingHint.AntiAlias
                     For p As Integer = 0 To pages.Count - 1
                         For Each line As KeyValuePair(Of Single, String) In PageLines(doc, pages(p))
@@ -112,7 +112,10 @@ Namespace Aspose.Words
                         If p > 0 Then g.DrawLine(Pens.Gray, 0, p * PageHeight, PageWidth, p * PageHeight)
                     Next
                 End Using
-                picture.Save(fileName, format)
+                ' Through a stream: a path written with "\" then works under MONO_IOMAP, as System.IO takes it.
+                Using file As New FileStream(fileName, FileMode.Create)
+                    picture.Save(file, format)
+                End Using
             End Using
         End Sub
 
