@@ -59,7 +59,7 @@ Public Class Form1
             Beep()
             End
         End If
-        L = InStrRev(Application.ExecutablePath, "\")
+        L = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
         AppPath = Microsoft.VisualBasic.Left(Application.ExecutablePath, L)
         S = GetSetting("PicsCut", "Default", "PicCut", "")
         If S = "1" Then VLD = True
@@ -152,7 +152,7 @@ Public Class Form1
         Dim MyDir As Image, MyImg As Image
         Dim FileNm As String
         Dim PicX As Long, PicY As Long
-        Pos = InStrRev(FDg.FileNames(0), "\")
+        Pos = InStrRev(FDg.FileNames(0), IO.Path.DirectorySeparatorChar)
         ' An OpenFileDialog multi-select returns files from one folder, so the folder of the first
         ' file serves for every row.
         FileNamePath = Microsoft.VisualBasic.Left(FDg.FileNames(0), Pos)
@@ -167,7 +167,7 @@ Public Class Form1
             ' stops one path from matching as the prefix of a longer one, so a file already listed
             ' is skipped.
             If InStr(ExistFiles, FDg.FileNames(I) & Chr(013)) = 0 Then
-                Pos = InStrRev(FDg.FileNames(I), "\")
+                Pos = InStrRev(FDg.FileNames(I), IO.Path.DirectorySeparatorChar)
                 FileNm = Mid(FDg.FileNames(I), Pos + 1)
                 Pos = InStrRev(FileNm, ".")
                 FileExt = Mid(FileNm, Pos + 1)
@@ -236,10 +236,10 @@ Public Class Form1
         ' P2 is hidden and keeps an unmarked copy at the preview size. Each redraw starts from
         ' P2.Image, so the previous red rectangle is wiped.
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
-        Thumb.Save("C:\Jpg.jpg", Imaging.ImageFormat.Jpeg)
+        Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load("c:\jpg.jpg")
+        P2.Load(AppPath & "Jpg.jpg")
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
         If DG.Rows.Count <> 0 Then
@@ -322,10 +322,10 @@ Public Class Form1
             CmdDo.Enabled = True
             MyImg = Image.FromFile(FN)
             Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
-            Thumb.Save("C:\Jpg.jpg", Imaging.ImageFormat.Jpeg)
+            Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
             P2.Width = P.Width
             P2.Height = P.Height
-            P2.Load("c:\jpg.jpg")
+            P2.Load(AppPath & "Jpg.jpg")
         End If
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
@@ -452,9 +452,9 @@ Public Class Form1
                 Else
                     Dim KeepDir As String
                     If ChKeepDir.Checked Then
-                        ' Mid from position 3 drops the drive letter and colon. For example,
-                        ' "D:\Photos\" becomes "\Photos\", which is appended to the output folder.
-                        KeepDir = Mid(DG.Rows(I).Cells(2).Value, 3)
+                        ' Mid from the root's last character drops a drive letter and colon. For
+                        ' example, "D:\Photos\" becomes "\Photos\", which is appended to the output folder.
+                        KeepDir = Mid(DG.Rows(I).Cells(2).Value, Len(IO.Path.GetPathRoot(DG.Rows(I).Cells(2).Value)))
                     Else
                         KeepDir = ""
                     End If
@@ -481,7 +481,7 @@ Public Class Form1
                             FileExt = "bmp"
                     End Select
                     If ChExtUL.Checked Then FileExt = FileExt.ToUpper
-                    SavePath = SavePath & "\" & DG.Rows(I).Cells(0).Value & "." & FileExt
+                    SavePath = SavePath & IO.Path.DirectorySeparatorChar & DG.Rows(I).Cells(0).Value & "." & FileExt
                 End If
                 Select Case SaveType
                     Case 0
@@ -564,10 +564,10 @@ Public Class Form1
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
         ' Manual mode reloads the preview for each image, so ZoomRate and the rectangle follow
         ' that image's size.
-        Thumb.Save(AppPath & "\Jpg.jpg", Imaging.ImageFormat.Jpeg)
+        Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load(AppPath & "\Jpg.jpg")
+        P2.Load(AppPath & "Jpg.jpg")
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
@@ -596,10 +596,10 @@ Public Class Form1
         P.Load(FN)
         MyImg = Image.FromFile(FN)
         Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
-        Thumb.Save(AppPath & "\Jpg.jpg", Imaging.ImageFormat.Jpeg)
+        Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load(AppPath & "\Jpg.jpg")
+        P2.Load(AppPath & "Jpg.jpg")
         TL_ValueChanged(sender, e)
     End Sub
 
