@@ -52,7 +52,7 @@ Partial Public Class Form1
         Dim Loc As Long
         ' Keeps everything up to and including the last backslash, e.g. "C:\Tools\app.exe" gives
         ' "C:\Tools\".
-        Loc = InStrRev(Application.ExecutablePath, "\")
+        Loc = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
         AppPath = Strings.Left(Application.ExecutablePath, Loc)
         递归读取文件.MaxHeight = 5000
         递归读取文件.MaxWidth = 5000

@@ -21,7 +21,7 @@ Partial Public Class Form1
         CmdDo.Enabled = True
         ' The folder comes from the first selected file and keeps its trailing backslash, so
         ' folder, name, "." and type can be joined back into a full path further down.
-        TemP = InStrRev(FDg.FileNames(0), "\")
+        TemP = InStrRev(FDg.FileNames(0), IO.Path.DirectorySeparatorChar)
         Pa = Strings.Left(FDg.FileNames(0), TemP)
         ' The form stays disabled while loading, so the DoEvents call below can repaint without
         ' letting the user start another load.
@@ -34,7 +34,7 @@ Partial Public Class Form1
             ' that terminator skips files already listed and stops one path from matching a longer
             ' one that starts with it.
             If InStr(递归读取文件.ExistFiles, FDg.FileNames(f) & Chr(13)) = 0 Then
-                TemP = InStrRev(FDg.FileNames(f), "\")
+                TemP = InStrRev(FDg.FileNames(f), IO.Path.DirectorySeparatorChar)
                 temName = Mid(FDg.FileNames(f), TemP + 1)
                 TemP = InStrRev(temName, ".")
                 Na = Mid(temName, TemP + 1)
@@ -113,10 +113,10 @@ Partial Public Class Form1
         ' back from there. Each run overwrites it.
         naA = System.Drawing.Image.FromFile(Na)
         Dim bmp As New System.Drawing.Bitmap(naA, P.Width, P.Height)
-        bmp.Save("C:\Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+        bmp.Save(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load("c:\jpg.jpg")
+        P2.Load(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg")
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
         '判断是清空
@@ -230,10 +230,10 @@ Partial Public Class Form1
             CmdDo.Enabled = True
             naA = System.Drawing.Image.FromFile(Na)
             bmp = New System.Drawing.Bitmap(naA, P.Width, P.Height)
-            bmp.Save("C:\Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp.Save(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
             P2.Width = P.Width
             P2.Height = P.Height
-            P2.Load("c:\jpg.jpg")
+            P2.Load(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg")
         End If
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight

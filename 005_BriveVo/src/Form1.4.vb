@@ -112,7 +112,7 @@ Partial Public Class Form1
 
             ' The work folder sits at the root of AppPath's drive, e.g. "C:\JpgToAvi". It is wiped
             ' first so frames from an earlier run are not counted into this video.
-            sp = Strings.Left(AppPath, 3) + "JpgToAvi"
+            sp = IO.Path.GetPathRoot(AppPath) + "JpgToAvi"
 
             ' Error trapping stays in effect from here on; the Err.Number checks after each save
             ' depend on it.
@@ -267,11 +267,11 @@ Partial Public Class Form1
                                 If ChHighJPG.Checked = True Then
                                     ' Cut-only output keeps the source name from column 0, so two
                                     ' rows with the same name overwrite each other in LOut.
-                                    sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".bmp"
+                                    sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".bmp"
                                     On Error Resume Next
                                     mC.Save(sr, Drawing.Imaging.ImageFormat.Bmp)
                                 Else
-                                    sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".jpg"
+                                    sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".jpg"
                                     On Error Resume Next
                                     mC.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
                                 End If
@@ -280,11 +280,11 @@ Partial Public Class Form1
                                     ' Video frames are named by the 1-based row position padded to
                                     ' nine digits, e.g. 000000001.bmp, matching the frame count mP
                                     ' passed to JpgToAvi.exe.
-                                    sr = sp + "\" + Format(i + 1, "000000000") + ".bmp"
+                                    sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".bmp"
                                     On Error Resume Next
                                     mC.Save(sr, Drawing.Imaging.ImageFormat.Bmp)
                                 Else
-                                    sr = sp + "\" + Format(i + 1, "000000000") + ".jpg"
+                                    sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".jpg"
                                     On Error Resume Next
                                     mC.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
                                 End If
@@ -314,21 +314,21 @@ Partial Public Class Form1
                         Do
                             If ChCutOnly.Checked = True Then
                                 If ChHighJPG.Checked = True Then
-                                    sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".bmp"
+                                    sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".bmp"
                                     On Error Resume Next
                                     T.Save(sr, Drawing.Imaging.ImageFormat.Bmp)
                                 Else
-                                    sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".jpg"
+                                    sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".jpg"
                                     On Error Resume Next
                                     T.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
                                 End If
                             Else
                                 If ChHighJPG.Checked = True Then
-                                    sr = sp + "\" + Format(i + 1, "000000000") + ".bmp"
+                                    sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".bmp"
                                     On Error Resume Next
                                     T.Save(sr, Drawing.Imaging.ImageFormat.Bmp)
                                 Else
-                                    sr = sp + "\" + Format(i + 1, "000000000") + ".jpg"
+                                    sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".jpg"
                                     On Error Resume Next
                                     T.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
                                 End If
@@ -378,9 +378,9 @@ Partial Public Class Form1
                     '保存
                     d0.Save()
                     If ChCutOnly.Checked = True Then
-                        sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".jpg"
+                        sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".jpg"
                     Else
-                        sr = sp + "\" + Format(i + 1, "000000000") + ".jpg"
+                        sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".jpg"
                     End If
 
                     Do
@@ -408,9 +408,9 @@ Partial Public Class Form1
 
                     '保存
                     If ChCutOnly.Checked = True Then
-                        sr = LOut.Text + "\" & DG.Rows(i).Cells(0).Value & ".jpg"
+                        sr = LOut.Text + IO.Path.DirectorySeparatorChar & DG.Rows(i).Cells(0).Value & ".jpg"
                     Else
-                        sr = sp + "\" + Format(i + 1, "000000000") + ".jpg"
+                        sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".jpg"
                     End If
 
 
@@ -752,12 +752,12 @@ Partial Public Class Form1
 
         ' A resized copy is written to AppPath\Jpg.jpg, replacing the previous one, and loaded
         ' into P2 at the same size as P.
-        P1.Save(AppPath + "\Jpg.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+        P1.Save(AppPath + "Jpg.jpg", Drawing.Imaging.ImageFormat.Jpeg)
 
         P2.Width = P.Width
         P2.Height = P.Height
 
-        P2.Load(AppPath + "\Jpg.jpg")
+        P2.Load(AppPath + "Jpg.jpg")
 
         Call TL_ValueChanged(sender, e)
 

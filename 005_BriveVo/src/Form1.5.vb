@@ -41,10 +41,10 @@ Partial Public Class Form1
         ' The preview-sized copy saved as Jpg.jpg and loaded into P2 is the clean image every
         ' frame redraw restores from.
         Dest = New Bitmap(SrcBmp, P.Width, P.Height)
-        Dest.Save(AppPath & "\Jpg.jpg", ImageFormat.Jpeg)  '生成缩略图
+        Dest.Save(AppPath & "Jpg.jpg", ImageFormat.Jpeg)  '生成缩略图
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load(AppPath & "\Jpg.jpg")
+        P2.Load(AppPath & "Jpg.jpg")
         Application.DoEvents()
     End Sub
 #End Region
