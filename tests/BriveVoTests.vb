@@ -147,13 +147,14 @@ Public Class BriveVoTests
         Assert.Equal(New Size(400, 300), F("P").Size)
         DoInvoke(F("DG"), "OnCellDoubleClick", New DataGridViewCellEventArgs(0, listed.IndexOf("a|jpg|800|600")))
         Assert.Equal(New Size(560, 420), F("P").Size)
-        CropOnlyInto(320, 240)
+        CropOnlyInto(200, 150)
+        ' A click at (210, 154) of the preview puts the corner at (300, 220) of a.jpg: the crop
+        ' takes a piece of each quarter. b.png is too small for a crop there and gives nothing.
+        ClickPreview(210, 154)
         F("CmdDo").PerformClick()
-        ' The corner stays at 50, 50: a.jpg gives its red quarter, b.png all four.
-        Assert.Equal({"a.jpg", "b.jpg"}, Outputs())
-        Assert.Equal(New Size(320, 240), SizeOf("b.jpg"))
-        Assert.Equal("r r", Shade("a.jpg", 5, 5) & " " & Shade("a.jpg", 314, 234))
-        Assert.Equal("r g b rgb", Shade("b.jpg", 5, 5) & " " & Shade("b.jpg", 314, 5) & " " & Shade("b.jpg", 5, 234) & " " & Shade("b.jpg", 314, 234))
+        Assert.Equal({"a.jpg"}, Outputs())
+        Assert.Equal(New Size(200, 150), SizeOf("a.jpg"))
+        Assert.Equal("r g b rgb", Shade("a.jpg", 5, 5) & " " & Shade("a.jpg", 195, 5) & " " & Shade("a.jpg", 5, 145) & " " & Shade("a.jpg", 195, 145))
         Assert.Equal({"文件添加完毕！", "处理完毕！"}, Messages)
         ' Closing asks, then writes HighJPG "", DV "" and JpgToAvi "End".
         Main.Close()
@@ -237,7 +238,7 @@ Public Class BriveVoTests
         F("CmdMask").PerformClick()
         Assert.True(F("ChMask").Checked)
         F("CmdDo").PerformClick()
-        ' The crop (50, 50, 200 x 100: red) sits in the middle of the 500 x 400 frame (green).
+        ' The crop (200 x 100 at the corner: red) sits in the middle of the 500 x 400 frame (green).
         Assert.Equal(New Size(500, 400), SizeOf("a.jpg"))
         Assert.Equal("g r g", Shade("a.jpg", 10, 10) & " " & Shade("a.jpg", 200, 200) & " " & Shade("a.jpg", 250, 340))
     End Sub

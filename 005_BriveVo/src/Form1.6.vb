@@ -343,7 +343,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub P_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P.Click
-        ZoomR_ValueChanged(sender, e)
         On Error Resume Next
         TW_ValueChanged(sender, e)
         On Error Resume Next
