@@ -14,12 +14,14 @@ Public Class BriveVoTests
     ' What the user (or the parent) does while the form waits.
     Private Waiting As Action
     Private WithEvents Answerer As New Timer With {.Interval = 100}
+    Private Shown As Form
 
     Public Sub New()
         SaveSetting("PicsCut", "Default", "JpgToAvi", "0")
         ' As the parent starts it: from its folder (CutMedia.exe), with Windows' programs on PATH.
         Environment.CurrentDirectory = BinDir
-        Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(BinDir, "..", "stubs", "windows") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Dim windows As String = IO.Path.GetFullPath(IO.Path.Combine(BinDir, "..", "stubs", "windows"))
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(windows) Then Environment.SetEnvironmentVariable("PATH", windows & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Dim forms As Object = Member(Nothing, "Forms", GetType(BriveVo.Form1).Assembly.GetType("BriveVo.My.MyProject"))
         Main = Member(forms, "Form1")
         Main.Show()
@@ -46,6 +48,11 @@ Public Class BriveVoTests
 
     Private Sub Answer() Handles Answerer.Tick
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot Main).ToArray()
+            ' A dialog is answered once it has been on screen for a tick.
+            If Not dialog.Visible Or dialog IsNot Shown Then
+                Shown = If(dialog.Visible, dialog, Nothing)
+                Return
+            End If
             If dialog.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(Member(dialog, "msgbox_text"))
                 dialog.Controls.OfType(Of Button)().First().PerformClick()
@@ -55,6 +62,7 @@ Public Class BriveVoTests
             Else
                 dialog.DialogResult = DialogResult.Cancel
             End If
+            Shown = Nothing
             Return
         Next
         If Waiting IsNot Nothing Then Waiting()
