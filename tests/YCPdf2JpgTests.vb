@@ -1,29 +1,22 @@
 ' 010 YCPdf2Jpg: a helper started with one tab-separated job. It counts pages, deletes pages, merges
-' PDFs and renders pages to JPEG or TIFF. The PDFs are made here with PDFsharp, page N showing
+' PDFs and renders pages to JPEG or TIFF. The PDFs are made here with gs, page N showing
 ' "Page N" at 60*N points from the top; what a PDF holds is read back with gs's txtwrite.
 Imports System.Text.RegularExpressions
-Imports PdfSharp.Drawing
-Imports PdfDocument = PdfSharp.Pdf.PdfDocument
 
 Public Class YCPdf2JpgTests
 
     Private Const App As String = "YCPdf2JpgTest"
 
-    Shared Sub New()
-        PdfSharp.Fonts.GlobalFontSettings.FontResolver = New PdfSharp.Snippets.Font.FailsafeFontResolver()
-    End Sub
-
+    ''' <summary>A PDF of A4 pages, page N showing "Page N" with its baseline 60*N pt from the top (made by gs).</summary>
     Private Shared Function MakePdf(ByVal folder As String, ByVal name As String, ByVal pages As Integer) As String
         Dim path As String = IO.Path.Combine(folder, name)
-        Using pdf As New PdfDocument()
-            pdf.Options.CompressContentStreams = False
-            For n As Integer = 1 To pages
-                Using g As XGraphics = XGraphics.FromPdfPage(pdf.AddPage())
-                    g.DrawString("Page " & n, New XFont("Arial", 30), XBrushes.Black, 72, 60 * n)
-                End Using
-            Next
-            pdf.Save(path)
-        End Using
+        Dim ps As New Text.StringBuilder("%!PS" & vbLf & "<< /PageSize [595 842] >> setpagedevice" & vbLf)
+        For n As Integer = 1 To pages
+            ps.Append("/Helvetica findfont 30 scalefont setfont 72 " & (842 - 60 * n) & " moveto (Page " & n & ") show showpage" & vbLf)
+        Next
+        IO.File.WriteAllText(path & ".ps", ps.ToString())
+        Process.Start("gs", "-q -dNOPAUSE -dBATCH -dSAFER -sDEVICE=pdfwrite -sOutputFile=""" & path & """ """ & path & ".ps""").WaitForExit()
+        IO.File.Delete(path & ".ps")
         Return path
     End Function
 
