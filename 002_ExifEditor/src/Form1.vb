@@ -419,7 +419,7 @@ Public Class Form1
             i = List1.Items.Count - 1
         End If
         ' bathmp keeps its trailing backslash.
-        FNct = InStrRev(Application.ExecutablePath, "\")
+        FNct = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
         bathmp = Strings.Left(Application.ExecutablePath, FNct)
 
         Dim AppName As String
@@ -449,7 +449,7 @@ Public Class Form1
 
             '是否只是用文件名作标题，使用标准名
             If CHTitle.Checked Then
-                FNct = InStrRev(NewImgURL, "\")
+                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
                 NewTitle = Mid(NewImgURL, FNct + 1)
                 FNct = InStrRev(NewTitle, ".")
                 ' Takes the file name without its folder and its last extension.
@@ -461,7 +461,7 @@ Public Class Form1
             If ChDateNameTo.Checked Then
                 '提取文件纯名
 
-                FNct = InStrRev(NewImgURL, "\")
+                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
                 ItmNe = Mid(NewImgURL, FNct + 1)
                 FNct = InStrRev(ItmNe, ".")
                 ItmNe = Strings.Left(ItmNe, FNct - 1)
@@ -509,7 +509,7 @@ Public Class Form1
                 For Each p In ImgNew.PropertyItems
                     img.SetPropertyItem(p)
                 Next
-                img.Save(bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
@@ -583,7 +583,7 @@ Public Class Form1
                             End If
                             '-------------------------------------------------------
 
-                            img.SetPropertyItem(pv)
+                            GdiPlus.SetPropertyItem(img, pv)
                             System.Windows.Forms.Application.DoEvents()
                         End If
                     Next
@@ -610,7 +610,7 @@ Public Class Form1
                 End If
 
 
-                img.Save(bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next

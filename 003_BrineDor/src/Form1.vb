@@ -30,7 +30,7 @@ Public Class Form1
 
         ' tmpPath keeps the trailing backslash. The sibling exe checks and the temp file both use
         ' this folder.
-        tmpLong = InStrRev(Windows.Forms.Application.ExecutablePath, "\")
+        tmpLong = InStrRev(Windows.Forms.Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
         tmpPath = Strings.Left(Windows.Forms.Application.ExecutablePath, tmpLong)
         ' The sibling executable found here names the settings section the job is read from. With
         ' neither present the process ends at once.
@@ -106,7 +106,7 @@ Public Class Form1
                     Next
                 End If
                 ' This branch always encodes JPEG, whatever extension the target has.
-                MyPic_at1.Save(tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+                GdiPlus.Save(MyPic_at1, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
                 MyPic_at2.Dispose()
                 MyPic_at1.Dispose()
                 MyPic_at1 = Nothing
@@ -310,13 +310,13 @@ Public Class Form1
                     ' Saved next to the executable first, because field 0 cannot be overwritten
                     ' while loaded. The copy then replaces it.
                     If TmpTiff Then
-                        MyPic_at2.Save(tmpPath & "\Tmp.tif", Drawing.Imaging.ImageFormat.Tiff)
+                        GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.tif", Drawing.Imaging.ImageFormat.Tiff)
                         MyPic_at2.Dispose()
                         MyPic_at2 = Nothing
                         On Error Resume Next
                         FileCopy(tmpPath & "\Tmp.tif", TmpValue)
                     Else
-                        MyPic_at2.Save(tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+                        GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
                         MyPic_at2.Dispose()
                         MyPic_at2 = Nothing
                         On Error Resume Next
