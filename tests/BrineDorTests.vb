@@ -44,7 +44,12 @@ Public Class BrineDorTests
     Public Sub KeepsATiffATiffWithSevenFields()
         Dim path As String = Photo(IO.Path.Combine(Folder, "a.tif"), ImageFormat.Tiff)
         Run(path & "|T|C|A|K|S|Scanner")
-        Assert.Equal("II*", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(path), 0, 3))
+        Dim data() As Byte = IO.File.ReadAllBytes(path)
+        Assert.Equal("II*", Text.Encoding.ASCII.GetString(data, 0, 3))
+        ' libgdiplus reads no summary tag from a TIFF: look for them in its first directory.
+        Dim at As Integer = BitConverter.ToInt32(data, 4)
+        Dim ids = Enumerable.Range(0, BitConverter.ToUInt16(data, at)).Select(Function(k) CInt(BitConverter.ToUInt16(data, at + 2 + k * 12)))
+        Assert.Equal({40091, 40092, 40093, 40094, 40095}, ids.Where(Function(id) id >= 40091 And id <= 40095))
         Assert.Equal("Scanner", Tag(path, 305))
         Using picture As Image = Image.FromFile(path)
             Assert.Equal(New Size(64, 48), picture.Size)
