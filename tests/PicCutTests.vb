@@ -149,6 +149,8 @@ Public Class PicCutTests
         Assert.Equal({80, 30, 560, 480}, Cut(IO.Path.Combine(out, "a.png")))
         Assert.Equal({40, 15, 280, 240}, Cut(IO.Path.Combine(out, "b.png")))
         Assert.Equal(2, IO.Directory.GetFiles(out).Length)
+        Check("OPA")
+        Assert.Equal(800D, N("TL").Maximum)
     End Sub
 
     <Fact>

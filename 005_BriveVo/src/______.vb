@@ -49,6 +49,8 @@ Module 递归读取文件
                     c = Microsoft.VisualBasic.Left(c, n - 1)
                     DG.Rows.Add()
                     tt = Image.FromFile(allfile(gx))
+                    If MaxHeight < tt.Height Then MaxHeight = tt.Height
+                    If MaxWidth < tt.Width Then MaxWidth = tt.Width
                     DG.Rows(DG.Rows.Count - 1).Cells(0).Value = c
                     DG.Rows(DG.Rows.Count - 1).Cells(1).Value = tem
                     DG.Rows(DG.Rows.Count - 1).Cells(2).Value = t
