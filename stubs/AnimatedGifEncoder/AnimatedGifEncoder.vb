@@ -3,7 +3,7 @@
 ' a picture, at the set size (else the first picture's), with the delay or frame rate and the
 ' repeat count (0 = for ever). System.Drawing encodes each frame as a single GIF with its own
 ' palette (libgdiplus cannot write several frames); Finish splices those frames into one file
-' with a graphic control extension each and a NETSCAPE2.0 loop extension. The quality is kept
+' with a graphic control extension each and a NETSCAPE2.0 loop extension. The quality is taken
 ' but the palette is the one System.Drawing chooses.
 Namespace Gif.Components
 
@@ -13,7 +13,6 @@ Namespace Gif.Components
         Private width, height As Integer
         Private delay As Integer            ' hundredths of a second
         Private repeat As Integer = -1      ' -1: play once, no loop extension
-        Private quality As Integer = 10
         Private ReadOnly frames As New List(Of Byte())
 
         ''' <summary>Begins a GIF to be written to this file on Finish.</summary>
@@ -37,8 +36,8 @@ Namespace Gif.Components
             repeat = iter
         End Sub
 
+        ''' <summary>Taken and not used: System.Drawing chooses each frame's palette.</summary>
         Public Sub SetQuality(ByVal quality As Integer)
-            Me.quality = quality
         End Sub
 
         ''' <summary>The GIF's size; each picture is drawn to it.</summary>

@@ -64,7 +64,7 @@ Namespace Aspose.Pdf.Facades
             Dim info As New ProcessStartInfo("gs")
             info.Arguments = "-q -dNOPAUSE -dBATCH -dSAFER " & deviceOptions & " -r" & resolution &
                 " -dFirstPage=" & firstPage & " -dLastPage=" & lastPage &
-                " " & Quote("-sOutputFile=" & output) & " " & Quote(PdfFile.Replace("\", "/"))
+                " " & Quote("-sOutputFile=" & output) & " " & Quote(PdfFile)
             info.UseShellExecute = False
             info.RedirectStandardError = True
             Using gs As Process = Process.Start(info)
