@@ -36,4 +36,23 @@ Public Class RenSpclFnameTests
         Assert.Contains("Uni=" & vbLf, output.Replace(vbCr, ""))
     End Sub
 
+    <Fact>
+    Public Sub OnlyAWholeNameFits()
+        Dim folder As String = NewFolder()
+        For Each name As String In {"1a_b.txt", "a_b.txt", "a_b.txt.bak"}
+            IO.File.WriteAllText(IO.Path.Combine(folder, name), "x")
+        Next
+        RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\a?b.txt", "Uni=-1", "RenSpclFname.exe")
+        Assert.Equal({"1a_b.txt", "a b.txt", "a_b.txt.bak"}, Names(folder))
+    End Sub
+
+    <Fact>
+    Public Sub BracketsInTheNameAreNoCharacterClass()
+        Dim folder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Song L✓.txt"), "x")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Song [Live]✓.txt"), "y")
+        RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\Song [Live]?.txt", "Uni=-1", "RenSpclFname.exe")
+        Assert.Equal({"Song [Live] .txt", "Song L✓.txt"}, Names(folder))
+    End Sub
+
 End Class

@@ -3,10 +3,10 @@ Public Class Form1
     Dim PicCut As Boolean, NF As Long
     Private Function SearchStr(ByVal StrForSearch As String, ByVal SearchPattern As String, Optional ByVal IngnorCase As Boolean = True, Optional ByVal Multilines As Boolean = True) As Boolean
         Dim pos As Long, leng As Integer, re As Regex, opts As RegexOptions, Replacement As String, FullMatch As Boolean
-        pos = InStrRev(StrForSearch, "\")
+        pos = InStrRev(StrForSearch, IO.Path.DirectorySeparatorChar)
         StrForSearch = Mid$(StrForSearch, pos + 1)
         ' 模式匹配
-        re = New Regex(SearchPattern)
+        re = New Regex("^" & SearchPattern & "$")
         ' 设置选项
         If IngnorCase And Multilines Then
             opts = RegexOptions.IgnoreCase Or RegexOptions.Multiline
@@ -78,6 +78,8 @@ Public Class Form1
             Begin = Replace(Begin, ")", "\)")
             Begin = Replace(Begin, "-", "\-")
             Begin = Replace(Begin, ".", "\.")
+            Begin = Replace(Begin, "[", "\[")
+            Begin = Replace(Begin, "]", "\]")
             If NF = -1 Then Begin = Replace(Begin, "?", "[^ ]") Else Begin = Replace(Begin, "?", ".")
             If NF >= 1 Then NF -= 1
             Dim str As String
