@@ -100,6 +100,16 @@ Public Class CharsReplacerTests
         Assert.Equal(expected, Run(2, settings, Text3))
     End Sub
 
+    <Fact>
+    Public Sub AnOwnLineMarkHoldsForItsRowAlone()
+        For Each row As String() In {({"2", "A\r"}), ({"3", "B"})}
+            Main.TAddNo.Text = row(0)
+            Main.TAddLine.Text = row(1)
+            Main.BAddRow.PerformClick()
+        Next
+        Assert.Equal("l1|A|l2|B l3||", Run(2, "OpAddHead", Text3))
+    End Sub
+
     Private Const Rows As String = vbCrLf & "ab12 汉字" & vbCrLf & vbCrLf & vbCrLf & "Cd34" & vbCrLf & "end 9" & vbCrLf
 
     <Theory>
@@ -146,6 +156,14 @@ Public Class CharsReplacerTests
     <InlineData("TRows=3;ChVerticel", "1" & vbTab & vbTab & "4" & vbTab & vbTab & "7" & vbTab & vbTab & "|2" & vbTab & vbTab & "5" & vbTab & vbTab & vbTab & vbTab & "|3" & vbTab & vbTab & "6" & vbTab & vbTab & vbTab & vbTab & "|")>
     Public Sub MergesLinesIntoRows(ByVal settings As String, ByVal expected As String)
         Assert.Equal(expected, Run(4, settings, "1" & vbCrLf & "2" & vbCrLf & "3" & vbCrLf & "4" & vbCrLf & "5" & vbCrLf & "6" & vbCrLf & "7"))
+    End Sub
+
+    <Theory>
+    <InlineData(9, "L1,L5,L9,|L2,L6,,|L3,L7,,|L4,L8,,|")>
+    <InlineData(12, "L1,L6,L11,|L2,L7,L12,|L3,L8,,|L4,L9,,|L5,L10,,|")>
+    Public Sub MergesVerticallyEveryLineOnce(ByVal count As Integer, ByVal expected As String)
+        Dim text As String = String.Concat(Enumerable.Range(1, count).Select(Function(i) "L" & i & vbCrLf))
+        Assert.Equal(expected, Run(4, "TRows=3;ChVerticel", text).Replace(vbTab & vbTab, ","))
     End Sub
 
     <Theory>

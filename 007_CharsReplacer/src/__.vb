@@ -195,6 +195,7 @@ Module 通用
                                 ' A literal backslash-r in the insert text means "put it on its
                                 ' own line". The marker is removed and CRLF is used instead of a
                                 ' space.
+                                lineBreak = False
                                 If InStr(t2, "\r") Then
                                     lineBreak = True
                                     t2 = Replace(t2, "\r", "")
@@ -342,7 +343,7 @@ ReadDone:
         For x = 0 To UBound(SplitedStr)
             If FMain.CmbReplType.SelectedIndex = 4 Then
                 If FMain.ChVerticel.Checked Then
-                    For h = 0 To L - 1
+                    For h = 0 To FMain.TRows.Text - 1
                         On Error Resume Next
                         ' Row x collects elements x, x+L, x+2L… With L = 3, row 0 holds elements
                         ' 0, 3, 6. An index past the end raises an error, which is skipped, and an
@@ -371,8 +372,8 @@ ReadDone:
                         End If
                     Loop
                     ReturnLine = ""
-                    ' Stops after TRows output rows.
-                    If x >= FMain.TRows.Text - 1 Then Exit For
+                    ' Stops after L output rows.
+                    If x >= L - 1 Then Exit For
                 Else
                     On Error Resume Next
                     ReturnLine = ReturnLine & SplitedStr(x) & vbTab & vbTab
