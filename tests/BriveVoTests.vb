@@ -189,6 +189,19 @@ Public Class BriveVoTests
     End Sub
 
     <Fact>
+    Public Sub ADeletedPictureCanBeAddedAgain()
+        Dim b As String = Picture("b.jpg", 640, 480)
+        FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), b}.Select(Function(x) """" & x & """"))
+        F("CmdAdd").PerformClick()
+        F("DG").ClearSelection()
+        F("DG").Rows(1).Selected = True
+        F("CmdDelete").PerformClick()
+        FileAnswer = b
+        F("CmdAdd").PerformClick()
+        Assert.Equal({"a|jpg|800|600", "b|jpg|640|480"}, Rows())
+    End Sub
+
+    <Fact>
     Public Sub MakesAnMp4ThroughCutMedia()
         Picture("a.jpg", 800, 600)
         Picture("b.jpg", 800, 600)

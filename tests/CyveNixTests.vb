@@ -303,4 +303,26 @@ Public Class CyveNixTests
         Assert.Contains("统计完毕！列表文档共6页", String.Join("", messages))
     End Sub
 
+    <Fact>
+    Public Sub ACancelledOutputFolderKeepsTheOneShownBefore()
+        Dim out As String = NewFolder(), answer As String = "Cancel"
+        Using f As New CyveNix.Form1(), t As New Timer With {.Interval = 100}
+            f.Show()
+            Dim dir As Label = Ctl(Of Label)(f, "LDir"), shown As String = dir.Text
+            AddHandler t.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(fm) fm.Modal).ToList()
+                                       box.Controls.OfType(Of Button)().First(Function(b) b.Text = answer).PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            Ctl(Of Button)(f, "BOutDir").PerformClick()
+            Assert.Equal(IO.Path.GetPathRoot(BinDir) & "文档转换输出\", shown)
+            Assert.Equal(shown, dir.Text)
+            GetType(CyveNix.Form1).GetProperty("FD", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f).SelectedPath = out
+            answer = "OK"
+            Ctl(Of Button)(f, "BOutDir").PerformClick()
+            Assert.Equal(out & IO.Path.DirectorySeparatorChar, dir.Text)
+        End Using
+    End Sub
+
 End Class

@@ -373,7 +373,7 @@ Partial Public Class Form1
     Private Sub CmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDelete.Click
         On Error Resume Next
         Dim I As String = DG.SelectedRows(0).Index
-        Dim F As String = DG.SelectedRows(0).ToString
+        Dim F As String = DG.SelectedRows(0).Cells(2).Value & DG.SelectedRows(0).Cells(0).Value & "." & DG.SelectedRows(0).Cells(1).Value
         ' This statement resets Err, so the check below sees only the result of RemoveAt.
         On Error Resume Next
         DG.Rows.RemoveAt(I)

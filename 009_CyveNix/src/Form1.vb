@@ -20,8 +20,7 @@ Public Class Form1
     Private Sub BOutDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BOutDir.Click
         FD.ShowNewFolderButton = True
         On Error Resume Next
-        FD.ShowDialog()
-        LDir.Text = FD.SelectedPath & Path.DirectorySeparatorChar
+        If FD.ShowDialog() = DialogResult.OK Then LDir.Text = FD.SelectedPath & Path.DirectorySeparatorChar
         ' OutPath gets a trailing backslash. If the dialog is cancelled, it keeps the previous
         ' folder.
         OutPath = LDir.Text & "\"
