@@ -15,6 +15,26 @@ Public Class BrineDorTests
         RunParent("FilesBatRename", "Exif=" & job, "BrineDor.exe")
     End Sub
 
+    ''' <summary>A photo made by libgdiplus (no EXIF) and given these tags by exiftool, an outside reader and writer.</summary>
+    Private Function Tagged(ByVal name As String, ByVal format As ImageFormat, ParamArray tags() As String) As String
+        Dim path As String = IO.Path.Combine(Folder, name)
+        Using blank As New Bitmap(64, 48, PixelFormat.Format24bppRgb)
+            blank.Save(path, format)
+        End Using
+        ExifTool(tags.Concat({"-overwrite_original", path}).ToArray())
+        Return path
+    End Function
+
+    ''' <summary>What exiftool prints: here each value asked for, one a line, joined with "|".</summary>
+    Private Shared Function ExifTool(ParamArray args() As String) As String
+        Dim info As New ProcessStartInfo("exiftool", String.Join(" ", args.Select(Function(a) """" & a & """")))
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using p As Process = Process.Start(info)
+            Return p.StandardOutput.ReadToEnd().Trim().Replace(vbLf, "|")
+        End Using
+    End Function
+
     <Fact>
     Public Sub WritesTheDateIntoTheThreeDateTags()
         Dim path As String = Jpeg("a.jpg", &H10F, "Canon", &H132, "2020:01:01 00:00:00", &H9003, "2020:01:01 00:00:00", &H9004, "2020:01:01 00:00:00")
@@ -54,6 +74,20 @@ Public Class BrineDorTests
         Using picture As Image = Image.FromFile(path)
             Assert.Equal(New Size(64, 48), picture.Size)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ABigEndianPhotoKeepsItsNumbersThroughTheDateJob()
+        Dim path As String = Tagged("mm.jpg", ImageFormat.Jpeg, "-ExifByteOrder=MM", "-ISO=200", "-Orientation#=1", "-ResolutionUnit=inches", "-XResolution=300", "-Make=Canon", "-DateTimeOriginal=2020:01:01 00:00:00")
+        Run(path & "|2021:03:04 05:06:07")
+        Assert.Equal("200|1|2|300|Canon|2021:03:04 05:06:07|" & Product, ExifTool("-s3", "-n", "-ISO", "-Orientation", "-ResolutionUnit", "-XResolution", "-Make", "-DateTimeOriginal", path) & "|" & Tag(path, 305))
+    End Sub
+
+    <Fact>
+    Public Sub ATiffKeepsTheTagsOfAFieldLeftEmptyAndItsExifIfd()
+        Dim path As String = Tagged("a.tif", ImageFormat.Tiff, "-XPAuthor=Ann", "-XPTitle=Old", "-DateTimeOriginal=2019:02:03 04:05:06", "-ISO=100")
+        Run(path & "|New||||Trip|Scanner")
+        Assert.Equal("New|Ann|Trip|2019:02:03 04:05:06|100|Scanner", ExifTool("-s3", "-XPTitle", "-XPAuthor", "-XPSubject", "-DateTimeOriginal", "-ISO", "-Software", path))
     End Sub
 
     <Fact>

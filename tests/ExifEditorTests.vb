@@ -18,8 +18,8 @@ Friend Module ExifPhotos
             For k As Integer = 0 To tags.Length - 1 Step 2
                 Dim item As PropertyItem = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(PropertyItem)), PropertyItem)
                 item.Id = CInt(tags(k))
-                item.Type = If(item.Id >= &H9C9B, 1S, 2S)
-                item.Value = If(item.Type = 1, Text.Encoding.Unicode, Text.Encoding.ASCII).GetBytes(CStr(tags(k + 1)) & vbNullChar)
+                item.Type = If(TypeOf tags(k + 1) Is Short, 3S, If(item.Id >= &H9C9B, 1S, 2S))
+                item.Value = If(item.Type = 3, BitConverter.GetBytes(CShort(tags(k + 1))), If(item.Type = 1, Text.Encoding.Unicode, Text.Encoding.ASCII).GetBytes(CStr(tags(k + 1)) & vbNullChar))
                 item.Len = item.Value.Length
                 picture.SetPropertyItem(item)
             Next
@@ -137,12 +137,29 @@ Public Class ExifEditorTests
     End Sub
 
     <Fact>
-    Public Sub GivesEachPhotoItsFileNameAsTitle()
-        Dim paths() As String = Load("海边 1.jpg", "b.x.jpg")
+    Public Sub ShowsEachTextAndNumberOnceAndAppliesTheSummaryRowsAsUtf16()
+        Dim names() As String = {"a.jpg", "b.jpg", "c.jpg"}
+        Dim paths() As String = names.Select(Function(n) Photo(IO.Path.Combine(Folder, n), ImageFormat.Jpeg, 40091, "Alpha", 40092, "old comment", 40093, "Ann", &H8827, 400S)).ToArray()
+        Click("CmdAdd", names)
+        Assert.Equal("文件数：3", Ctl(Of Label)("LNum").Text)
+        Assert.Equal({"Alpha", "old comment", "Ann", "ISO-400"}, {"标题", "备注", "作者", "ISO速度"}.Select(Function(r) Row(r).Cells(1).Value))
+        Row("标题").Cells(1).Value = "海边"
+        Click("CmdApply")
+        Assert.Equal({"海边", "Ann"}, {Tag(paths(0), 40091), Tag(paths(0), 40093)})
+        Using picture As Image = Image.FromFile(paths(0))
+            Assert.Equal(1S, picture.GetPropertyItem(40091).Type)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GivesEachPhotoItsFileNameAsTitleAndKeepsItsOtherTags()
+        Dim a As String = Photo(IO.Path.Combine(Folder, "海边 1.jpg"), ImageFormat.Jpeg, &H10F, "Canon", 40093, "Ann")
+        Dim b As String = Photo(IO.Path.Combine(Folder, "b.x.jpg"), ImageFormat.Jpeg, &H10F, "Nikon", 40091, "old")
+        Click("CmdAdd", "海边 1.jpg", "b.x.jpg")
         Ctl(Of CheckBox)("CHTitle").Checked = True
         Click("CmdApply")
-        Assert.Equal("海边 1", Tag(paths(0), 40091))
-        Assert.Equal("b.x", Tag(paths(1), 40091))
+        Assert.Equal({"海边 1", "Canon", "Ann"}, {Tag(a, 40091), Tag(a, &H10F), Tag(a, 40093)})
+        Assert.Equal({"b.x", "Nikon", Nothing}, {Tag(b, 40091), Tag(b, &H10F), Tag(b, 40093)})
     End Sub
 
     <Fact>

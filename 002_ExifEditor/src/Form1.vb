@@ -61,7 +61,7 @@ Public Class Form1
 
             DG.Rows.Clear()
 
-            img = Image.FromFile(LExif.Text)
+            img = GdiPlus.FromFile(LExif.Text)
 
             Dim sx As Double = img.Width / img.Height
 
@@ -125,15 +125,13 @@ Public Class Form1
                 If p.Id = 40095 Then bHadComments = True
 
                 If TpProp = 1 Then
-                    amount = 0
                     ' Values of 1000 bytes or more are left blank and get no row.
                     If p.Len < 1000 Then
-                        For Each Prop12 In p.Value
+                        For amount = 0 To p.Value.Length - 2 Step 2
                             On Error Resume Next
                             ' Type 1 values are decoded as UTF-16, two bytes at a time. This
                             ' matches how CmdApply_Click writes the summary fields.
-                            If Prop12 <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, amount, 2)
-                            amount += 2
+                            If BitConverter.ToUInt16(p.Value, amount) <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, amount, 2)
                         Next
                     End If
                 ElseIf TpProp = 2 Then
@@ -145,10 +143,8 @@ Public Class Form1
                     End If
                 ElseIf TpProp = 3 Then 'UInt16
                     txt = ""
-                    For Each Prop3 In p.Value
-                        On Error Resume Next
-                        If Prop3 <> 0 Then txt = txt & BitConverter.ToUInt16(p.Value, 0).ToString
-                    Next
+                    On Error Resume Next
+                    If BitConverter.ToUInt16(p.Value, 0) <> 0 Then txt = BitConverter.ToUInt16(p.Value, 0).ToString
 
                 ElseIf TpProp = 4 Then 'UInt32
                     On Error Resume Next
@@ -363,7 +359,7 @@ Public Class Form1
             ClkFile = ""
 
             CmdAdd.Enabled = True
-            LNum.Text = "文件数：" & CdgF.FileNames.Count
+            LNum.Text = "文件数：" & List1.Items.Count
             MsgBox("文件加载完毕！", vbInformation, "消息")
         End If
 
@@ -438,7 +434,7 @@ Public Class Form1
         List1.Enabled = False
         ' The source image stays open for the whole loop so its properties can be copied into
         ' every file.
-        If ChNew.Checked Then ImgNew = Image.FromFile(LExif.Text)
+        If ChNew.Checked Then ImgNew = GdiPlus.FromFile(LExif.Text)
         NewTitle = ""
         '-----------------------------------------------
 
@@ -499,7 +495,7 @@ Public Class Form1
                 If Not IsOk Then ItmNe = ""
             End If
 
-            img = Image.FromFile(NewImgURL)
+            img = GdiPlus.FromFile(NewImgURL)
 
             '--------------------------------------------------------------------------------
             If ChNew.Checked Then
@@ -527,14 +523,15 @@ Public Class Form1
                     For i2 = 0 To DG.Rows.Count - 1
                         Dim Goal As String
                         Goal = DG.Rows(i2).Cells(0).Value
-                        ' And binds tighter than Or. Without ChSumAll, every editable label
-                        ' qualifies. With ChSumAll, only the five summary labels do.
-                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", Goal) And Not ChSumAll.Checked Or (ChSumAll.Checked Or CHTitle.Checked) And InStr(" 主题 关键字 作者 备注 标题 ", Goal) Then
+                        ' And binds tighter than Or. Without ChSumAll or CHTitle, every editable
+                        ' label qualifies. With ChSumAll, only the five summary labels do; with
+                        ' CHTitle, only the title.
+                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", Goal) And Not (ChSumAll.Checked Or CHTitle.Checked) Or ChSumAll.Checked And InStr(" 主题 关键字 作者 备注 标题 ", Goal) Or CHTitle.Checked And Goal = "标题" Then
                             pv.Id = CLng(DG.Rows(i2).Cells(2).Value)
 
 
                             '-------------------------------------------------------
-                            If (InStr(" 主题 关键字 作者 备注 标题 ", Goal) > 0 And ChSumAll.Checked) Or (Goal = "标题" And CHTitle.Checked) Then
+                            If InStr(" 主题 关键字 作者 备注 标题 ", Goal) > 0 Then
                                 pv.Type = 1
                                 Dim tmp As String
                                 Dim tmp2() As Byte

@@ -74,8 +74,8 @@ Public Class Form1
             If (Dir(TmpValue) <> "") And (Dir(TmpExifTitle) <> "") And Folder_at1 < 3 Then
                 ' Image.FromFile keeps both files open until Dispose. That is why the result goes
                 ' to a temp file first and the copy waits until both images are disposed.
-                MyPic_at2 = Image.FromFile(TmpValue)
-                MyPic_at1 = Image.FromFile(TmpExifTitle)
+                MyPic_at2 = GdiPlus.FromFile(TmpValue)
+                MyPic_at1 = GdiPlus.FromFile(TmpExifTitle)
                 ' A changed PropertyItem has no effect until it is passed to SetPropertyItem.
                 For Each BeChangePropertyItem In MyPic_at2.PropertyItems
                     Folder_at2 = BeChangePropertyItem.Id
@@ -124,7 +124,7 @@ Public Class Form1
                 ' ModifyDay is set only when UBound is below 2, so jobs with UBound 2 to 4
                 ' reaching here end in Beep.
                 If IsDate(ModifyDay) Or Folder_at1 > 4 Then
-                    MyPic_at2 = Image.FromFile(TmpValue)
+                    MyPic_at2 = GdiPlus.FromFile(TmpValue)
                     For Each BeChangePropertyItem In MyPic_at2.PropertyItems
                         Folder_at2 = BeChangePropertyItem.Id
                         ' exif日期
@@ -134,7 +134,7 @@ Public Class Form1
                             MyString = TmpExifTitle
                             TmpArray = EncodType.GetBytes(MyString)
                             BeChangePropertyItem.Value = TmpArray
-                            MyPic_at2.SetPropertyItem(BeChangePropertyItem)
+                            GdiPlus.SetPropertyItem(MyPic_at2, BeChangePropertyItem)
                             ' The flags are tested in reverse so each date tag hit advances the
                             ' chain by one step. The first hit sets isBackE, the second isChanged,
                             ' the third isChangedDay and the fourth TmpBackExif.

@@ -5,8 +5,13 @@
 '   and only a few into a TIFF. Save lets libgdiplus encode the pixels, then writes all the
 '   PropertyItems as a TIFF directory (little-endian "II"): IFD0, the Exif IFD (tag 34665) and the
 '   GPS IFD (tag 34853). The thumbnail and GDI+'s own tags (20480-24575) are left out.
-' - Image.SetPropertyItem: Windows takes an item with no value; libgdiplus throws. Here an item
-'   with no value empties that tag, so it is written as no tag.
+' - Image.SetPropertyItem: Windows takes an item with no value, and its value's own length, not
+'   Len; libgdiplus throws, and copies Len bytes. Here an item with no value empties that tag, so
+'   it is written as no tag.
+' - Image.FromFile: Windows lists the tags of a photo's IFD0, Exif IFD and GPS IFD, their numbers
+'   in the machine's (little-endian) order; libgdiplus hands them in the file's order ("MM" photos
+'   come byte-swapped) and lists neither a TIFF's XP tags nor its Exif IFD. FromFile reads them
+'   from the file itself, a JPEG's APP1 Exif or a TIFF; a TIFF's layout stays as libtiff reads it.
 Module GdiPlus
 
     Private Class Entry
@@ -22,11 +27,78 @@ Module GdiPlus
 
     Public Sub SetPropertyItem(ByVal picture As Image, ByVal item As Imaging.PropertyItem)
         If item.Value IsNot Nothing AndAlso item.Value.Length > 0 Then
+            item.Len = item.Value.Length
             picture.SetPropertyItem(item)
         ElseIf Array.IndexOf(picture.PropertyIdList, item.Id) >= 0 Then
             picture.RemovePropertyItem(item.Id)
         End If
     End Sub
+
+    Public Function FromFile(ByVal filename As String) As Image
+        Dim picture As Image = Image.FromFile(filename)
+        Dim data() As Byte = IO.File.ReadAllBytes(filename)
+        Dim tiff As Boolean = data.Length > 8 AndAlso (data(0) = &H49 OrElse data(0) = &H4D) AndAlso data(1) = data(0)
+        Dim start As Integer = If(tiff, 0, ExifStart(data))
+        If start < 0 OrElse start + 8 > data.Length Then Return picture
+        Dim items As List(Of Imaging.PropertyItem) = ReadTags(data, start)
+        For Each id As Integer In picture.PropertyIdList
+            If (id And &HF000) <> &H5000 AndAlso Not (tiff AndAlso Array.IndexOf(Layout, id) >= 0) Then picture.RemovePropertyItem(id)
+        Next
+        For Each item As Imaging.PropertyItem In items
+            If Not (tiff AndAlso Array.IndexOf(Layout, item.Id) >= 0) Then picture.SetPropertyItem(item)
+        Next
+        Return picture
+    End Function
+
+    ' Where the TIFF header of a JPEG's APP1 Exif segment starts, or -1.
+    Private Function ExifStart(ByVal data() As Byte) As Integer
+        Dim at As Integer = 2
+        Do While data.Length > 2 AndAlso data(0) = &HFF AndAlso data(1) = &HD8 AndAlso at + 10 < data.Length AndAlso data(at) = &HFF AndAlso data(at + 1) <> &HDA
+            If data(at + 1) = &HE1 AndAlso Text.Encoding.ASCII.GetString(data, at + 4, 4) = "Exif" Then Return at + 10
+            at += 2 + data(at + 2) * 256 + data(at + 3)
+        Loop
+        Return -1
+    End Function
+
+    ' The tags of IFD0 and of the Exif and GPS IFDs that it points to, each number little-endian.
+    Private Function ReadTags(ByVal data() As Byte, ByVal start As Integer) As List(Of Imaging.PropertyItem)
+        Dim big As Boolean = data(start) = &H4D
+        Dim number As Func(Of Long, Integer, Long) =
+            Function(at, size)
+                Dim n As Long = 0
+                For b As Integer = 0 To size - 1
+                    n = n Or CLng(data(at + If(big, size - 1 - b, b))) << (8 * b)
+                Next
+                Return n
+            End Function
+        Dim items As New List(Of Imaging.PropertyItem)
+        Dim ifds As New List(Of Long)({number(start + 4, 4)})
+        For i As Integer = 0 To 2
+            If i >= ifds.Count OrElse start + ifds(i) + 2 > data.Length Then Exit For
+            Dim at As Long = start + ifds(i)
+            For k As Integer = 0 To number(at, 2) - 1
+                Dim entry As Long = at + 2 + k * 12
+                If entry + 12 > data.Length Then Exit For
+                Dim id As Integer = number(entry, 2), type As Short = number(entry + 2, 2)
+                If i = 0 AndAlso (id = &H8769 OrElse id = &H8825) Then ifds.Add(number(entry + 8, 4))
+                Dim length As Long = number(entry + 4, 4) * Size(type)
+                Dim from As Long = If(length > 4, start + number(entry + 8, 4), entry + 8)
+                If Array.IndexOf(Pointers, id) >= 0 OrElse length = 0 OrElse from + length > data.Length Then Continue For
+                Dim item As Imaging.PropertyItem = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Imaging.PropertyItem)), Imaging.PropertyItem)
+                item.Id = id
+                item.Type = type
+                item.Len = length
+                item.Value = New Byte(length - 1) {}
+                ' A rational's two numbers are turned one by one.
+                Dim unit As Integer = If(type = 5 OrElse type = 10, 4, Size(type))
+                For b As Integer = 0 To length - 1
+                    item.Value(b) = data(from + If(big, b - b Mod unit + unit - 1 - b Mod unit, b))
+                Next
+                items.Add(item)
+            Next
+        Next
+        Return items
+    End Function
 
     Public Sub Save(ByVal picture As Image, ByVal filename As String, ByVal format As Imaging.ImageFormat)
         Dim entries As New SortedDictionary(Of Integer, Entry)
