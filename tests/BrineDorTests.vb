@@ -27,12 +27,7 @@ Public Class BrineDorTests
 
     ''' <summary>What exiftool prints: here each value asked for, one a line, joined with "|".</summary>
     Private Shared Function ExifTool(ParamArray args() As String) As String
-        Dim info As New ProcessStartInfo("exiftool", String.Join(" ", args.Select(Function(a) """" & a & """")))
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        Using p As Process = Process.Start(info)
-            Return p.StandardOutput.ReadToEnd().Trim().Replace(vbLf, "|")
-        End Using
+        Return Output("exiftool", String.Join(" ", args.Select(Function(a) """" & a & """"))).Replace(vbLf, "|")
     End Function
 
     <Fact>

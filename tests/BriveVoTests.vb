@@ -113,12 +113,7 @@ Public Class BriveVoTests
 
     ''' <summary>Codec, width, height and frame count of a video, then its length in seconds.</summary>
     Private Shared Function Probe(ByVal video As String) As String
-        Dim info As New ProcessStartInfo("ffprobe", "-v error -count_frames -show_entries stream=codec_name,width,height,nb_read_frames:format=duration -of compact=p=0:nk=1 """ & video & """")
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        Using p As Process = Process.Start(info)
-            Return p.StandardOutput.ReadToEnd().Trim().Replace(vbLf, " ")
-        End Using
+        Return Output("ffprobe", "-v error -count_frames -show_entries stream=codec_name,width,height,nb_read_frames:format=duration -of compact=p=0:nk=1 """ & video & """").Replace(vbLf, " ")
     End Function
 
     ''' <summary>The rows of the list as name|type|width|height.</summary>

@@ -23,6 +23,16 @@ Public Module Suite
         End Using
     End Function
 
+    ''' <summary>Runs a program (ffprobe, exiftool) and returns what it printed, trimmed.</summary>
+    Public Function Output(ByVal program As String, ByVal arguments As String) As String
+        Dim info As New ProcessStartInfo(program, arguments)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using p As Process = Process.Start(info)
+            Return p.StandardOutput.ReadToEnd().Trim()
+        End Using
+    End Function
+
     ''' <summary>A new empty folder for one test.</summary>
     Public Function NewFolder() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "suite-" & Guid.NewGuid().ToString("N"))
