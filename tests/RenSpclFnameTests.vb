@@ -55,4 +55,27 @@ Public Class RenSpclFnameTests
         Assert.Equal({"Song [Live] .txt", "Song L✓.txt"}, Names(folder))
     End Sub
 
+    <Fact>
+    Public Sub APipeInTheNameIsNoAlternative()
+        Dim folder As String = NewFolder()
+        Dim songs As New List(Of String) From {"Rock 1.mp3", "Rock 2.mp3", "Rock 3.mp3", "Rock 4.mp3", "Rock 5.mp3"}
+        For Each name As String In songs.Concat({"Rock|Pop✓.mp3"})
+            IO.File.WriteAllText(IO.Path.Combine(folder, name), "x")
+        Next
+        RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\Rock|Pop?.mp3", "Uni=-1", "RenSpclFname.exe")
+        songs.Add("Rock|Pop .mp3")
+        songs.Sort()
+        Assert.Equal(songs.ToArray(), Names(folder))
+    End Sub
+
+    ' Uni points into the folder's list; the four files from there may pass its end.
+    <Fact>
+    Public Sub AnIndexNearTheEndOfTheFolderEndsWithoutAnError()
+        Dim folder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(folder, "a_b.txt"), "x")
+        Dim output As String = RunParent("FilesBatRename", "NeedRenF=" & WinPath(folder) & "\x?y.txt", "Uni=1", "RenSpclFname.exe")
+        Assert.DoesNotContain("Exception", output)
+        Assert.Equal({"a_b.txt"}, Names(folder))
+    End Sub
+
 End Class

@@ -28,7 +28,7 @@ Public Class Form1
         Dim fileNames() As String = System.IO.Directory.GetFiles(folder)
         Dim subFolders() As String = System.IO.Directory.GetDirectories(folder)
         Dim Filed As Boolean, EndF, StaF As Long
-        StaF = NF : EndF = NF + 3
+        StaF = NF : EndF = Math.Min(NF + 3, fileNames.GetUpperBound(0))
         If NF = -1 Then StaF = 0 : EndF = fileNames.GetUpperBound(0)
         For i As Long = StaF To EndF
             Filed = SearchStr(fileNames(i), fileName, Filed)
@@ -80,6 +80,8 @@ Public Class Form1
             Begin = Replace(Begin, ".", "\.")
             Begin = Replace(Begin, "[", "\[")
             Begin = Replace(Begin, "]", "\]")
+            Begin = Replace(Begin, "*", "\*")
+            Begin = Replace(Begin, "|", "\|")
             If NF = -1 Then Begin = Replace(Begin, "?", "[^ ]") Else Begin = Replace(Begin, "?", ".")
             If NF >= 1 Then NF -= 1
             Dim str As String
