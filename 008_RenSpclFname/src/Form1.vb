@@ -5,18 +5,18 @@ Public Class Form1
         Dim pos As Long, leng As Integer, re As Regex, opts As RegexOptions, Replacement As String, FullMatch As Boolean
         pos = InStrRev(StrForSearch, IO.Path.DirectorySeparatorChar)
         StrForSearch = Mid$(StrForSearch, pos + 1)
-        ' 模式匹配
-        re = New Regex("^" & SearchPattern & "$")
         ' 设置选项
         If IngnorCase And Multilines Then
             opts = RegexOptions.IgnoreCase Or RegexOptions.Multiline
         ElseIf IngnorCase And Not Multilines Then
             opts = RegexOptions.IgnoreCase Or RegexOptions.Singleline
         ElseIf Not IngnorCase And Multilines Then
-            opts = RegexOptions.IgnoreCase
+            opts = RegexOptions.Multiline
         Else    ' Not IngnorCase_Not Multilines
             opts = RegexOptions.None
         End If
+        ' 模式匹配
+        re = New Regex("^" & SearchPattern & "$", opts)
         '得到匹配结果
         FullMatch = re.IsMatch(StrForSearch)
         ' 首先检查整个字符串是否匹配
