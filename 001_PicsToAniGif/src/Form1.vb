@@ -48,6 +48,7 @@ Partial Class Form1
         Dim xTmp() As String
         Dim comms As String
         Dim iPicsCount As Integer
+        Dim oPic As Image
 
         comms = Command()
         If comms = "" Then
@@ -113,7 +114,9 @@ Partial Class Form1
             ' Repeating On Error clears Err, so a failed SaveSetting cannot end the loop; only a
             ' frame that fails to load or add does.
             On Error Resume Next
-            e2.AddFrame(Image.FromFile(xList(iCurrentLine)))
+            oPic = Image.FromFile(xList(iCurrentLine))
+            e2.AddFrame(oPic)
+            oPic.Dispose()
 
             If Err.Number <> 0 Then
                 Exit Do
