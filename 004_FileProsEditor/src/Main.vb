@@ -88,6 +88,7 @@ Module Main
         On Error Resume Next
         m_oDocument.Save()
         If Err.Number <> 0 Then
+            m_oDocument.Close()
             m_oDocument = Nothing
             ModifyFileProperties = False
             Exit Function
