@@ -325,4 +325,29 @@ Public Class CyveNixTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CountsWhatCannotBeOpenedOrSavedAsFailed()
+        Dim folder As String = NewFolder(), files As String() = Docs(folder)
+        ' The output folder is gone, so no job can save its result.
+        For Each job As String In {"RBDocToPdf", "RDelHeaders", "RAddHeaders", "RBDocToTxt"}
+            Assert.Contains("成功处理0个，共有2个文件处理失败", String.Join("", RunJob(job, files, IO.Path.Combine(folder, "gone"))))
+        Next
+        ' A broken document, and a listed page that Word cannot open because it is gone.
+        Dim broken As String = IO.Path.Combine(folder, "broken.docx"), lost As String = IO.Path.Combine(folder, "lost.html")
+        IO.File.WriteAllText(broken, "no zip")
+        Assert.Contains("成功处理1个，共有2个文件处理失败", String.Join("", RunJob("RAddHeaders", {files(0), broken, lost}, NewFolder())))
+        Assert.Contains(lost, IO.File.ReadAllLines(IO.Path.GetPathRoot(BinDir) & "失败的文档.txt"))
+        Assert.Contains("成功处理0个，共有1个文件处理失败", String.Join("", RunJob("RFirstIndex", {broken}, NewFolder())))
+    End Sub
+
+    <Fact>
+    Public Sub ListsNoRowForAPdfOrPresentationThatCannotBeOpened()
+        Dim folder As String = NewFolder(), out As String = NewFolder()
+        Dim pdf As String = IO.Path.Combine(folder, "broken.pdf"), pptx As String = IO.Path.Combine(folder, "broken.pptx")
+        IO.File.WriteAllText(pdf, "no pdf")
+        IO.File.WriteAllText(pptx, "no zip")
+        RunJob("RBSavePages", {Docs(folder)(0), pdf, pptx}, out)
+        Assert.Equal(2, IO.File.ReadAllLines(IO.Path.Combine(out, "文档信息统计列表.xls")).Length)
+    End Sub
+
 End Class

@@ -57,9 +57,9 @@ Public Class Form1
             '创建文档对象，载入文档文件
             On Error Resume Next
             document = New Document(sFile)
-            ' A load failure returns False. Every other path falls through without an explicit
-            ' return value.
-            If Err.Number <> 0 Then Return False
+            ' A load failure is counted and returns False. Every other path falls through without an
+            ' explicit return value.
+            If Err.Number <> 0 Then FailNum = FailNum + 1 : FailFiles = FailFiles & sFile & vbCrLf : Return False
             builder = New DocumentBuilder(document)
             '设置页眉页脚内容
         End If
@@ -476,9 +476,10 @@ Public Class Form1
             Next
         End If
 
-        ' Save errors are ignored, so a failed save leaves no output and reports nothing.
+        ' A failed save is counted as a failure of sFile.
         On Error Resume Next
         document.Save(OutFile)
+        If Err.Number <> 0 Then FailNum = FailNum + 1 : FailFiles = FailFiles & sFile & vbCrLf
 
     End Function
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -740,13 +741,13 @@ Public Class Form1
                     ' One Word instance is created on first need and reused for the rest of the
                     ' run. blermiss marks that it must be shut down at lfF.
                     If MyD Is Nothing Then MyD = CreateObject("Word.Application")
-                    If MyD Is Nothing Then Fl = Fl = 1 : GoTo LADD
+                    If MyD Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
                     MyD.Visible = 0
                     MyD.DisplayAlerts = 0
                     blermiss = True
                     On Error Resume Next
                     O = MyD.Documents.Open(tFiles)
-                    If O Is Nothing Then Fl = Fl + 1 : GoTo LADD
+                    If O Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
                     O.SaveAs(LDir.Text & "\Tmp.doc")
                     O.Close()
                     O = Nothing

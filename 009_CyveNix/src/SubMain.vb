@@ -3,8 +3,8 @@ Imports System.Text.RegularExpressions
 Imports Aspose.Words
 Imports Aspose.Words.Saving
 ''' <summary>
-''' Run-wide state shared by every function here: FailNum and FailFiles collect load failures and TC
-''' sums pages. Nothing in this module resets them between files.
+''' Run-wide state shared by every function here: FailNum and FailFiles collect load and save failures
+''' and TC sums pages. Nothing in this module resets them between files.
 ''' </summary>
 Module SubMain
     Public FailFiles As String
@@ -65,7 +65,7 @@ Module SubMain
             sdocx = New Aspose.Pdf.Document
             On Error Resume Next
             sdocx = New Aspose.Pdf.Document(sFile)
-            If (sdocx Is Nothing) Then
+            If (Err.Number <> 0) Then
                 FailNum = FailNum + 1
                 ' One failed path per line, in processing order.
                 FailFiles = FailFiles & sFile & vbCrLf
@@ -86,7 +86,7 @@ Module SubMain
             PPT = New Aspose.Slides.Presentation
             On Error Resume Next
             PPT = New Aspose.Slides.Presentation(sFile)
-            If (PPT Is Nothing) Then
+            If (Err.Number <> 0) Then
                 FailNum = FailNum + 1
                 FailFiles = FailFiles & sFile & vbCrLf
                 Return False '转化失败
@@ -160,6 +160,11 @@ Module SubMain
             Return 2    '转化失败
         End If
         pdf1.Convert(DFile, Aspose.Pdf.PdfFormat.PDF_A_1A, Aspose.Pdf.ConvertErrorAction.Delete)
+        If (Err.Number <> 0) Then
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
+            Return 2    '转化失败
+        End If
     End Function
 
     Public Function SavePages(ByVal sFile As String, ByRef Pg As Long) As Long
@@ -172,8 +177,8 @@ Module SubMain
     End Function
     ''' <summary>
     ''' Returns 0 when the save raised no error and DFile exists. Returns 1 when the save raised
-    ''' error 61. Returns 2 when the source cannot be loaded, or when another error occurred and
-    ''' DFile exists.
+    ''' error 61. Returns 2 when the source cannot be loaded, or when the save failed otherwise. Each
+    ''' failure is counted in FailNum and FailFiles.
     ''' </summary>
     Public Function DocToPdf(ByVal sFile As String, ByVal DFile As String) As Long
         On Error Resume Next
@@ -193,13 +198,12 @@ Module SubMain
         If ((Err.Number = 0) And (Dir(DFile) <> "")) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
-            If (Dir(DFile) = "") Then
-            Else
-                Return 2
-            End If
+            Return 2
         End If
     End Function
     '01-2删除页眉页脚[DelMode：0-删除页眉，2-删除全部页眉页脚，其他-删除页脚]
@@ -260,13 +264,12 @@ Module SubMain
         If ((Err.Number = 0) And (Dir(DFile) <> "")) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
-            If (Dir(DFile) = "") Then
-            Else
-                Return 2
-            End If
+            Return 2
         End If
     End Function
     '02-1批量删除关键字【多行】到文末，返回值0-成功，1-失败，2-文档受密码保护
@@ -344,20 +347,23 @@ Module SubMain
         If ((Err.Number = 0) And (Dir(sFile) <> "")) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
-            If (Dir(sFile) = "") Then
-            Else
-                Return 2
-            End If
+            Return 2
         End If
     End Function
     '02-3文档段落首行缩进
     Public Function DocFirstIndex(ByVal sFile As String, Optional SoftToHardReturn As Boolean = False)
-        ' There is no error handling before this point, so a file that cannot be loaded raises to
-        ' the caller.
+        On Error Resume Next
         Dim doc As New Document(sFile)
+        If (Err.Number <> 0) Then
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
+            Return 2    '转化失败
+        End If
         Dim builder As New DocumentBuilder(doc)
         Dim paras = doc.GetChildNodes(NodeType.Paragraph, True)
         Dim paraCount As Integer = paras.Count
@@ -372,6 +378,10 @@ Module SubMain
         On Error Resume Next
         ' The result overwrites sFile.
         doc.Save(sFile)
+        If (Err.Number <> 0) Then
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
+        End If
 
     End Function
     '批量文档批量替换
@@ -447,7 +457,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
-
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             Else
@@ -474,6 +485,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
@@ -505,6 +518,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
@@ -528,6 +543,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
@@ -552,6 +569,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
@@ -581,6 +600,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
@@ -606,6 +627,8 @@ Module SubMain
         If ((Err.Number = 0)) Then
             Return 0
         Else '不存在则转换格式不支持
+            FailNum = FailNum + 1
+            FailFiles = FailFiles & sFile & vbCrLf
             If (Err.Number = 61) Then
                 Return 1   '转换格式不支持转换
             End If
