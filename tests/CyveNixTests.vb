@@ -350,4 +350,49 @@ Public Class CyveNixTests
         Assert.Equal(2, IO.File.ReadAllLines(IO.Path.Combine(out, "文档信息统计列表.xls")).Length)
     End Sub
 
+    <Fact>
+    Public Sub TheListHoldsWhatWasChosen()
+        Dim folder As String = NewFolder(), doc As String = Docs(folder)(0), pick As String = Nothing
+        IO.File.WriteAllText(IO.Path.Combine(folder, "b.pdf"), "x")
+        Using f As New CyveNix.Form1(), t As New Timer With {.Interval = 100}
+            f.Show()
+            Dim list As ListBox = Ctl(Of ListBox)(f, "ListBox1")
+            AddHandler t.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(fm) fm.Modal).ToList()
+                                       Dim all As New List(Of Control) From {box}
+                                       For i As Integer = 0 To Integer.MaxValue
+                                           If i = all.Count Then Exit For
+                                           all.AddRange(all(i).Controls.Cast(Of Control)())
+                                       Next
+                                       Dim buttons = all.OfType(Of Button)()
+                                       If Not buttons.Any(Function(b) b.Text = "Cancel") Then
+                                           box.DialogResult = DialogResult.No
+                                       ElseIf pick Is Nothing Then
+                                           buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+                                       Else
+                                           all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = pick
+                                           buttons.First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            ' Statistics mode reads a folder's PDFs too, on the first read.
+            Ctl(Of RadioButton)(f, "RBSavePages").Checked = True
+            Ctl(Of Label)(f, "LIn").Text = folder
+            Ctl(Of Button)(f, "BCmdRead").PerformClick()
+            Assert.Equal({"b.pdf", "latin.docx", "报告.docx"}, list.Items.Cast(Of String)().Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(n) n))
+            ' A double click with no row selected deletes nothing.
+            list.SelectedIndex = -1
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(list, {EventArgs.Empty})
+            Assert.Equal(3, list.Items.Count)
+            ' A file added, then a cancelled add: the file is listed once more, not twice.
+            pick = doc
+            Ctl(Of Button)(f, "BCmdAdd").PerformClick()
+            pick = Nothing
+            Ctl(Of Button)(f, "BCmdAdd").PerformClick()
+            Assert.Equal(4, list.Items.Count)
+            Assert.Equal(doc, list.Items(3))
+        End Using
+    End Sub
+
 End Class

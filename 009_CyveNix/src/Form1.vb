@@ -524,7 +524,7 @@ Public Class Form1
         Else
             FO.Filter = "Word,txt,html,asp等|*.doc;*.docx;*.docm;*.txt;*.html;*.htm;*.asp;*.mshtml;*.aspx;*.ini;*.xml;*.ass;*.srt;*.c;*.h;*.cpp"
         End If
-        FO.ShowDialog()
+        If FO.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' The button stays disabled until all picked files are listed, so a second click cannot
         ' start another add.
         BCmdAdd.Enabled = False
@@ -549,7 +549,6 @@ Public Class Form1
 
     Private Sub BCmdRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCmdRead.Click
         BCmdRead.Enabled = False
-        SearchFile(LIn.Text)
         If RRename.Checked Then
             FO.Filter = " 所有文件|*.*"
         ElseIf RBSavePages.Checked Then
@@ -557,6 +556,7 @@ Public Class Form1
         Else
             FO.Filter = "Word,txt,html,asp等|*.doc;*.docx;*.docm;*.txt;*.html;*.htm;*.asp;*.mshtml;*.aspx;*.ini;*.xml;*.ass;*.srt;*.c;*.h;*.cpp"
         End If
+        SearchFile(LIn.Text)
 
         If ListBox1.Items.Count <> 0 Then
             BCmdDo.BackColor = Color.Green
@@ -617,7 +617,7 @@ Public Class Form1
 
 
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
-        If ListBox1.Items.Count <> 0 Then
+        If ListBox1.SelectedIndex <> -1 Then
             ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
             ' Fi is kept in step with the list so the count label stays correct.
             Fi -= 1
