@@ -351,6 +351,14 @@ Public Class CyveNixTests
     End Sub
 
     <Fact>
+    Public Sub RenamesAFileWithoutAnExtensionToo()
+        Dim folder As String = NewFolder(), plain As String = IO.Path.Combine(folder, "notes2")
+        IO.File.WriteAllText(plain, "x")
+        RunJob("RRename", {Docs(folder)(1), plain}, NewFolder())
+        Assert.Equal({"lati.docx", "notes", "报告.docx"}, IO.Directory.GetFiles(folder).Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
     Public Sub TheListHoldsWhatWasChosen()
         Dim folder As String = NewFolder(), doc As String = Docs(folder)(0), pick As String = Nothing
         IO.File.WriteAllText(IO.Path.Combine(folder, "b.pdf"), "x")

@@ -719,6 +719,7 @@ Public Class Form1
                 Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
                 Ext = Mid(tFiles, Sj + 1)
                 Sj = InStrRev(Ext, ".")
+                If Sj = 0 Then Sj = Len(Ext) + 1
                 MyName = Strings.Left(Ext, Sj - 1)
                 sTmpf = Mid(Ext, Sj + 1).ToLower
                 Ext = Strings.Left(Ext, Sj - 1)
@@ -728,6 +729,7 @@ Public Class Form1
                     iName = Mid(ListBox1.Items.Item(i), (Sj + 1))
                     TJ = Strings.Left(ListBox1.Items.Item(i), Sj)
                     Sj = InStrRev(iName, ".")
+                    If Sj = 0 Then Sj = Len(iName) + 1
                     sTmp = Mid(iName, Sj)
                     ' The name keeps all but its last character before the extension. For example,
                     ' "report1.doc" becomes "report.doc" in the same folder.
