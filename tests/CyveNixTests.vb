@@ -359,6 +359,19 @@ Public Class CyveNixTests
     End Sub
 
     <Fact>
+    Public Sub AddsHeadersInPlaceToAPageThatWentThroughWord()
+        Dim page As String = IO.Path.Combine(NewFolder(), "page.html")
+        IO.File.WriteAllText(page, "<html><body><p>Body text</p></body></html>")
+        RunJob("RAddHeaders", {page}, NewFolder(), Sub(f)
+                                                       Ctl(Of TextBox)(f, "THeader").Text = "Head 60"
+                                                       Ctl(Of CheckBox)(f, "ChOver").Checked = True
+                                                   End Sub)
+        Dim text As String = IO.File.ReadAllText(page)
+        Assert.Contains("Head 60", text)
+        Assert.Contains("Body text", text)
+    End Sub
+
+    <Fact>
     Public Sub TheListHoldsWhatWasChosen()
         Dim folder As String = NewFolder(), doc As String = Docs(folder)(0), pick As String = Nothing
         IO.File.WriteAllText(IO.Path.Combine(folder, "b.pdf"), "x")

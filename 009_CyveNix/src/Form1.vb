@@ -776,9 +776,9 @@ Public Class Form1
                     Else
                         tFile = LDir.Text & Ext & "." & sTmpf
                     End If
-                    ' With overwrite on, the output path is the input path. After a Word
-                    ' conversion that input path is Tmp.doc, not the listed file.
-                    If ChOver.Checked Then tFile = tFiles
+                    ' With overwrite on, the output path is the listed file, also after a Word
+                    ' conversion into Tmp.doc.
+                    If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RDelHFs.Checked Then
                         RemoveHeadFoots(tFiles, tFile, 2)
                     ElseIf RDelHeaders.Checked Then
@@ -792,7 +792,7 @@ Public Class Form1
                     Else
                         tFile = LDir.Text & Ext & "." & sTmpf
                     End If
-                    If ChOver.Checked Then tFile = tFiles
+                    If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RAddHFs.Checked Then
                         Hsw = 0
                     ElseIf RAddHeaders.Checked Then
