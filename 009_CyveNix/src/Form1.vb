@@ -70,7 +70,7 @@ Public Class Form1
         '删除所有页眉页脚
         If RAddHeaders.Checked Then
             For Each sec As Section In document.Sections
-                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters
+                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters.ToArray()
                     If HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderPrimary Or HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderFirst Or HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderEven Then
                         HeaderFooter.Remove()
                     End If
@@ -78,7 +78,7 @@ Public Class Form1
             Next
         ElseIf RAddFooters.Checked Then
             For Each sec As Section In document.Sections
-                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters
+                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters.ToArray()
                     If HeaderFooter.HeaderFooterType = HeaderFooterType.FooterPrimary Or HeaderFooter.HeaderFooterType = HeaderFooterType.FooterFirst Or HeaderFooter.HeaderFooterType = HeaderFooterType.FooterEven Then
                         HeaderFooter.Remove()
                     End If

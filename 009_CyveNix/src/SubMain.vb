@@ -230,7 +230,7 @@ Module SubMain
             Select Case DelMode
                 Case 0
                     For Each sect In doc.Sections
-                        For Each headFoot In sect.HeadersFooters
+                        For Each headFoot In sect.HeadersFooters.ToArray()
                             If (headFoot.HeaderFooterType = HeaderFooterType.HeaderPrimary Or headFoot.HeaderFooterType = HeaderFooterType.HeaderFirst Or headFoot.HeaderFooterType = HeaderFooterType.HeaderEven) Then
                                 headFoot.Remove()
                             End If
@@ -241,7 +241,7 @@ Module SubMain
                     Next
                 Case Else
                     For Each sect In doc.Sections
-                        For Each headFoot In sect.HeadersFooters
+                        For Each headFoot In sect.HeadersFooters.ToArray()
                             If headFoot.HeaderFooterType = HeaderFooterType.FooterPrimary Or headFoot.HeaderFooterType = HeaderFooterType.FooterFirst Or headFoot.HeaderFooterType = HeaderFooterType.FooterEven Then
                                 headFoot.Remove()
                             End If
