@@ -653,7 +653,7 @@ Partial Class Form1
         '
         'FO
         '
-        Me.FO.DefaultExt = "Word文档|*.doc;*.docx"
+        Me.FO.DefaultExt = "doc"
         Me.FO.Filter = "Word,txt,html,asp等|*.doc;*.docx;*.docm;*.txt;*.html;*.htm;*.asp;*.mshtml;*.aspx" & _
             ";*.ini;*.xml;*.ass;*.srt;*.c;*.h;*.cpp"
         Me.FO.Multiselect = True
