@@ -120,7 +120,7 @@ Public Class CyveNixTests
         Assert.False(IO.File.Exists(IO.Path.Combine(out, "Tmp.doc")))
         Assert.Contains("成功处理3个，共有1个文件处理失败", String.Join("", messages))
         Dim failed As String() = IO.File.ReadAllLines(failList)
-        Assert.Equal(broken, failed(1))
+        Assert.Equal(broken, failed(0))
     End Sub
 
     <Fact>
@@ -334,10 +334,13 @@ Public Class CyveNixTests
         Next
         ' A broken document, and a listed page that Word cannot open because it is gone.
         Dim broken As String = IO.Path.Combine(folder, "broken.docx"), lost As String = IO.Path.Combine(folder, "lost.html")
+        Dim failList As String = IO.Path.GetPathRoot(BinDir) & "失败的文档.txt"
         IO.File.WriteAllText(broken, "no zip")
         Assert.Contains("成功处理1个，共有2个文件处理失败", String.Join("", RunJob("RAddHeaders", {files(0), broken, lost}, NewFolder())))
-        Assert.Contains(lost, IO.File.ReadAllLines(IO.Path.GetPathRoot(BinDir) & "失败的文档.txt"))
+        Assert.Contains(lost, IO.File.ReadAllLines(failList))
         Assert.Contains("成功处理0个，共有1个文件处理失败", String.Join("", RunJob("RFirstIndex", {broken}, NewFolder())))
+        ' The failure list holds this run's failures alone.
+        Assert.Equal({broken}, IO.File.ReadAllLines(failList).Where(Function(l) l <> ""))
     End Sub
 
     <Fact>

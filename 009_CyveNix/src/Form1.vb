@@ -912,9 +912,9 @@ LADD:
         End If
         If FailNum <> 0 Then
             On Error Resume Next
-            ' The failure list is written to the root of the drive the executable runs from, then
-            ' shown in Notepad.
-            SubMain.SaveTxt(Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", FailFiles, False, True)
+            ' This run's failure list replaces the last one at the root of the drive the executable
+            ' runs from, then is shown in Notepad.
+            SubMain.SaveTxt(Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", FailFiles, False, False)
             On Error Resume Next
             Shell("notepad.exe " & Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", AppWinStyle.MinimizedFocus)
         End If
