@@ -120,7 +120,7 @@ Public Class CyveNixTests
         Assert.False(IO.File.Exists(IO.Path.Combine(out, "Tmp.doc")))
         Assert.Contains("成功处理3个，共有1个文件处理失败", String.Join("", messages))
         Dim failed As String() = IO.File.ReadAllLines(failList)
-        Assert.Equal(broken, failed(1))
+        Assert.Equal(broken, failed(0))
     End Sub
 
     <Fact>
@@ -322,6 +322,100 @@ Public Class CyveNixTests
             answer = "OK"
             Ctl(Of Button)(f, "BOutDir").PerformClick()
             Assert.Equal(out & IO.Path.DirectorySeparatorChar, dir.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CountsWhatCannotBeOpenedOrSavedAsFailed()
+        Dim folder As String = NewFolder(), files As String() = Docs(folder)
+        ' The output folder is gone, so no job can save its result.
+        For Each job As String In {"RBDocToPdf", "RDelHeaders", "RAddHeaders", "RBDocToTxt"}
+            Assert.Contains("成功处理0个，共有2个文件处理失败", String.Join("", RunJob(job, files, IO.Path.Combine(folder, "gone"))))
+        Next
+        ' A broken document, and a listed page that Word cannot open because it is gone.
+        Dim broken As String = IO.Path.Combine(folder, "broken.docx"), lost As String = IO.Path.Combine(folder, "lost.html")
+        Dim failList As String = IO.Path.GetPathRoot(BinDir) & "失败的文档.txt"
+        IO.File.WriteAllText(broken, "no zip")
+        Assert.Contains("成功处理1个，共有2个文件处理失败", String.Join("", RunJob("RAddHeaders", {files(0), broken, lost}, NewFolder())))
+        Assert.Contains(lost, IO.File.ReadAllLines(failList))
+        Assert.Contains("成功处理0个，共有1个文件处理失败", String.Join("", RunJob("RFirstIndex", {broken}, NewFolder())))
+        ' The failure list holds this run's failures alone.
+        Assert.Equal({broken}, IO.File.ReadAllLines(failList).Where(Function(l) l <> ""))
+    End Sub
+
+    <Fact>
+    Public Sub ListsNoRowForAPdfOrPresentationThatCannotBeOpened()
+        Dim folder As String = NewFolder(), out As String = NewFolder()
+        Dim pdf As String = IO.Path.Combine(folder, "broken.pdf"), pptx As String = IO.Path.Combine(folder, "broken.pptx")
+        IO.File.WriteAllText(pdf, "no pdf")
+        IO.File.WriteAllText(pptx, "no zip")
+        RunJob("RBSavePages", {Docs(folder)(0), pdf, pptx}, out)
+        Assert.Equal(2, IO.File.ReadAllLines(IO.Path.Combine(out, "文档信息统计列表.xls")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub RenamesAFileWithoutAnExtensionToo()
+        Dim folder As String = NewFolder(), plain As String = IO.Path.Combine(folder, "notes2")
+        IO.File.WriteAllText(plain, "x")
+        RunJob("RRename", {Docs(folder)(1), plain}, NewFolder())
+        Assert.Equal({"lati.docx", "notes", "报告.docx"}, IO.Directory.GetFiles(folder).Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub AddsHeadersInPlaceToAPageThatWentThroughWord()
+        Dim page As String = IO.Path.Combine(NewFolder(), "page.html")
+        IO.File.WriteAllText(page, "<html><body><p>Body text</p></body></html>")
+        RunJob("RAddHeaders", {page}, NewFolder(), Sub(f)
+                                                       Ctl(Of TextBox)(f, "THeader").Text = "Head 60"
+                                                       Ctl(Of CheckBox)(f, "ChOver").Checked = True
+                                                   End Sub)
+        Dim text As String = IO.File.ReadAllText(page)
+        Assert.Contains("Head 60", text)
+        Assert.Contains("Body text", text)
+    End Sub
+
+    <Fact>
+    Public Sub TheListHoldsWhatWasChosen()
+        Dim folder As String = NewFolder(), doc As String = Docs(folder)(0), pick As String = Nothing
+        IO.File.WriteAllText(IO.Path.Combine(folder, "b.pdf"), "x")
+        Using f As New CyveNix.Form1(), t As New Timer With {.Interval = 100}
+            f.Show()
+            Dim list As ListBox = Ctl(Of ListBox)(f, "ListBox1")
+            AddHandler t.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(fm) fm.Modal).ToList()
+                                       Dim all As New List(Of Control) From {box}
+                                       For i As Integer = 0 To Integer.MaxValue
+                                           If i = all.Count Then Exit For
+                                           all.AddRange(all(i).Controls.Cast(Of Control)())
+                                       Next
+                                       Dim buttons = all.OfType(Of Button)()
+                                       If Not buttons.Any(Function(b) b.Text = "Cancel") Then
+                                           box.DialogResult = DialogResult.No
+                                       ElseIf pick Is Nothing Then
+                                           buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+                                       Else
+                                           all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = pick
+                                           buttons.First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            ' Statistics mode reads a folder's PDFs too, on the first read.
+            Ctl(Of RadioButton)(f, "RBSavePages").Checked = True
+            Ctl(Of Label)(f, "LIn").Text = folder
+            Ctl(Of Button)(f, "BCmdRead").PerformClick()
+            Assert.Equal({"b.pdf", "latin.docx", "报告.docx"}, list.Items.Cast(Of String)().Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(n) n))
+            ' A double click with no row selected deletes nothing.
+            list.SelectedIndex = -1
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(list, {EventArgs.Empty})
+            Assert.Equal(3, list.Items.Count)
+            ' A file added, then a cancelled add: the file is listed once more, not twice.
+            pick = doc
+            Ctl(Of Button)(f, "BCmdAdd").PerformClick()
+            pick = Nothing
+            Ctl(Of Button)(f, "BCmdAdd").PerformClick()
+            Assert.Equal(4, list.Items.Count)
+            Assert.Equal(doc, list.Items(3))
         End Using
     End Sub
 

@@ -57,9 +57,9 @@ Public Class Form1
             '创建文档对象，载入文档文件
             On Error Resume Next
             document = New Document(sFile)
-            ' A load failure returns False. Every other path falls through without an explicit
-            ' return value.
-            If Err.Number <> 0 Then Return False
+            ' A load failure is counted and returns False. Every other path falls through without an
+            ' explicit return value.
+            If Err.Number <> 0 Then FailNum = FailNum + 1 : FailFiles = FailFiles & sFile & vbCrLf : Return False
             builder = New DocumentBuilder(document)
             '设置页眉页脚内容
         End If
@@ -70,7 +70,7 @@ Public Class Form1
         '删除所有页眉页脚
         If RAddHeaders.Checked Then
             For Each sec As Section In document.Sections
-                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters
+                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters.ToArray()
                     If HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderPrimary Or HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderFirst Or HeaderFooter.HeaderFooterType = HeaderFooterType.HeaderEven Then
                         HeaderFooter.Remove()
                     End If
@@ -78,7 +78,7 @@ Public Class Form1
             Next
         ElseIf RAddFooters.Checked Then
             For Each sec As Section In document.Sections
-                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters
+                For Each HeaderFooter As HeaderFooter In sec.HeadersFooters.ToArray()
                     If HeaderFooter.HeaderFooterType = HeaderFooterType.FooterPrimary Or HeaderFooter.HeaderFooterType = HeaderFooterType.FooterFirst Or HeaderFooter.HeaderFooterType = HeaderFooterType.FooterEven Then
                         HeaderFooter.Remove()
                     End If
@@ -476,9 +476,10 @@ Public Class Form1
             Next
         End If
 
-        ' Save errors are ignored, so a failed save leaves no output and reports nothing.
+        ' A failed save is counted as a failure of sFile.
         On Error Resume Next
         document.Save(OutFile)
+        If Err.Number <> 0 Then FailNum = FailNum + 1 : FailFiles = FailFiles & sFile & vbCrLf
 
     End Function
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -523,7 +524,7 @@ Public Class Form1
         Else
             FO.Filter = "Word,txt,html,asp等|*.doc;*.docx;*.docm;*.txt;*.html;*.htm;*.asp;*.mshtml;*.aspx;*.ini;*.xml;*.ass;*.srt;*.c;*.h;*.cpp"
         End If
-        FO.ShowDialog()
+        If FO.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' The button stays disabled until all picked files are listed, so a second click cannot
         ' start another add.
         BCmdAdd.Enabled = False
@@ -548,7 +549,6 @@ Public Class Form1
 
     Private Sub BCmdRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCmdRead.Click
         BCmdRead.Enabled = False
-        SearchFile(LIn.Text)
         If RRename.Checked Then
             FO.Filter = " 所有文件|*.*"
         ElseIf RBSavePages.Checked Then
@@ -556,6 +556,7 @@ Public Class Form1
         Else
             FO.Filter = "Word,txt,html,asp等|*.doc;*.docx;*.docm;*.txt;*.html;*.htm;*.asp;*.mshtml;*.aspx;*.ini;*.xml;*.ass;*.srt;*.c;*.h;*.cpp"
         End If
+        SearchFile(LIn.Text)
 
         If ListBox1.Items.Count <> 0 Then
             BCmdDo.BackColor = Color.Green
@@ -616,7 +617,7 @@ Public Class Form1
 
 
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
-        If ListBox1.Items.Count <> 0 Then
+        If ListBox1.SelectedIndex <> -1 Then
             ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
             ' Fi is kept in step with the list so the count label stays correct.
             Fi -= 1
@@ -718,6 +719,7 @@ Public Class Form1
                 Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
                 Ext = Mid(tFiles, Sj + 1)
                 Sj = InStrRev(Ext, ".")
+                If Sj = 0 Then Sj = Len(Ext) + 1
                 MyName = Strings.Left(Ext, Sj - 1)
                 sTmpf = Mid(Ext, Sj + 1).ToLower
                 Ext = Strings.Left(Ext, Sj - 1)
@@ -727,6 +729,7 @@ Public Class Form1
                     iName = Mid(ListBox1.Items.Item(i), (Sj + 1))
                     TJ = Strings.Left(ListBox1.Items.Item(i), Sj)
                     Sj = InStrRev(iName, ".")
+                    If Sj = 0 Then Sj = Len(iName) + 1
                     sTmp = Mid(iName, Sj)
                     ' The name keeps all but its last character before the extension. For example,
                     ' "report1.doc" becomes "report.doc" in the same folder.
@@ -740,13 +743,13 @@ Public Class Form1
                     ' One Word instance is created on first need and reused for the rest of the
                     ' run. blermiss marks that it must be shut down at lfF.
                     If MyD Is Nothing Then MyD = CreateObject("Word.Application")
-                    If MyD Is Nothing Then Fl = Fl = 1 : GoTo LADD
+                    If MyD Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
                     MyD.Visible = 0
                     MyD.DisplayAlerts = 0
                     blermiss = True
                     On Error Resume Next
                     O = MyD.Documents.Open(tFiles)
-                    If O Is Nothing Then Fl = Fl + 1 : GoTo LADD
+                    If O Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
                     O.SaveAs(LDir.Text & "\Tmp.doc")
                     O.Close()
                     O = Nothing
@@ -773,9 +776,9 @@ Public Class Form1
                     Else
                         tFile = LDir.Text & Ext & "." & sTmpf
                     End If
-                    ' With overwrite on, the output path is the input path. After a Word
-                    ' conversion that input path is Tmp.doc, not the listed file.
-                    If ChOver.Checked Then tFile = tFiles
+                    ' With overwrite on, the output path is the listed file, also after a Word
+                    ' conversion into Tmp.doc.
+                    If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RDelHFs.Checked Then
                         RemoveHeadFoots(tFiles, tFile, 2)
                     ElseIf RDelHeaders.Checked Then
@@ -789,7 +792,7 @@ Public Class Form1
                     Else
                         tFile = LDir.Text & Ext & "." & sTmpf
                     End If
-                    If ChOver.Checked Then tFile = tFiles
+                    If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RAddHFs.Checked Then
                         Hsw = 0
                     ElseIf RAddHeaders.Checked Then
@@ -909,9 +912,9 @@ LADD:
         End If
         If FailNum <> 0 Then
             On Error Resume Next
-            ' The failure list is written to the root of the drive the executable runs from, then
-            ' shown in Notepad.
-            SubMain.SaveTxt(Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", FailFiles, False, True)
+            ' This run's failure list replaces the last one at the root of the drive the executable
+            ' runs from, then is shown in Notepad.
+            SubMain.SaveTxt(Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", FailFiles, False, False)
             On Error Resume Next
             Shell("notepad.exe " & Path.GetPathRoot(Application.ExecutablePath) & "失败的文档.txt", AppWinStyle.MinimizedFocus)
         End If
