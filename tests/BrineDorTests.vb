@@ -97,4 +97,20 @@ Public Class BrineDorTests
         Assert.False(IO.File.Exists(missing))
     End Sub
 
+    <Fact>
+    Public Sub AFileThatIsNoPictureIsLeftAsItWasInEachJob()
+        Dim path As String = Jpeg("a.jpg", &H10F, "Canon", &H9003, "2020:01:01 00:00:00")
+        Dim tiff As String = Photo(IO.Path.Combine(Folder, "a.tif"), ImageFormat.Tiff)
+        ' Jobs on photos first, which leave their temporary pictures beside the helper.
+        Run(path & "|2021:03:04 05:06:07")
+        Run(tiff & "|T|C|A|K|S|Scanner")
+        Dim bad As String = IO.Path.Combine(Folder, "bad.jpg"), badTiff As String = IO.Path.Combine(Folder, "bad.tif")
+        For Each job As String In {bad & "|2021:03:04 05:06:07", bad & "|T||A|K|S", path & "|" & bad, badTiff & "|T|C|A|K|S|Scanner"}
+            IO.File.WriteAllText(bad, "not a picture")
+            IO.File.WriteAllText(badTiff, "not a picture")
+            Run(job)
+            Assert.Equal({"not a picture", "not a picture"}, {IO.File.ReadAllText(bad), IO.File.ReadAllText(badTiff)})
+        Next
+    End Sub
+
 End Class

@@ -105,7 +105,9 @@ Public Class Form1
                         Exit For
                     Next
                 End If
-                ' This branch always encodes JPEG, whatever extension the target has.
+                ' This branch always encodes JPEG, whatever extension the target has. The Tmp.jpg
+                ' of an earlier job goes first, so a failed save leaves nothing to copy.
+                IO.File.Delete(tmpPath & "\Tmp.jpg")
                 GdiPlus.Save(MyPic_at1, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
                 MyPic_at2.Dispose()
                 MyPic_at1.Dispose()
@@ -308,14 +310,16 @@ Public Class Form1
                     End If
 
                     ' Saved next to the executable first, because field 0 cannot be overwritten
-                    ' while loaded. The copy then replaces it.
+                    ' while loaded. The copy then replaces it, only with this job's own save.
                     If TmpTiff Then
+                        IO.File.Delete(tmpPath & "\Tmp.tif")
                         GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.tif", Drawing.Imaging.ImageFormat.Tiff)
                         MyPic_at2.Dispose()
                         MyPic_at2 = Nothing
                         On Error Resume Next
                         FileCopy(tmpPath & "\Tmp.tif", TmpValue)
                     Else
+                        IO.File.Delete(tmpPath & "\Tmp.jpg")
                         GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
                         MyPic_at2.Dispose()
                         MyPic_at2 = Nothing
