@@ -49,6 +49,7 @@ Public Class ExifEditorTests
     Private ReadOnly Folder As String = NewFolder()
     Private ReadOnly Editor As New ExifEditor.Form1()
     Private Messages As Integer
+    Private Said As String
 
     Public Sub New()
         Editor.Show()
@@ -84,6 +85,7 @@ Public Class ExifEditorTests
                         DirectCast(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(dialog), Button).PerformClick()
                     Else
                         Messages += 1
+                        Said = CStr(open.GetType().GetField("msgbox_text", Flags)?.GetValue(open))
                         open.Close()
                     End If
                 Next
@@ -149,6 +151,30 @@ Public Class ExifEditorTests
         Using picture As Image = Image.FromFile(paths(0))
             Assert.Equal(1S, picture.GetPropertyItem(40091).Type)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub LeavesAListedFileThatIsNoPictureAsItWasAndNamesIt()
+        Dim a As String = Photo(IO.Path.Combine(Folder, "a.jpg"), ImageFormat.Jpeg, &H10F, "Canon")
+        Dim b As String = IO.Path.Combine(Folder, "b.jpg")
+        IO.File.WriteAllText(b, "not a picture")
+        Click("CmdAdd", "a.jpg", "b.jpg")
+        Ctl(Of CheckBox)("ChSumAll").Checked = True
+        Row("作者").Cells(1).Value = "Li"
+        Click("CmdApply")
+        Assert.Equal({"Li", "Canon"}, {Tag(a, 40093), Tag(a, &H10F)})
+        Assert.Equal("not a picture", IO.File.ReadAllText(b))
+        Assert.Contains(b, Said)
+        Assert.DoesNotContain(a, Said)
+        ' Shown alone and written alone, it ends nothing either.
+        Ctl(Of ListBox)("List1").SelectedIndex = 1
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(Ctl(Of ListBox)("List1"), {EventArgs.Empty})
+        Assert.Equal(b, Ctl(Of Label)("LExif").Text)
+        Ctl(Of CheckBox)("ChSumAll").Checked = False
+        Said = ""
+        Click("CmdApply")
+        Assert.Equal("not a picture", IO.File.ReadAllText(b))
+        Assert.Contains(b, Said)
     End Sub
 
     <Fact>

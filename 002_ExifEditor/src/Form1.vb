@@ -53,6 +53,8 @@ Public Class Form1
             CdgF.ShowDialog()
 
         Else
+            ' A listed file that is no picture shows no tags and does not end the program.
+            On Error Resume Next
             CdgF.FileName = ClkFile
         End If
 
@@ -405,6 +407,7 @@ Public Class Form1
 
         Dim FNct As Long
         Dim ItmNe As String = ""
+        Dim ErrFiles As String = ""
         bHadModDate = False
 
         '先处理循环标记
@@ -495,6 +498,9 @@ Public Class Form1
                 If Not IsOk Then ItmNe = ""
             End If
 
+            ' A photo that cannot be read is passed over, in the first round too, and named at
+            ' the end.
+            On Error Resume Next
             img = GdiPlus.FromFile(NewImgURL)
 
             '--------------------------------------------------------------------------------
@@ -505,11 +511,15 @@ Public Class Form1
                 For Each p In ImgNew.PropertyItems
                     img.SetPropertyItem(p)
                 Next
+                ' The Tmp.jpg of an earlier file goes first, so a photo that cannot be read or saved
+                ' is not overwritten with it.
+                File.Delete(bathmp & "\Tmp.jpg")
                 GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
                 FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
             Else
 
 
@@ -607,18 +617,21 @@ Public Class Form1
                 End If
 
 
+                File.Delete(bathmp & "\Tmp.jpg")
                 GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
                 ' Disposing img first released the lock on NewImgURL so it can be overwritten. On
-                ' failure the preview is disposed and the copy is tried once more.
+                ' failure the preview is disposed and the copy is tried once more; a photo that
+                ' still fails is named at the end.
                 FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then
 
                     PictureBox1.Dispose()
                     On Error Resume Next
                     FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                    If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
                 End If
 
                 If ChResetMod.Checked Then
@@ -630,8 +643,13 @@ Public Class Form1
             End If
         Next
 
-        ' The message shows only in batch modes or when the first item was selected.
-        If k = 0 Then MsgBox("处理完毕！", vbInformation, "消息")
+        ' Photos that could not be written are named in any mode. Otherwise the message shows
+        ' only in batch modes or when the first item was selected.
+        If ErrFiles <> "" Then
+            MsgBox("处理完毕，以下文件未能写入：" & ErrFiles, vbExclamation, "消息")
+        ElseIf k = 0 Then
+            MsgBox("处理完毕！", vbInformation, "消息")
+        End If
 
         Me.Text = Me.Tag
         List1.Enabled = True
