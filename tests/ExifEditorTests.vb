@@ -142,6 +142,7 @@ Public Class ExifEditorTests
     Public Sub ShowsEachTextAndNumberOnceAndAppliesTheSummaryRowsAsUtf16()
         Dim names() As String = {"a.jpg", "b.jpg", "c.jpg"}
         Dim paths() As String = names.Select(Function(n) Photo(IO.Path.Combine(Folder, n), ImageFormat.Jpeg, 40091, "Alpha", 40092, "old comment", 40093, "Ann", &H8827, 400S)).ToArray()
+        Output("exiftool", "-q -overwrite_original -ISO=""400 800"" """ & paths(2) & """")
         Click("CmdAdd", names)
         Assert.Equal("文件数：3", Ctl(Of Label)("LNum").Text)
         Assert.Equal({"Alpha", "old comment", "Ann", "ISO-400"}, {"标题", "备注", "作者", "ISO速度"}.Select(Function(r) Row(r).Cells(1).Value))
@@ -151,6 +152,10 @@ Public Class ExifEditorTests
         Using picture As Image = Image.FromFile(paths(0))
             Assert.Equal(1S, picture.GetPropertyItem(40091).Type)
         End Using
+        ' A tag of two numbers shows both.
+        Ctl(Of ListBox)("List1").SelectedIndex = 2
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(Ctl(Of ListBox)("List1"), {EventArgs.Empty})
+        Assert.Equal("ISO-400, 800", Row("ISO速度").Cells(1).Value)
     End Sub
 
     <Fact>

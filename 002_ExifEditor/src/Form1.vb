@@ -147,6 +147,10 @@ Public Class Form1
                     txt = ""
                     On Error Resume Next
                     If BitConverter.ToUInt16(p.Value, 0) <> 0 Then txt = BitConverter.ToUInt16(p.Value, 0).ToString
+                    ' A tag of several numbers, such as ISO 400 and 800, shows each of them.
+                    For amount = 2 To p.Value.Length - 2 Step 2
+                        If txt <> "" Then txt &= ", " & BitConverter.ToUInt16(p.Value, amount)
+                    Next
 
                 ElseIf TpProp = 4 Then 'UInt32
                     On Error Resume Next
