@@ -627,12 +627,13 @@ Public Class Form1
                 img = Nothing
                 On Error Resume Next
                 ' Disposing img first released the lock on NewImgURL so it can be overwritten. On
-                ' failure the preview is disposed and the copy is tried once more; a photo that
-                ' still fails is named at the end.
+                ' failure the preview's picture is disposed and the copy is tried once more; a
+                ' photo that still fails is named at the end.
                 FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then
 
-                    PictureBox1.Dispose()
+                    PictureBox1.Image.Dispose()
+                    PictureBox1.Image = Nothing
                     On Error Resume Next
                     FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
                     If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL

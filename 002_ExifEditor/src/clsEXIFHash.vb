@@ -15,12 +15,12 @@ Public Class clsEXIFHash
             .Add(&H9C9E, "关键字")                             ' WinXP Keywords
             .Add(&H9C9F, "主题")                         ' WinXP Subject
 
-            .Add(&H112, "帧数")                       ' Orientation
+            .Add(&H112, "方向")                       ' Orientation
             .Add(&H11A, "水平分辨率")                        ' XResolution
             .Add(&H11B, "垂直分辨率")                        ' YResolution
             .Add(&H128, "位深度")                 ' ResolutionUnit
             .Add(&H829D, "F 值")                          ' FNumber
-            .Add(&H8822, "曝光补偿")                   ' ExposureProgram
+            .Add(&H8822, "曝光程序")                   ' ExposureProgram
             .Add(&H131, "软件版本")                             ' Software
             .Add(&H100, "宽度")       ' PixXDim
             .Add(&H101, "高度")    ' PixYDim
