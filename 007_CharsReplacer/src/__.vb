@@ -288,7 +288,7 @@ Module 通用
             FMain.Text = FMain.Tag & "   正在处理第" & lineNo & "行"
             ' Keeps the last line read so the insert after ReadDone can work on it.
             strReadLine2 = strReadLine
-        Loop Until (objReader.EndOfStream = True And Abort = False)
+        Loop Until (objReader.EndOfStream = True Or Abort = True)
 ReadDone:
         objReader.Close()
         If Abort = False And InStr(Nums, 0 & vbCr) And Not FMain.ChHead.Checked And Not FMain.ChEnd.Checked And Not FMain.ChAddAll.Checked Then
