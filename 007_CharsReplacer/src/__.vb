@@ -293,10 +293,12 @@ ReadDone:
         objReader.Close()
         If Abort = False And InStr(Nums, 0 & vbCr) And Not FMain.ChHead.Checked And Not FMain.ChEnd.Checked And Not FMain.ChAddAll.Checked Then
             Dim lvi As ListViewItem, t2 As String
-            ' Index o + 1 comes from the LV count worked out in the loop above, but it is used to
-            ' read LVAdd.
-            lvi = FMain.LVAdd.Items.Item(o + 1)
+            ' The last LVAdd item, the one for the last line (items are in ascending line order).
+            lvi = FMain.LVAdd.Items.Item(FMain.LVAdd.Items.Count - 1)
             t2 = lvi.SubItems(1).Text
+            ' The loop has already written the last line: it is taken off and written below with
+            ' the insert.
+            HasDoneStr = Left(HasDoneStr, Len(HasDoneStr) - Len(strReadLine2) - 2)
             If FMain.OpAddHead.Checked Then
                 strReadLine2 = t2 & " " & strReadLine2
             Else
