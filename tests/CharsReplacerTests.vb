@@ -161,6 +161,7 @@ Public Class CharsReplacerTests
     <Theory>
     <InlineData(9, "L1,L5,L9,|L2,L6,,|L3,L7,,|L4,L8,,|")>
     <InlineData(12, "L1,L6,L11,|L2,L7,L12,|L3,L8,,|L4,L9,,|L5,L10,,|")>
+    <InlineData(8, "L1,L4,L7,|L2,L5,L8,|L3,L6,,|")>
     Public Sub MergesVerticallyEveryLineOnce(ByVal count As Integer, ByVal expected As String)
         Dim text As String = String.Concat(Enumerable.Range(1, count).Select(Function(i) "L" & i & vbCrLf))
         Assert.Equal(expected, Run(4, "TRows=3;ChVerticel", text).Replace(vbTab & vbTab, ","))

@@ -339,9 +339,9 @@ ReadDone:
         o = 0
         L = UBound(SplitedStr) + 1
         R = L
-        ' L is the step between items placed on one row. CInt rounds halves to even: 25 lines with
-        ' TRows 10 give 3, 20 give 2, but 30 give 4.
-        L = CInt(L / FMain.TRows.Text + 0.5)
+        ' L is the step between items placed on one row, rounded up: 25 lines with TRows 10 give 3,
+        ' 20 give 2, and 30 give 3.
+        L = Ceiling(L / FMain.TRows.Text)
         For x = 0 To UBound(SplitedStr)
             If FMain.CmbReplType.SelectedIndex = 4 Then
                 If FMain.ChVerticel.Checked Then
