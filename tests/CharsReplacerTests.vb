@@ -217,6 +217,7 @@ Public Class CharsReplacerTests
     End Sub
 
     <Theory>
+    <InlineData(1, "ANSI", "ab|汉字|", "")>
     <InlineData(1, "Unicode", "ab|汉字|", "FF-FE")>
     <InlineData(1, "Unicode big endian", "ab|汉字|", "FE-FF")>
     <InlineData(6, "全角", "ａｂ|汉字|", "")>

@@ -432,8 +432,8 @@ ReadDone:
         Dim encodetype As System.Text.Encoding = System.Text.Encoding.Default
         Dim strText As String
         If Endcodeing = "ANSI" Then
-            ' Encoding.ASCII writes any character outside 7-bit ASCII as "?".
-            encodetype = System.Text.Encoding.ASCII
+            ' The system's ANSI code page (GBK on a Chinese Windows).
+            encodetype = System.Text.Encoding.Default
         ElseIf Endcodeing = "Unicode" Then
             encodetype = System.Text.Encoding.Unicode
         ElseIf Endcodeing = "Unicode big endian" Then
