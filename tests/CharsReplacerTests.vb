@@ -216,6 +216,18 @@ Public Class CharsReplacerTests
         Assert.Equal(expected, Run(7, settings, Text3))
     End Sub
 
+    <Fact>
+    Public Sub AddsTextAtARandomPlaceOnce()
+        ' The same seed gives the job the same two draws: its line, and a place in that line long
+        ' enough that the place's number is the next line's.
+        Rnd(-1) : Randomize(5)
+        Dim line As Integer = Int(Rnd() * 10), at As Single = Rnd()
+        Dim text As String = String.Join(vbCrLf, Enumerable.Range(0, 10).Select(Function(i) If(i = line, New String("a"c, CInt(Math.Ceiling((line + 1) / at))), "b")))
+        Rnd(-1) : Randomize(5)
+        Assert.InRange(line, 0, 8)
+        Assert.Equal(1, Run(7, "OpAdd10;TAdd1=X", text).Count(Function(c) c = "X"c))
+    End Sub
+
     <Theory>
     <InlineData(1, "ANSI", "ab|汉字|", "")>
     <InlineData(1, "Unicode", "ab|汉字|", "FF-FE")>

@@ -598,13 +598,14 @@ ReadDone:
             For i = 0 To t
                 FMain.Text = FMain.Tag & "   正在处理" & i + 1 & "/" & t + 1 & "行"
                 If i = r Then
-                    ' Character position from 0 to Len - 1. Left(r - 1) plus Mid(r) inserts before
-                    ' character r, so the text is never placed after the last character.
-                    r = Int(Len(TxtArr(i)) * Rnd())
-                    If r = 0 Then
+                    ' Character position from 0 to Len - 1, in Pos so that r keeps the line. Left(Pos
+                    ' - 1) plus Mid(Pos) inserts before character Pos, so the text is never placed
+                    ' after the last character.
+                    Pos = Int(Len(TxtArr(i)) * Rnd())
+                    If Pos = 0 Then
                         HasDoneStr = HasDoneStr & FMain.TAdd1.Text & TxtArr(i) & vbCrLf
                     Else
-                        HasDoneStr = HasDoneStr & Left(TxtArr(i), r - 1) & FMain.TAdd1.Text & Mid(TxtArr(i), r) & vbCrLf
+                        HasDoneStr = HasDoneStr & Left(TxtArr(i), Pos - 1) & FMain.TAdd1.Text & Mid(TxtArr(i), Pos) & vbCrLf
                     End If
                 Else
                     HasDoneStr = HasDoneStr & TxtArr(i) & vbCrLf
