@@ -168,9 +168,10 @@ Public Class CharsReplacerTests
     End Sub
 
     <Theory>
-    <InlineData("按分隔符;TSpit=#", "ab#c|;d#e|;f|gh||")>
+    <InlineData("按分隔符;TSpit=#", "ab#|;cd#|;ef|gh||")>
     <InlineData("按行数;TSToken=2", "ab#cd#ef|gh||;||")>
     <InlineData("按字数;TSToken=4", "ab#c|;d#ef|;|gh|;||")>
+    <InlineData("按字数;TSToken=13", "ab#cd#ef|gh|;||")>
     <InlineData("按字数重新分段;TSToken=5", "ab#cd|#ef||gh|||")>
     Public Sub SplitsIntoPiecesInTheOutputFolder(ByVal settings As String, ByVal expected As String)
         AddFile("a.txt", "ab#cd#ef" & vbCrLf & "gh" & vbCrLf)

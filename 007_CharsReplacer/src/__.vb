@@ -681,10 +681,10 @@ ReadDone:
                 Pos = InStr(HasDoneStr, FMain.TSpit.Text)
                 Do Until Pos = 0
                     FMain.Text = FMain.Tag & "  已分切" & i
-                    ' Each piece takes the delimiter plus one following character. "ab|cd" split
-                    ' on "|" gives "ab|c", and "d" remains.
-                    n = Left(HasDoneStr, Pos + Len(FMain.TSpit.Text))
-                    HasDoneStr = Mid(HasDoneStr, Pos + 1 + Len(FMain.TSpit.Text))
+                    ' Each piece ends with the delimiter. "ab|cd" split on "|" gives "ab|", and
+                    ' "cd" remains.
+                    n = Left(HasDoneStr, Pos - 1 + Len(FMain.TSpit.Text))
+                    HasDoneStr = Mid(HasDoneStr, Pos + Len(FMain.TSpit.Text))
                     SaveTxt(Outdir & i & ".txt", n, "Utf-8")
                     i += 1
                     Pos = InStr(HasDoneStr, FMain.TSpit.Text)
@@ -727,7 +727,7 @@ ReadDone:
                     i += 1
 
                     HasDoneStr = Mid(HasDoneStr, FMain.TSToken.Text + 1)
-                Loop While HasDoneStr = vbCrLf Or Len(HasDoneStr) > 1
+                Loop While HasDoneStr = vbCrLf Or Len(HasDoneStr) > 0
             Case 5 '按文件大小平均分割法
                 Pos = 0
                 Do
