@@ -121,6 +121,7 @@ Public Class CharsReplacerTests
     <InlineData("Op6;TDeleteRows=2", "|||end 9|||")>
     <InlineData("Op6;TDeleteRows=2;ChRevert", "|ab12 汉字|||||")>
     <InlineData("Op7;TDelete2=2;TDelete3=4", "|Cd34|end 9|||")>
+    <InlineData("Op7;TDelete2=2;TDelete3=4;ChRevert", "|ab12 汉字|end 9|||")>
     <InlineData("Op8;TDelete4=\d+", "|ab 汉字|||Cd|end |||")>
     <InlineData("Op8;TDelete4=\d+;ChDelRow", "|||||")>
     <InlineData("Op8;TDelete4=\d+;ChDelEx", "ab 汉字|Cd|end ||")>
@@ -149,6 +150,11 @@ Public Class CharsReplacerTests
         Else
             Assert.Equal(expected, Run(3, settings, Rows))
         End If
+    End Sub
+
+    <Fact>
+    Public Sub KeepsTheOnlyLineWhenBlankLinesCollapse()
+        Assert.Equal("hello||", Run(3, "Op3", "hello"))
     End Sub
 
     <Theory>

@@ -826,7 +826,7 @@ ReadDone:
                     HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                 End If
             Next
-            If (Trim(arrRows(o)) = "" And Not Trim(arrRows(o - 1)) = "") Or Not Trim(arrRows(o)) = "" Then
+            If (Trim(arrRows(o)) = "" And o > 0 AndAlso Not Trim(arrRows(o - 1)) = "") Or Not Trim(arrRows(o)) = "" Then
                 HasDoneStr = HasDoneStr & arrRows(o) & vbCrLf
             End If
         ElseIf FMain.Op4.Checked Then
@@ -894,9 +894,9 @@ ReadDone:
         ElseIf FMain.Op7.Checked Then
             If FMain.ChRevert.Checked Then
                 For m = 0 To o
-                    ' From-end range. With o = 10, TDelete2 1 and TDelete3 2, this skips indices 6
-                    ' and 7.
-                    If m >= o - Val(FMain.TDelete3.Text) - 2 And m <= o - Val(FMain.TDelete2.Text) - 2 Then
+                    ' From-end range. With o = 10 (the text ends in a line break, so element 10 is
+                    ' empty), TDelete2 1 and TDelete3 2 skip indices 9 and 8, the last two lines.
+                    If m >= o - Val(FMain.TDelete3.Text) And m <= o - Val(FMain.TDelete2.Text) Then
                         Continue For
                     Else
                         HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
