@@ -121,6 +121,7 @@ Public Class CharsReplacerTests
     <InlineData("Op6;TDeleteRows=2", "|||end 9|||")>
     <InlineData("Op6;TDeleteRows=2;ChRevert", "|ab12 汉字|||||")>
     <InlineData("Op7;TDelete2=2;TDelete3=4", "|Cd34|end 9|||")>
+    <InlineData("Op7;TDelete2=2;TDelete3=4;ChRevert", "|ab12 汉字|end 9|||")>
     <InlineData("Op8;TDelete4=\d+", "|ab 汉字|||Cd|end |||")>
     <InlineData("Op8;TDelete4=\d+;ChDelRow", "|||||")>
     <InlineData("Op8;TDelete4=\d+;ChDelEx", "ab 汉字|Cd|end ||")>
@@ -151,6 +152,11 @@ Public Class CharsReplacerTests
         End If
     End Sub
 
+    <Fact>
+    Public Sub KeepsTheOnlyLineWhenBlankLinesCollapse()
+        Assert.Equal("hello||", Run(3, "Op3", "hello"))
+    End Sub
+
     <Theory>
     <InlineData("TRows=3", "1" & vbTab & vbTab & "2" & vbTab & vbTab & "3" & vbTab & vbTab & "|4" & vbTab & vbTab & "5" & vbTab & vbTab & "6" & vbTab & vbTab & "|7" & vbTab & vbTab & "|")>
     <InlineData("TRows=3;ChVerticel", "1" & vbTab & vbTab & "4" & vbTab & vbTab & "7" & vbTab & vbTab & "|2" & vbTab & vbTab & "5" & vbTab & vbTab & vbTab & vbTab & "|3" & vbTab & vbTab & "6" & vbTab & vbTab & vbTab & vbTab & "|")>
@@ -161,15 +167,17 @@ Public Class CharsReplacerTests
     <Theory>
     <InlineData(9, "L1,L5,L9,|L2,L6,,|L3,L7,,|L4,L8,,|")>
     <InlineData(12, "L1,L6,L11,|L2,L7,L12,|L3,L8,,|L4,L9,,|L5,L10,,|")>
+    <InlineData(8, "L1,L4,L7,|L2,L5,L8,|L3,L6,,|")>
     Public Sub MergesVerticallyEveryLineOnce(ByVal count As Integer, ByVal expected As String)
         Dim text As String = String.Concat(Enumerable.Range(1, count).Select(Function(i) "L" & i & vbCrLf))
         Assert.Equal(expected, Run(4, "TRows=3;ChVerticel", text).Replace(vbTab & vbTab, ","))
     End Sub
 
     <Theory>
-    <InlineData("按分隔符;TSpit=#", "ab#c|;d#e|;f|gh||")>
+    <InlineData("按分隔符;TSpit=#", "ab#|;cd#|;ef|gh||")>
     <InlineData("按行数;TSToken=2", "ab#cd#ef|gh||;||")>
     <InlineData("按字数;TSToken=4", "ab#c|;d#ef|;|gh|;||")>
+    <InlineData("按字数;TSToken=13", "ab#cd#ef|gh|;||")>
     <InlineData("按字数重新分段;TSToken=5", "ab#cd|#ef||gh|||")>
     Public Sub SplitsIntoPiecesInTheOutputFolder(ByVal settings As String, ByVal expected As String)
         AddFile("a.txt", "ab#cd#ef" & vbCrLf & "gh" & vbCrLf)
@@ -215,7 +223,20 @@ Public Class CharsReplacerTests
         Assert.Equal(expected, Run(7, settings, Text3))
     End Sub
 
+    <Fact>
+    Public Sub AddsTextAtARandomPlaceOnce()
+        ' The same seed gives the job the same two draws: its line, and a place in that line long
+        ' enough that the place's number is the next line's.
+        Rnd(-1) : Randomize(5)
+        Dim line As Integer = Int(Rnd() * 10), at As Single = Rnd()
+        Dim text As String = String.Join(vbCrLf, Enumerable.Range(0, 10).Select(Function(i) If(i = line, New String("a"c, CInt(Math.Ceiling((line + 1) / at))), "b")))
+        Rnd(-1) : Randomize(5)
+        Assert.InRange(line, 0, 8)
+        Assert.Equal(1, Run(7, "OpAdd10;TAdd1=X", text).Count(Function(c) c = "X"c))
+    End Sub
+
     <Theory>
+    <InlineData(1, "ANSI", "ab|汉字|", "")>
     <InlineData(1, "Unicode", "ab|汉字|", "FF-FE")>
     <InlineData(1, "Unicode big endian", "ab|汉字|", "FE-FF")>
     <InlineData(6, "全角", "ａｂ|汉字|", "")>

@@ -288,15 +288,17 @@ Module 通用
             FMain.Text = FMain.Tag & "   正在处理第" & lineNo & "行"
             ' Keeps the last line read so the insert after ReadDone can work on it.
             strReadLine2 = strReadLine
-        Loop Until (objReader.EndOfStream = True And Abort = False)
+        Loop Until (objReader.EndOfStream = True Or Abort = True)
 ReadDone:
         objReader.Close()
         If Abort = False And InStr(Nums, 0 & vbCr) And Not FMain.ChHead.Checked And Not FMain.ChEnd.Checked And Not FMain.ChAddAll.Checked Then
             Dim lvi As ListViewItem, t2 As String
-            ' Index o + 1 comes from the LV count worked out in the loop above, but it is used to
-            ' read LVAdd.
-            lvi = FMain.LVAdd.Items.Item(o + 1)
+            ' The last LVAdd item, the one for the last line (items are in ascending line order).
+            lvi = FMain.LVAdd.Items.Item(FMain.LVAdd.Items.Count - 1)
             t2 = lvi.SubItems(1).Text
+            ' The loop has already written the last line: it is taken off and written below with
+            ' the insert.
+            HasDoneStr = Left(HasDoneStr, Len(HasDoneStr) - Len(strReadLine2) - 2)
             If FMain.OpAddHead.Checked Then
                 strReadLine2 = t2 & " " & strReadLine2
             Else
@@ -337,9 +339,9 @@ ReadDone:
         o = 0
         L = UBound(SplitedStr) + 1
         R = L
-        ' L is the step between items placed on one row. CInt rounds halves to even: 25 lines with
-        ' TRows 10 give 3, 20 give 2, but 30 give 4.
-        L = CInt(L / FMain.TRows.Text + 0.5)
+        ' L is the step between items placed on one row, rounded up: 25 lines with TRows 10 give 3,
+        ' 20 give 2, and 30 give 3.
+        L = Ceiling(L / FMain.TRows.Text)
         For x = 0 To UBound(SplitedStr)
             If FMain.CmbReplType.SelectedIndex = 4 Then
                 If FMain.ChVerticel.Checked Then
@@ -430,8 +432,8 @@ ReadDone:
         Dim encodetype As System.Text.Encoding = System.Text.Encoding.Default
         Dim strText As String
         If Endcodeing = "ANSI" Then
-            ' Encoding.ASCII writes any character outside 7-bit ASCII as "?".
-            encodetype = System.Text.Encoding.ASCII
+            ' The system's ANSI code page (GBK on a Chinese Windows).
+            encodetype = System.Text.Encoding.Default
         ElseIf Endcodeing = "Unicode" Then
             encodetype = System.Text.Encoding.Unicode
         ElseIf Endcodeing = "Unicode big endian" Then
@@ -596,13 +598,14 @@ ReadDone:
             For i = 0 To t
                 FMain.Text = FMain.Tag & "   正在处理" & i + 1 & "/" & t + 1 & "行"
                 If i = r Then
-                    ' Character position from 0 to Len - 1. Left(r - 1) plus Mid(r) inserts before
-                    ' character r, so the text is never placed after the last character.
-                    r = Int(Len(TxtArr(i)) * Rnd())
-                    If r = 0 Then
+                    ' Character position from 0 to Len - 1, in Pos so that r keeps the line. Left(Pos
+                    ' - 1) plus Mid(Pos) inserts before character Pos, so the text is never placed
+                    ' after the last character.
+                    Pos = Int(Len(TxtArr(i)) * Rnd())
+                    If Pos = 0 Then
                         HasDoneStr = HasDoneStr & FMain.TAdd1.Text & TxtArr(i) & vbCrLf
                     Else
-                        HasDoneStr = HasDoneStr & Left(TxtArr(i), r - 1) & FMain.TAdd1.Text & Mid(TxtArr(i), r) & vbCrLf
+                        HasDoneStr = HasDoneStr & Left(TxtArr(i), Pos - 1) & FMain.TAdd1.Text & Mid(TxtArr(i), Pos) & vbCrLf
                     End If
                 Else
                     HasDoneStr = HasDoneStr & TxtArr(i) & vbCrLf
@@ -678,10 +681,10 @@ ReadDone:
                 Pos = InStr(HasDoneStr, FMain.TSpit.Text)
                 Do Until Pos = 0
                     FMain.Text = FMain.Tag & "  已分切" & i
-                    ' Each piece takes the delimiter plus one following character. "ab|cd" split
-                    ' on "|" gives "ab|c", and "d" remains.
-                    n = Left(HasDoneStr, Pos + Len(FMain.TSpit.Text))
-                    HasDoneStr = Mid(HasDoneStr, Pos + 1 + Len(FMain.TSpit.Text))
+                    ' Each piece ends with the delimiter. "ab|cd" split on "|" gives "ab|", and
+                    ' "cd" remains.
+                    n = Left(HasDoneStr, Pos - 1 + Len(FMain.TSpit.Text))
+                    HasDoneStr = Mid(HasDoneStr, Pos + Len(FMain.TSpit.Text))
                     SaveTxt(Outdir & i & ".txt", n, "Utf-8")
                     i += 1
                     Pos = InStr(HasDoneStr, FMain.TSpit.Text)
@@ -724,7 +727,7 @@ ReadDone:
                     i += 1
 
                     HasDoneStr = Mid(HasDoneStr, FMain.TSToken.Text + 1)
-                Loop While HasDoneStr = vbCrLf Or Len(HasDoneStr) > 1
+                Loop While HasDoneStr = vbCrLf Or Len(HasDoneStr) > 0
             Case 5 '按文件大小平均分割法
                 Pos = 0
                 Do
@@ -823,7 +826,7 @@ ReadDone:
                     HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                 End If
             Next
-            If (Trim(arrRows(o)) = "" And Not Trim(arrRows(o - 1)) = "") Or Not Trim(arrRows(o)) = "" Then
+            If (Trim(arrRows(o)) = "" And o > 0 AndAlso Not Trim(arrRows(o - 1)) = "") Or Not Trim(arrRows(o)) = "" Then
                 HasDoneStr = HasDoneStr & arrRows(o) & vbCrLf
             End If
         ElseIf FMain.Op4.Checked Then
@@ -891,9 +894,9 @@ ReadDone:
         ElseIf FMain.Op7.Checked Then
             If FMain.ChRevert.Checked Then
                 For m = 0 To o
-                    ' From-end range. With o = 10, TDelete2 1 and TDelete3 2, this skips indices 6
-                    ' and 7.
-                    If m >= o - Val(FMain.TDelete3.Text) - 2 And m <= o - Val(FMain.TDelete2.Text) - 2 Then
+                    ' From-end range. With o = 10 (the text ends in a line break, so element 10 is
+                    ' empty), TDelete2 1 and TDelete3 2 skip indices 9 and 8, the last two lines.
+                    If m >= o - Val(FMain.TDelete3.Text) And m <= o - Val(FMain.TDelete2.Text) Then
                         Continue For
                     Else
                         HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
