@@ -83,7 +83,7 @@ Public Class YCPdf2JpgTests
     <Theory>
     <InlineData(7, "1", "", "2 3 4 5 6 7")>
     <InlineData(7, "0", "", "1 2 3 4 5 6")>
-    <InlineData(7, "m", "", "1 2 4 5 6 7")>
+    <InlineData(7, "m", "", "1 2 3 5 6 7")>
     <InlineData(10, "m", "", "1 2 3 4 6 7 8 9 10")>
     <InlineData(7, "-1", "", "2 4 6")>
     <InlineData(10, "-1", "", "2 4 6 8 10")>

@@ -56,7 +56,7 @@ Public Class Form1
 
             ElseIf up = "m" Then
                 '删除中间页
-                ipages = (UpdfDoc.Pages.Count \ 2)
+                ipages = ((UpdfDoc.Pages.Count + 1) \ 2)
                 If ipages = 0 Then ipages = 1
                 UpdfDoc.Pages.Delete(ipages)
 
