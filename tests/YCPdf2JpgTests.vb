@@ -37,6 +37,55 @@ Public Class YCPdf2JpgTests
         Return RunParent(App, "GetPdfPages=", "Pdf2Jpg=x", "YCPdf2Jpg.exe", String.Join(vbTab, fields)).Replace(vbCr, "")
     End Function
 
+    ' The helper's message boxes are windows on the tests' X display (xvfb-run).
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XCloseDisplay Lib "libX11" (ByVal display As IntPtr) As Integer
+    Private Declare Function XDefaultRootWindow Lib "libX11" (ByVal display As IntPtr) As IntPtr
+    Private Declare Function XQueryTree Lib "libX11" (ByVal display As IntPtr, ByVal w As IntPtr, ByRef root As IntPtr, ByRef parent As IntPtr, ByRef children As IntPtr, ByRef count As Integer) As Integer
+    Private Declare Function XFetchName Lib "libX11" (ByVal display As IntPtr, ByVal w As IntPtr, ByRef name As IntPtr) As Integer
+    Private Declare Function XInternAtom Lib "libX11" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    Private Declare Function XSendEvent Lib "libX11" (ByVal display As IntPtr, ByVal w As IntPtr, ByVal propagate As Boolean, ByVal mask As IntPtr, ByVal xevent() As Long) As Integer
+    Private Declare Function XFlush Lib "libX11" (ByVal display As IntPtr) As Integer
+    Private Declare Function XFree Lib "libX11" (ByVal data As IntPtr) As Integer
+    Private Declare Function XSetErrorHandler Lib "libX11" (ByVal handler As IntPtr) As IntPtr
+    Private Delegate Function XErrorHandler(ByVal display As IntPtr, ByVal xerror As IntPtr) As Integer
+    ' A window can be gone by the time it is asked about: such errors are passed over.
+    Private Shared ReadOnly PassOver As XErrorHandler = Function(d, e) 0
+
+    ''' <summary>Run, closing each message box (a window titled 消息) the helper shows as its close
+    ''' button does; boxes is how many were shown.</summary>
+    Private Shared Function RunClosingBoxes(ByRef boxes As Integer, ByVal ParamArray fields() As String) As String
+        Dim job As Task(Of String) = Task.Run(Function() Run(fields))
+        Dim previous As IntPtr = XSetErrorHandler(Runtime.InteropServices.Marshal.GetFunctionPointerForDelegate(PassOver))
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim protocols As IntPtr = XInternAtom(display, "WM_PROTOCOLS", False)
+        Dim delete As IntPtr = XInternAtom(display, "WM_DELETE_WINDOW", False)
+        Dim seen As New HashSet(Of IntPtr)
+        Do Until job.Wait(200)
+            Dim root, parent, children, name As IntPtr, count As Integer
+            XQueryTree(display, XDefaultRootWindow(display), root, parent, children, count)
+            For i As Integer = 0 To count - 1
+                Dim w As IntPtr = Runtime.InteropServices.Marshal.ReadIntPtr(children, i * IntPtr.Size)
+                If XFetchName(display, w, name) <> 0 Then
+                    If Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" Then
+                        seen.Add(w)
+                        ' A ClientMessage (33) of format 32: WM_PROTOCOLS, WM_DELETE_WINDOW.
+                        Dim message(23) As Long
+                        message(0) = 33 : message(4) = w.ToInt64() : message(5) = protocols.ToInt64() : message(6) = 32 : message(7) = delete.ToInt64()
+                        XSendEvent(display, w, False, IntPtr.Zero, message)
+                    End If
+                    XFree(name)
+                End If
+            Next
+            If children <> IntPtr.Zero Then XFree(children)
+            XFlush(display)
+        Loop
+        XCloseDisplay(display)
+        XSetErrorHandler(previous)
+        boxes = seen.Count
+        Return job.Result
+    End Function
+
     ''' <summary>Frames of a TIFF, each with its Compression tag (5 is LZW).</summary>
     Private Shared Function TiffCompressions(ByVal tiff As String) As List(Of Integer)
         Dim found As New List(Of Integer)
@@ -125,6 +174,32 @@ Public Class YCPdf2JpgTests
         Run(WinPath(list), "merge", WinPath(folder), "all", "True")
         Assert.Equal({5, 5, 5, 5, 5}, TiffCompressions(IO.Path.Combine(folder, "all.tiff")))
         Assert.False(IO.File.Exists(IO.Path.Combine(folder, "all.pdf")))
+    End Sub
+
+    ' A save that fails is shown in a box, not passed over as done.
+    <Fact>
+    Public Sub SavingIntoAMissingFolderShowsABox()
+        Dim folder As String = NewFolder()
+        Dim boxes As Integer
+        RunClosingBoxes(boxes, WinPath(MakePdf(folder, "in.pdf", 3)), "del", WinPath(folder) & "\no\out.pdf", "1")
+        Assert.Equal(1, boxes)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "list.txt"), WinPath(folder) & "\in.pdf" & vbCrLf)
+        RunClosingBoxes(boxes, WinPath(folder) & "\list.txt", "merge", WinPath(folder) & "\no", "all", "False")
+        Assert.Equal(1, boxes)
+    End Sub
+
+    ' A folder in the TIFF's place: a box tells, and the merged PDF stays.
+    <Fact>
+    Public Sub ATiffThatCannotBeWrittenShowsABox()
+        Dim folder As String = NewFolder()
+        Dim boxes As Integer
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "all.tiff"))
+        IO.File.WriteAllText(IO.Path.Combine(folder, "list.txt"), WinPath(MakePdf(folder, "a.pdf", 2)) & vbCrLf)
+        RunClosingBoxes(boxes, WinPath(folder) & "\list.txt", "merge", WinPath(folder), "all", "True")
+        Assert.Equal(1, boxes)
+        Assert.Equal("1 2", PagesIn(IO.Path.Combine(folder, "all.pdf")))
+        RunClosingBoxes(boxes, WinPath(folder) & "\a.pdf", WinPath(folder) & "\all", "doc", App, "True")
+        Assert.Equal(1, boxes)
     End Sub
 
     <Fact>

@@ -169,12 +169,15 @@ Public Class Form1
 Retry:
             On Error Resume Next
             UpdfDoc.Save(UfileN)
-            ' Error 61 is "disk full". A MsgBox result of 4 is Retry, which saves again.
+            ' Error 61 is "disk full". A MsgBox result of 4 is Retry, which saves again. Any other
+            ' error is shown.
             If Err.Number = 61 Then
                 Select Case MsgBox(Strings.Left(UfileN, 1) & "磁盘空间不足,请释放空间后重试保存！", vbRetryCancel, "消息")
                     Case 4
                         GoTo Retry
                 End Select
+            ElseIf Err.Number <> 0 Then
+                MsgBox(UfileN & " 保存失败：" & Err.Description, vbCritical, "消息")
             End If
             End
         End If
@@ -205,13 +208,18 @@ Retry:
             dfb = CBool(Us(4))
             Dim upfileresult As Boolean
             ' The merged file is Us(2)\Us(3).pdf. When Us(4) is true it becomes a TIFF and the PDF
-            ' is deleted.
+            ' is deleted once the TIFF is written.
             upfileresult = filemerge.Concatenate(files.ToArray, jimg & "\" & UfileN & ".pdf")
+            If Not upfileresult Then MsgBox(jimg & "\" & UfileN & ".pdf 保存失败", vbCritical, "消息")
             If upfileresult And dfb Then
                 UConvert.BindPdf(jimg & "\" & UfileN & ".pdf")
                 On Error Resume Next
                 UConvert.SaveAsTIFF(jimg & "\" & UfileN & ".tiff", 0)
                 UConvert.Close()
+                If Err.Number <> 0 Then
+                    MsgBox(jimg & "\" & UfileN & ".tiff 保存失败：" & Err.Description, vbCritical, "消息")
+                    End
+                End If
                 On Error Resume Next
                 Kill(jimg & "\" & UfileN & ".pdf")
             End If
@@ -240,6 +248,7 @@ Retry:
             ' The TIFF is written next to the folder, not inside it, so the empty folder is
             ' removed.
             UConvert.SaveAsTIFF(jimg & ".tiff", 0)
+            If Err.Number <> 0 Then MsgBox(jimg & ".tiff 保存失败：" & Err.Description, vbCritical, "消息")
             RmDir(jimg)
         Else
             UConvert.DoConvert()
@@ -272,6 +281,8 @@ Resave:
                         Case Else
                             Exit Do
                     End Select
+                ElseIf Err.Number <> 0 Then
+                    MsgBox(jimg & "\" & UfileN & "_" & Format(im, "0000") & ".jpeg 保存失败：" & Err.Description, vbCritical, "消息")
                 Else
                     GoTo Eerr1
                 End If

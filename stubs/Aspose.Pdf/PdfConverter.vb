@@ -70,7 +70,8 @@ Namespace Aspose.Pdf.Facades
             Using gs As Process = Process.Start(info)
                 Dim errors As String = gs.StandardError.ReadToEnd()
                 gs.WaitForExit()
-                If gs.ExitCode <> 0 Then Throw New System.IO.IOException("gs could not write " & outputFile & ": " & errors)
+                ' gs 10 ends with 0 even where it could not open the output file.
+                If gs.ExitCode <> 0 Or errors.Contains("Could not open the file") Then Throw New System.IO.IOException("gs could not write " & outputFile & ": " & errors)
             End Using
         End Sub
 
