@@ -152,13 +152,16 @@ Public Class BriveVoTests
         Assert.Equal(New Size(560, 420), F("P").Size)
         CropOnlyInto(200, 150)
         ' A click at (210, 154) of the preview puts the corner at (300, 220) of a.jpg: the crop
-        ' takes a piece of each quarter. b.png is too small for a crop there and gives nothing.
+        ' takes a piece of each quarter. b.png is too small for a crop there: it gives nothing, and
+        ' the run says so.
         ClickPreview(210, 154)
         F("CmdDo").PerformClick()
         Assert.Equal({"a.jpg"}, Outputs())
         Assert.Equal(New Size(200, 150), SizeOf("a.jpg"))
         Assert.Equal("r g b rgb", Shade("a.jpg", 5, 5) & " " & Shade("a.jpg", 195, 5) & " " & Shade("a.jpg", 5, 145) & " " & Shade("a.jpg", 195, 145))
-        Assert.Equal({"文件添加完毕！", "处理完毕！"}, Messages)
+        Assert.Equal({"文件添加完毕！", "处理完毕！"}, {Messages.First(), Messages.Last()})
+        Assert.Equal(3, Messages.Count)
+        Assert.StartsWith("保存失败：" & IO.Path.Combine(Out, "b.jpg"), Messages(1))
         ' Closing asks, then writes HighJPG "", DV "" and JpgToAvi "End".
         Main.Close()
         Assert.Equal("确定返回?", Messages.Last())
@@ -209,6 +212,39 @@ Public Class BriveVoTests
         F("TH").Value = 300
         F("CmdDo").PerformClick()
         Assert.Equal("mpeg4|400|300|3 3.000000", Probe(IO.Path.Combine(Out, "v.mp4")))
+    End Sub
+
+    <Fact>
+    Public Sub AVideoThatCannotBeSavedIsReportedAndKeptInTheWorkFolder()
+        Picture("a.jpg", 800, 600)
+        Picture("b.jpg", 800, 600)
+        ReadFolder()
+        F("CmbS").SelectedIndex = 10
+        Dim folder As String = IO.Path.Combine(Out, "videos")
+        IO.Directory.CreateDirectory(folder)
+        FileAnswer = IO.Path.Combine(folder, "v.avi")
+        F("CmdOut").PerformClick()
+        ' The folder chosen for the video is gone (a drive taken out) before the run.
+        IO.Directory.Delete(folder)
+        F("CmdDo").PerformClick()
+        Assert.DoesNotContain("处理完毕！", Messages)
+        Assert.Contains(FileAnswer, Messages.Last())
+        Assert.Equal("mjpeg|320|240|2 2.000000", Probe(IO.Path.Combine(IO.Path.GetPathRoot(BinDir), "JpgToAvi", "Avi.avi")))
+    End Sub
+
+    <Fact>
+    Public Sub AVideoWithAFrameThatCannotBeCutEndsWithoutAVideo()
+        FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), Picture("b.jpg", 200, 150)}.Select(Function(x) """" & x & """"))
+        F("CmdAdd").PerformClick()
+        F("CmbS").SelectedIndex = 10
+        FileAnswer = IO.Path.Combine(Out, "v.avi")
+        F("CmdOut").PerformClick()
+        F("CmdDo").PerformClick()
+        ' b.jpg is smaller than 320 x 240: its frame is not saved, so no video is made.
+        Assert.StartsWith("保存失败：", Messages.Last())
+        Assert.DoesNotContain("处理完毕！", Messages)
+        Assert.Empty(Outputs())
+        Assert.True(Main.Enabled)
     End Sub
 
     <Fact>

@@ -291,14 +291,17 @@ Partial Public Class Form1
                             End If
 
 
-                            ' Error 61 is "Disk full". Only that code shows the prompt; any other
-                            ' outcome leaves the retry loop.
+                            ' Error 61 is "Disk full", which offers a retry. Any other error (a picture
+                            ' not read or too small for the crop leaves nothing to save) is shown; a crop
+                            ' goes on with the next picture, a video, which needs every frame, ends there.
                             If Err.Number = 61 Then
                                 Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
                                     Case MsgBoxResult.Retry
                                     Case Else
                                         Exit Do
                                 End Select
+                            ElseIf Err.Number <> 0 Then
+                                MsgBox("保存失败：" & sr & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : If ChCutOnly.Checked Then Exit Do Else GoTo 33
                             Else
                                 Exit Do
                             End If
@@ -341,6 +344,8 @@ Partial Public Class Form1
                                     Case Else
                                         Exit Do
                                 End Select
+                            ElseIf Err.Number <> 0 Then
+                                MsgBox("保存失败：" & sr & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : If ChCutOnly.Checked Then Exit Do Else GoTo 33
                             Else
                                 Exit Do
                             End If
@@ -393,6 +398,8 @@ Partial Public Class Form1
                                 Case Else
                                     Exit Do
                             End Select
+                        ElseIf Err.Number <> 0 Then
+                            MsgBox("保存失败：" & sr & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : If ChCutOnly.Checked Then Exit Do Else GoTo 33
                         Else
                             Exit Do
                         End If
@@ -424,6 +431,8 @@ Partial Public Class Form1
                                 Case Else
                                     Exit Do
                             End Select
+                        ElseIf Err.Number <> 0 Then
+                            MsgBox("保存失败：" & sr & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : If ChCutOnly.Checked Then Exit Do Else GoTo 33
                         Else
                             Exit Do
                         End If
@@ -597,7 +606,7 @@ Partial Public Class Form1
                         System.Threading.Thread.Sleep(1000)
                         nR += 1
                         PB.Value = (nR * 100) / tR
-                    Loop Until Process.GetProcessesByName("CutMedia.exe").Length <= 1
+                    Loop Until Process.GetProcessesByName("CutMedia").Length = 0
 
                     PB.Value = 100
 
@@ -607,9 +616,13 @@ Partial Public Class Form1
                     FileCopy(ht, LOut.Text)
 
                 Else
+                    On Error Resume Next
                     FileCopy(ht, LOut.Text)
                 End If
 
+                ' A video that cannot be copied is reported, and the work folder that holds it is
+                ' kept.
+                If Err.Number <> 0 Then MsgBox("视频保存失败：" & ht & " -> " & LOut.Text & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : GoTo 33
             End If
 
 
@@ -630,6 +643,9 @@ Partial Public Class Form1
             ' The work folder is removed only after the result has been copied to LOut.
             Directory.Delete(sp, True)
 
+            ' A video run that fails (a frame or the video not saved) ends here after its message,
+            ' without the message of success.
+33:
             PB.Value = 0
 
             On Error Resume Next
