@@ -248,6 +248,31 @@ Public Class BriveVoTests
     End Sub
 
     <Fact>
+    Public Sub PixelMarginsFollowADragUpAndLeftAndEachEditedMargin()
+        Picture("a.jpg", 800, 600)
+        ReadFolder()
+        F("OPA").Checked = True
+        F("ChCutOnly").Checked = True
+        F("FFDG").SelectedPath = Out
+        F("CmdOutDir").PerformClick()
+        ' The preview is 560 x 420: a drag from (420, 315) up to (140, 105) marks 200 to 600 across
+        ' and 150 to 450 down.
+        For Each act As String In {"OnMouseDown 420 315", "OnMouseMove 140 105", "OnMouseUp 140 105"}
+            Dim a As String() = act.Split(" "c)
+            DoInvoke(F("P"), a(0), New MouseEventArgs(MouseButtons.Left, 1, CInt(a(1)), CInt(a(2)), 0))
+        Next
+        Dim margins As Func(Of String) = Function() String.Join(" ", {"TL", "TT", "TR", "TB", "TW", "TH"}.Select(Function(n) CInt(F(n).Value)))
+        Assert.Equal("200 150 200 150 400 300", margins())
+        F("TL").Value = 100
+        Assert.Equal("100 150 200 150 500 300", margins())
+        F("TR").Value = 100
+        Assert.Equal("100 150 100 150 600 300", margins())
+        F("CmdDo").PerformClick()
+        Assert.Equal(New Size(600, 300), SizeOf("a.jpg"))
+        Assert.Equal("r g b rgb", Shade("a.jpg", 2, 2) & " " & Shade("a.jpg", 597, 2) & " " & Shade("a.jpg", 2, 297) & " " & Shade("a.jpg", 597, 297))
+    End Sub
+
+    <Fact>
     Public Sub WritesTheTextWatermarkInTheChosenCorner()
         Using b As New Bitmap(800, 600), g As Graphics = Graphics.FromImage(b)
             g.Clear(Color.White)

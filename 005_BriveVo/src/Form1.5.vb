@@ -252,7 +252,7 @@ Partial Public Class Form1
                     TL.Value = (e.X * ZoomRate)
                     TT.Value = (e.Y * ZoomRate)
                     TR.Value = (P.Width - StPosX) * ZoomRate
-                    TB.Value = (P.Height - e.Y) * ZoomRate
+                    TB.Value = (P.Height - StPosY) * ZoomRate
                 End If
             End If
             ' From here to the end of the sub a failing statement is skipped, so a TW or TH value
@@ -270,7 +270,7 @@ Partial Public Class Form1
         '//////////选百分比///////////////
         FrmS.Text = "裁剪参数(单位像素):"
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         ' Defaults of 1920 x 1080 at 50, 50; a value above its Maximum is skipped and the old one
         ' kept. Each assignment can fire its ValueChanged handler.
         On Error Resume Next
@@ -291,7 +291,7 @@ Partial Public Class Form1
         ' Redraws the frame for the new defaults through the TL handler.
         TL_ValueChanged(sender, e)
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         TW.Enabled = True
         TH.Enabled = True
     End Sub
@@ -342,9 +342,11 @@ Partial Public Class Form1
             End If
             If OPA.Checked Then       '以终为准-----
                 On Error Resume Next
-                TW.Value = (P.Width * (100 - TL.Value - TR.Value)) * (ZoomRate * ZoomR2)
+                ' Pixel mode: what the margins leave of the picture, in source pixels. A 560-wide
+                ' preview of an 800-wide picture with TL 100 and TR 100 leaves 600.
+                TW.Value = P.Width * (ZoomRate * ZoomR2) - TL.Value - TR.Value
                 On Error Resume Next
-                TH.Value = (P.Height * (100 - TT.Value - TB.Value)) * (ZoomRate * ZoomR2)
+                TH.Value = P.Height * (ZoomRate * ZoomR2) - TT.Value - TB.Value
             Else
                 On Error Resume Next
                 ' Relative mode: the share between left and right, in source pixels. TL 25, TR 25,
@@ -372,9 +374,9 @@ Partial Public Class Form1
             Dest = P.Image
             If OPA.Checked Then       '以终为准-----
                 On Error Resume Next
-                StX = (TL.Value / ZoomRate)
+                StX = (TL.Value / (ZoomRate * ZoomR2))
                 On Error Resume Next
-                StY = (TT.Value / ZoomRate)
+                StY = (TT.Value / (ZoomRate * ZoomR2))
                 On Error Resume Next
                 ' Pixel mode: frame width in preview pixels. TL 1000 and TR 1000 at factor 7.14
                 ' take 280 off 560, leaving 280.

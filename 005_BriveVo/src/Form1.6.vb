@@ -52,10 +52,11 @@ Partial Public Class Form1
 
 
             If OPA.Checked = True Then
+                ' The pixel margins come off the picture's size in source pixels.
                 On Error Resume Next
-                TW.Value = (P.Width * (100 - TL.Value - TR.Value)) * (ZoomRate)
+                TW.Value = P.Width * (ZoomRate) - TL.Value - TR.Value
                 On Error Resume Next
-                TH.Value = (P.Height * (100 - TT.Value - TB.Value)) * (ZoomRate)
+                TH.Value = P.Height * (ZoomRate) - TT.Value - TB.Value
             Else
                 ' Output size is the kept percentage of the preview scaled by ZoomRate. For
                 ' example, width 400, TL 10, TR 20 and ZoomRate 2 give 400 * 70 / 100 * 2 = 560.
@@ -163,9 +164,9 @@ Partial Public Class Form1
 
             If OPA.Checked = True Then
                 On Error Resume Next
-                TW.Value = (P.Width * (100 - TL.Value - TR.Value)) * (ZoomRate * ZoomR2)
+                TW.Value = P.Width * (ZoomRate * ZoomR2) - TL.Value - TR.Value
                 On Error Resume Next
-                TH.Value = (P.Height * (100 - TT.Value - TB.Value)) * (ZoomRate * ZoomR2)
+                TH.Value = P.Height * (ZoomRate * ZoomR2) - TT.Value - TB.Value
             Else
                 On Error Resume Next
                 TW.Value = (P.Width * (100 - TL.Value - TR.Value) / 100) * (ZoomRate * ZoomR2)
@@ -190,9 +191,9 @@ Partial Public Class Form1
 
             If OPA.Checked = True Then
                 On Error Resume Next
-                x = TL.Value / (ZoomRate)
+                x = TL.Value / (ZoomRate * ZoomR2)
                 On Error Resume Next
-                y = TT.Value / (ZoomRate)
+                y = TT.Value / (ZoomRate * ZoomR2)
 
                 On Error Resume Next
                 REVZW2 = P.Width - (TL.Value + TR.Value) / (ZoomRate * ZoomR2)
@@ -259,9 +260,9 @@ Partial Public Class Form1
 
             If OPA.Checked = True Then
                 On Error Resume Next
-                TW.Value = (P.Width * (100 - TL.Value - TR.Value)) * ZoomRate
+                TW.Value = P.Width * ZoomRate - TL.Value - TR.Value
                 On Error Resume Next
-                TH.Value = (P.Height * (100 - TT.Value - TB.Value)) * ZoomRate
+                TH.Value = P.Height * ZoomRate - TT.Value - TB.Value
             Else
                 On Error Resume Next
                 TW.Value = (P.Width * (100 - TL.Value - TR.Value) / 100) * ZoomRate
