@@ -1,7 +1,7 @@
 ' 005 BriveVo through its real form: the program's own default instance (My.Forms.Form1, as it
 ' starts), started unregistered (PicsCut/JpgToAvi = "0"). A timer answers the form's dialogs as a
 ' user would: a message box with its first button, a file dialog with the names the test gives, a
-' folder dialog with Cancel (the form then takes the folder already set in the dialog).
+' folder dialog with OK on the folder already set in it, any other dialog with Cancel.
 Public Class BriveVoTests
     Implements IDisposable
 
@@ -59,6 +59,8 @@ Public Class BriveVoTests
             ElseIf dialog.GetType().Name = "DialogForm" AndAlso TypeOf Member(dialog, "owner") Is FileDialog Then
                 dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) And c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileAnswer
                 dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" Or b.Text = "Save").PerformClick()
+            ElseIf dialog.GetType().Name = "DialogForm" AndAlso TypeOf Member(dialog, "owner") Is FolderBrowserDialog Then
+                dialog.DialogResult = DialogResult.OK
             Else
                 dialog.DialogResult = DialogResult.Cancel
             End If
@@ -169,6 +171,15 @@ Public Class BriveVoTests
     End Sub
 
     <Fact>
+    Public Sub AFolderWithoutPicturesLeavesTheListEmptyAndTheFormUsable()
+        IO.File.WriteAllText(IO.Path.Combine(Pics, "note.txt"), "not a picture")
+        ReadFolder()
+        Assert.Empty(Rows())
+        Assert.True(Main.Enabled)
+        Assert.Equal({"文件添加完毕！"}, Messages)
+    End Sub
+
+    <Fact>
     Public Sub AddsFilesDeletesARowAndMakesAnAviOfTheRest()
         FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), Picture("b.jpg", 640, 480), Picture("c.jpg", 700, 500)}.Select(Function(x) """" & x & """"))
         F("CmdAdd").PerformClick()
@@ -184,6 +195,15 @@ Public Class BriveVoTests
         ' Two pictures of 2 seconds at 320x240 (the preset "320×240").
         Assert.Equal("mjpeg|320|240|2 4.000000", Probe(IO.Path.Combine(Out, "v.avi")))
         Assert.Equal("处理完毕！", Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteWithNoRowSelectedKeepsTheList()
+        FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), Picture("b.jpg", 640, 480)}.Select(Function(x) """" & x & """"))
+        F("CmdAdd").PerformClick()
+        F("DG").ClearSelection()
+        F("CmdDelete").PerformClick()
+        Assert.Equal({"a|jpg|800|600", "b|jpg|640|480"}, Rows())
     End Sub
 
     <Fact>

@@ -141,9 +141,8 @@ Partial Public Class Form1
     Private Sub CmdIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdIn.Click
         FFDG.Description = "指定图片输入..."
         FFDG.ShowNewFolderButton = False
-        FFDG.ShowDialog()
-        ' The dialog result is not checked: on Cancel, LIn gets whatever SelectedPath already
-        ' held, and CmdRead is enabled either way.
+        ' On Cancel the folder shown in LIn stays, as does CmdRead's state.
+        If FFDG.ShowDialog() <> DialogResult.OK Then Exit Sub
         LIn.Text = FFDG.SelectedPath
         CmdRead.Enabled = True
     End Sub
@@ -176,9 +175,8 @@ Partial Public Class Form1
                 DGSave.Filter = "avi|*.avi"
                 DGSave.FileName = "我的视频.avi"
         End Select
-        DGSave.ShowDialog()
-        ' On Cancel, FileName keeps the default name set above, so LOut shows that name with no
-        ' folder.
+        ' On Cancel the file shown in LOut stays.
+        If DGSave.ShowDialog() <> DialogResult.OK Then Exit Sub
         LOut.Text = DGSave.FileName
     End Sub
 End Class

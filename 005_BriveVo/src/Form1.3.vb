@@ -39,12 +39,12 @@ Partial Public Class Form1
                 TemP = InStrRev(temName, ".")
                 Na = Mid(temName, TemP + 1)
                 temName = Strings.Left(temName, TemP - 1)
-                DG.Rows.Add()
                 ' From here to the end of the procedure, errors no longer raise. The checks for
                 ' Err only cover the image load.
                 On Error Resume Next
                 nai = Image.FromFile(FDg.FileNames(f))
                 If Err.Number <> 0 Then GoTo 111
+                DG.Rows.Add()
                 DG.Rows(DG.Rows.Count() - 1).Cells(0).Value = temName
                 DG.Rows(DG.Rows.Count() - 1).Cells(1).Value = Na
                 DG.Rows(DG.Rows.Count() - 1).Cells(2).Value = Pa
@@ -200,10 +200,13 @@ Partial Public Class Form1
             TB.Maximum = 99
         End If
         '结束
-        DG.Rows(0).Selected = True
-        Na = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
+        ' A folder without pictures leaves the list empty: there is no first row to preview.
+        If DG.Rows.Count() <> 0 Then
+            DG.Rows(0).Selected = True
+            Na = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
+        End If
         '图片加载 
-        If Dir(Na) <> "" Then
+        If Na <> "" AndAlso Dir(Na) <> "" Then
             nai = Image.FromFile(Na)
             nai_W = nai.Width
             nai_H = nai.Height

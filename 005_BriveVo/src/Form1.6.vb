@@ -372,6 +372,8 @@ Partial Public Class Form1
     ''' Removes the selected picture row.
     ''' </summary>
     Private Sub CmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDelete.Click
+        ' With rows listed but none selected there is nothing to remove.
+        If DG.Rows.Count <> 0 And DG.SelectedRows.Count = 0 Then Exit Sub
         On Error Resume Next
         Dim I As String = DG.SelectedRows(0).Index
         Dim F As String = DG.SelectedRows(0).Cells(2).Value & DG.SelectedRows(0).Cells(0).Value & "." & DG.SelectedRows(0).Cells(1).Value
@@ -479,7 +481,7 @@ Partial Public Class Form1
 
         FFDG.Description = "指定保存目录..."
         FFDG.ShowNewFolderButton = True
-        FFDG.ShowDialog()
+        If FFDG.ShowDialog() <> DialogResult.OK Then Exit Sub
         LOut.Text = FFDG.SelectedPath
         CmdDo.Enabled = True
     End Sub

@@ -994,8 +994,8 @@ Partial Class Form1
         '
         'DGSave
         '
-        Me.DGSave.DefaultExt = "*.avi"
-        Me.DGSave.Filter = "AVI|*avi"
+        Me.DGSave.DefaultExt = ""
+        Me.DGSave.Filter = "AVI|*.avi"
         Me.DGSave.Title = "保存视频"
         '
         'DGC

@@ -12,7 +12,7 @@ Module 递归读取文件
         Dim i3 As Long
         Dim Row As Long
 
-        i3 = allfile.GetUpperBound(0)
+        i3 = allfile.Length
         Row = Form1.DG.Rows.Count
         If allfile.Length > 0 Then
             ' All files from one GetFiles call share a folder, so the first file's path up to its
@@ -33,6 +33,9 @@ Module 递归读取文件
                 ' Each loaded path is stored followed by vbCr, so one path cannot match a longer
                 ' one, and repeated calls skip files already listed.
                 If InStr(ExistFiles, allfile(gx) & vbCr) = 0 Then
+                    ' A file that cannot be read as a picture is neither listed nor counted.
+                    tt = Image.FromFile(allfile(gx))
+                    If Err.Number <> 0 Then GoTo 111
                     Fi += 1
                     ' Percent of the current folder only: the 3rd of 4 files gives 75.
                     Form1.PB.Value = ((gx + 1) * 100) / (allfile.GetUpperBound(0) + 1)
@@ -48,7 +51,6 @@ Module 递归读取文件
                     tem = Mid(c, n + 1)
                     c = Microsoft.VisualBasic.Left(c, n - 1)
                     DG.Rows.Add()
-                    tt = Image.FromFile(allfile(gx))
                     If MaxHeight < tt.Height Then MaxHeight = tt.Height
                     If MaxWidth < tt.Width Then MaxWidth = tt.Width
                     DG.Rows(DG.Rows.Count - 1).Cells(0).Value = c
@@ -64,6 +66,7 @@ Module 递归读取文件
                     ExistFiles = ExistFiles & allfile(gx) & vbCr
                 End If
             End If
+111:
             Application.DoEvents()
 
         Next gx
