@@ -113,10 +113,11 @@ Partial Public Class Form1
         ' back from there. Each run overwrites it.
         naA = System.Drawing.Image.FromFile(Na)
         Dim bmp As New System.Drawing.Bitmap(naA, P.Width, P.Height)
-        bmp.Save(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+        bmp.Save(AppPath & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+        naA.Dispose() : bmp.Dispose()
         P2.Width = P.Width
         P2.Height = P.Height
-        P2.Load(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg")
+        P2.Load(AppPath & "Jpg.jpg")
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
         '判断是清空
@@ -233,10 +234,11 @@ Partial Public Class Form1
             CmdDo.Enabled = True
             naA = System.Drawing.Image.FromFile(Na)
             bmp = New System.Drawing.Bitmap(naA, P.Width, P.Height)
-            bmp.Save(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp.Save(AppPath & "Jpg.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            naA.Dispose() : bmp.Dispose()
             P2.Width = P.Width
             P2.Height = P.Height
-            P2.Load(IO.Path.GetPathRoot(AppPath) & "Jpg.jpg")
+            P2.Load(AppPath & "Jpg.jpg")
         End If
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight

@@ -769,6 +769,7 @@ Partial Public Class Form1
         ' A resized copy is written to AppPath\Jpg.jpg, replacing the previous one, and loaded
         ' into P2 at the same size as P.
         P1.Save(AppPath + "Jpg.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+        P0.Dispose() : P1.Dispose()
 
         P2.Width = P.Width
         P2.Height = P.Height

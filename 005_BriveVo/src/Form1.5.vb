@@ -42,6 +42,7 @@ Partial Public Class Form1
         ' frame redraw restores from.
         Dest = New Bitmap(SrcBmp, P.Width, P.Height)
         Dest.Save(AppPath & "Jpg.jpg", ImageFormat.Jpeg)  '生成缩略图
+        SrcBmp.Dispose() : Dest.Dispose() '释放资源
         P2.Width = P.Width
         P2.Height = P.Height
         P2.Load(AppPath & "Jpg.jpg")
@@ -134,16 +135,17 @@ Partial Public Class Form1
             Dim g As Graphics
             Dim Dest As Bitmap '暂存图
             Dim MyP As Pen
+            ' The frame drawn by the last move is dropped here, so it is released first.
+            If P.Image IsNot Nothing AndAlso P.Image IsNot P2.Image Then P.Image.Dispose()
             P.Image = P2.Image
             P.Refresh()
             Src = New Bitmap(P.Width, P.Height)
             g = Graphics.FromImage(Src)
             MyP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            Dest = New Bitmap(P.Width, P.Height)
             Dest = P.Image
             '-----定位不超此PictureBox边界-----
-            If e.X < 0 Or e.X > P.Width Or e.Y < 0 Or e.Y > P.Height Then Beep() : Exit Sub
+            If e.X < 0 Or e.X > P.Width Or e.Y < 0 Or e.Y > P.Height Then Beep() : g.Dispose() : MyP.Dispose() : Src.Dispose() : Exit Sub
             '------------选择裁剪区域-------
             If e.X >= StPosX And e.Y >= StPosY Then '左上
                 If OpF.Checked Then '此处为FALSE
@@ -262,6 +264,7 @@ Partial Public Class Form1
             TW.Value = Math.Abs(StPosX - e.X) * ZoomRate
             On Error Resume Next
             TH.Value = Math.Abs(StPosY - e.Y) * ZoomRate
+            g.Dispose() : MyP.Dispose()
             P.Image = Src
         End If
     End Sub

@@ -57,6 +57,7 @@ Module Module1
         g.TranslateTransform(CSng((img.Height * sin_v)), 0)
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
+        g.Dispose()
         Return bmpOut
     End Function
 
@@ -78,6 +79,7 @@ Module Module1
         g.TranslateTransform(CSng((dbHeight)), CSng((img.Height * sin_v)))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
+        g.Dispose()
         Return bmpOut
     End Function
 
@@ -97,6 +99,7 @@ Module Module1
         g.TranslateTransform(CSng((img.Width * cos_v)), CSng((dbHeight)))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
+        g.Dispose()
         Return bmpOut
     End Function
 
@@ -117,6 +120,7 @@ Module Module1
         g.TranslateTransform(CSng((0)), CSng((img.Width * cos_v)))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
+        g.Dispose()
         Return bmpOut
     End Function
 End Module
