@@ -1,7 +1,7 @@
 ' 005 BriveVo through its real form: the program's own default instance (My.Forms.Form1, as it
 ' starts), started unregistered (PicsCut/JpgToAvi = "0"). A timer answers the form's dialogs as a
 ' user would: a message box with its first button, a file dialog with the names the test gives, a
-' folder dialog with Cancel (the form then takes the folder already set in the dialog).
+' folder dialog with OK on the folder already set in it, any other dialog with Cancel.
 Public Class BriveVoTests
     Implements IDisposable
 
@@ -59,6 +59,8 @@ Public Class BriveVoTests
             ElseIf dialog.GetType().Name = "DialogForm" AndAlso TypeOf Member(dialog, "owner") Is FileDialog Then
                 dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) And c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileAnswer
                 dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" Or b.Text = "Save").PerformClick()
+            ElseIf dialog.GetType().Name = "DialogForm" AndAlso TypeOf Member(dialog, "owner") Is FolderBrowserDialog Then
+                dialog.DialogResult = DialogResult.OK
             Else
                 dialog.DialogResult = DialogResult.Cancel
             End If
@@ -152,17 +154,29 @@ Public Class BriveVoTests
         Assert.Equal(New Size(560, 420), F("P").Size)
         CropOnlyInto(200, 150)
         ' A click at (210, 154) of the preview puts the corner at (300, 220) of a.jpg: the crop
-        ' takes a piece of each quarter. b.png is too small for a crop there and gives nothing.
+        ' takes a piece of each quarter. b.png is too small for a crop there: it gives nothing, and
+        ' the run says so.
         ClickPreview(210, 154)
         F("CmdDo").PerformClick()
         Assert.Equal({"a.jpg"}, Outputs())
         Assert.Equal(New Size(200, 150), SizeOf("a.jpg"))
         Assert.Equal("r g b rgb", Shade("a.jpg", 5, 5) & " " & Shade("a.jpg", 195, 5) & " " & Shade("a.jpg", 5, 145) & " " & Shade("a.jpg", 195, 145))
-        Assert.Equal({"文件添加完毕！", "处理完毕！"}, Messages)
+        Assert.Equal({"文件添加完毕！", "处理完毕！"}, {Messages.First(), Messages.Last()})
+        Assert.Equal(3, Messages.Count)
+        Assert.StartsWith("保存失败：" & IO.Path.Combine(Out, "b.jpg"), Messages(1))
         ' Closing asks, then writes HighJPG "", DV "" and JpgToAvi "End".
         Main.Close()
         Assert.Equal("确定返回?", Messages.Last())
         Assert.Equal("End", GetSetting("PicsCut", "Default", "JpgToAvi"))
+    End Sub
+
+    <Fact>
+    Public Sub AFolderWithoutPicturesLeavesTheListEmptyAndTheFormUsable()
+        IO.File.WriteAllText(IO.Path.Combine(Pics, "note.txt"), "not a picture")
+        ReadFolder()
+        Assert.Empty(Rows())
+        Assert.True(Main.Enabled)
+        Assert.Equal({"文件添加完毕！"}, Messages)
     End Sub
 
     <Fact>
@@ -181,6 +195,15 @@ Public Class BriveVoTests
         ' Two pictures of 2 seconds at 320x240 (the preset "320×240").
         Assert.Equal("mjpeg|320|240|2 4.000000", Probe(IO.Path.Combine(Out, "v.avi")))
         Assert.Equal("处理完毕！", Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteWithNoRowSelectedKeepsTheList()
+        FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), Picture("b.jpg", 640, 480)}.Select(Function(x) """" & x & """"))
+        F("CmdAdd").PerformClick()
+        F("DG").ClearSelection()
+        F("CmdDelete").PerformClick()
+        Assert.Equal({"a|jpg|800|600", "b|jpg|640|480"}, Rows())
     End Sub
 
     <Fact>
@@ -209,6 +232,64 @@ Public Class BriveVoTests
         F("TH").Value = 300
         F("CmdDo").PerformClick()
         Assert.Equal("mpeg4|400|300|3 3.000000", Probe(IO.Path.Combine(Out, "v.mp4")))
+    End Sub
+
+    <Fact>
+    Public Sub AVideoThatCannotBeSavedIsReportedAndKeptInTheWorkFolder()
+        Picture("a.jpg", 800, 600)
+        Picture("b.jpg", 800, 600)
+        ReadFolder()
+        F("CmbS").SelectedIndex = 10
+        Dim folder As String = IO.Path.Combine(Out, "videos")
+        IO.Directory.CreateDirectory(folder)
+        FileAnswer = IO.Path.Combine(folder, "v.avi")
+        F("CmdOut").PerformClick()
+        ' The folder chosen for the video is gone (a drive taken out) before the run.
+        IO.Directory.Delete(folder)
+        F("CmdDo").PerformClick()
+        Assert.DoesNotContain("处理完毕！", Messages)
+        Assert.Contains(FileAnswer, Messages.Last())
+        Assert.Equal("mjpeg|320|240|2 2.000000", Probe(IO.Path.Combine(IO.Path.GetPathRoot(BinDir), "JpgToAvi", "Avi.avi")))
+    End Sub
+
+    <Fact>
+    Public Sub AVideoWithAFrameThatCannotBeCutEndsWithoutAVideo()
+        FileAnswer = String.Join(" ", {Picture("a.jpg", 800, 600), Picture("b.jpg", 200, 150)}.Select(Function(x) """" & x & """"))
+        F("CmdAdd").PerformClick()
+        F("CmbS").SelectedIndex = 10
+        FileAnswer = IO.Path.Combine(Out, "v.avi")
+        F("CmdOut").PerformClick()
+        F("CmdDo").PerformClick()
+        ' b.jpg is smaller than 320 x 240: its frame is not saved, so no video is made.
+        Assert.StartsWith("保存失败：", Messages.Last())
+        Assert.DoesNotContain("处理完毕！", Messages)
+        Assert.Empty(Outputs())
+        Assert.True(Main.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub PixelMarginsFollowADragUpAndLeftAndEachEditedMargin()
+        Picture("a.jpg", 800, 600)
+        ReadFolder()
+        F("OPA").Checked = True
+        F("ChCutOnly").Checked = True
+        F("FFDG").SelectedPath = Out
+        F("CmdOutDir").PerformClick()
+        ' The preview is 560 x 420: a drag from (420, 315) up to (140, 105) marks 200 to 600 across
+        ' and 150 to 450 down.
+        For Each act As String In {"OnMouseDown 420 315", "OnMouseMove 140 105", "OnMouseUp 140 105"}
+            Dim a As String() = act.Split(" "c)
+            DoInvoke(F("P"), a(0), New MouseEventArgs(MouseButtons.Left, 1, CInt(a(1)), CInt(a(2)), 0))
+        Next
+        Dim margins As Func(Of String) = Function() String.Join(" ", {"TL", "TT", "TR", "TB", "TW", "TH"}.Select(Function(n) CInt(F(n).Value)))
+        Assert.Equal("200 150 200 150 400 300", margins())
+        F("TL").Value = 100
+        Assert.Equal("100 150 200 150 500 300", margins())
+        F("TR").Value = 100
+        Assert.Equal("100 150 100 150 600 300", margins())
+        F("CmdDo").PerformClick()
+        Assert.Equal(New Size(600, 300), SizeOf("a.jpg"))
+        Assert.Equal("r g b rgb", Shade("a.jpg", 2, 2) & " " & Shade("a.jpg", 597, 2) & " " & Shade("a.jpg", 2, 297) & " " & Shade("a.jpg", 597, 297))
     End Sub
 
     <Fact>
