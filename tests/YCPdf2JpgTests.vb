@@ -55,19 +55,22 @@ Public Class YCPdf2JpgTests
     ''' <summary>Run, closing each message box (a window titled 消息) the helper shows as its close
     ''' button does; boxes is how many were shown.</summary>
     Private Shared Function RunClosingBoxes(ByRef boxes As Integer, ByVal ParamArray fields() As String) As String
-        Dim job As Task(Of String) = Task.Run(Function() Run(fields))
+        Dim job As Task(Of String) = Nothing
         Dim previous As IntPtr = XSetErrorHandler(Runtime.InteropServices.Marshal.GetFunctionPointerForDelegate(PassOver))
         Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
         Dim protocols As IntPtr = XInternAtom(display, "WM_PROTOCOLS", False)
         Dim delete As IntPtr = XInternAtom(display, "WM_DELETE_WINDOW", False)
-        Dim seen As New HashSet(Of IntPtr)
-        Do Until job.Wait(200)
+        ' Boxes already on the display (left by other tests) are not the helper's.
+        Dim seen As New HashSet(Of IntPtr), earlier As New HashSet(Of IntPtr)
+        Do
             Dim root, parent, children, name As IntPtr, count As Integer
             XQueryTree(display, XDefaultRootWindow(display), root, parent, children, count)
             For i As Integer = 0 To count - 1
                 Dim w As IntPtr = Runtime.InteropServices.Marshal.ReadIntPtr(children, i * IntPtr.Size)
                 If XFetchName(display, w, name) <> 0 Then
-                    If Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" Then
+                    If Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" And job Is Nothing Then
+                        earlier.Add(w)
+                    ElseIf Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" And Not earlier.Contains(w) Then
                         seen.Add(w)
                         ' A ClientMessage (33) of format 32: WM_PROTOCOLS, WM_DELETE_WINDOW.
                         Dim message(23) As Long
@@ -79,7 +82,8 @@ Public Class YCPdf2JpgTests
             Next
             If children <> IntPtr.Zero Then XFree(children)
             XFlush(display)
-        Loop
+            If job Is Nothing Then job = Task.Run(Function() Run(fields))
+        Loop Until job.Wait(200)
         XCloseDisplay(display)
         XSetErrorHandler(previous)
         boxes = seen.Count
