@@ -190,6 +190,20 @@ Public Class PicCutTests
     End Sub
 
     <Fact>
+    Public Sub PixelMarginsFromADragUpAndToTheLeft()
+        Picture(IO.Path.Combine(Work, "a.png"), 1120, 840)
+        AddFiles(Work, "a.png")
+        Check("OPA")
+        ' Pressed at 300,250 on the preview (at half size), let go at 100,50.
+        For Each m As Object() In {({"OnMouseDown", 300, 250}), ({"OnMouseMove", 100, 50}), ({"OnMouseUp", 100, 50})}
+            GetType(Control).GetMethod(CStr(m(0)), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of PictureBox)("P"), {New MouseEventArgs(MouseButtons.Left, 1, CInt(m(1)), CInt(m(2)), 0)})
+        Next
+        Assert.Equal({200D, 520D, 100D, 340D}, {N("TL").Value, N("TR").Value, N("TT").Value, N("TB").Value})
+        Check("OPPng")
+        Assert.Equal({200, 100, 400, 400}, Cut(IO.Path.Combine(Crop(), "a.png")))
+    End Sub
+
+    <Fact>
     Public Sub MarginsAreKeptInsideThePictureInEachMode()
         Picture(IO.Path.Combine(Work, "a.png"), 800, 600)
         AddFiles(Work, "a.png")

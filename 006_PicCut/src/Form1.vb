@@ -786,7 +786,7 @@ Public Class Form1
                     TL.Value = (e.X) * ZoomRate
                     TT.Value = (e.Y) * ZoomRate
                     TR.Value = (P.Width - StPosX) * ZoomRate
-                    TB.Value = (P.Height - e.Y) * ZoomRate
+                    TB.Value = (P.Height - StPosY) * ZoomRate
                 End If
             End If
             On Error Resume Next
