@@ -267,6 +267,9 @@ Public Class PicCutTests
             Assert.Equal(Imaging.ImageFormat.Bmp.Guid, b.RawFormat.Guid)
         End Using
         Assert.Equal(2, IO.Directory.GetFiles(Work, "*.*").Count(Function(p) Not p.EndsWith("Jpg.jpg")))
+        ' The next run into a folder writes the chosen type again, not the last file's.
+        Ctl(Of CheckBox)("ChOverwrite").Checked = False
+        Assert.Equal({"a.gif", "b.gif"}, IO.Directory.GetFiles(Crop()).Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(name) name))
     End Sub
 
     <Fact>

@@ -347,6 +347,8 @@ Public Class Form1
         If DG.Rows.Count And ((LOut.Text <> "" And ChOverwrite.Checked = False) Or ChOverwrite.Checked = True) Then
             Dim FileExt As String = ""
             Dim I As Long
+            ' Overwriting sets SaveType from each file's extension; the chosen type comes back after the batch.
+            Dim ChosenType As Long = SaveType
             If ChMan.Checked Then
                 ' In manual mode every control that could change the list or the paths is
                 ' disabled, because the loop above yields to the UI while it waits on each image.
@@ -509,6 +511,7 @@ Public Class Form1
                 ' are written per run.
                 If VLD = False And I >= 49 Then Exit For
             Next
+            SaveType = ChosenType
             MsgBox("处理完毕！", MsgBoxStyle.Information, "消息")
             On Error Resume Next
             DG.Rows(0).Selected = True
