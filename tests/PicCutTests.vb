@@ -204,6 +204,16 @@ Public Class PicCutTests
     End Sub
 
     <Fact>
+    Public Sub AFolderWithoutPicturesLeavesAnEmptyListAndTheWindowReady()
+        Dim empty As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(empty, "notes.txt"), "no picture")
+        ReadFolder(empty)
+        Assert.Equal(0, Grid().Rows.Count)
+        Assert.True(F.Enabled)
+        Assert.False(Btn("CmdDo").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub MarginsAreKeptInsideThePictureInEachMode()
         Picture(IO.Path.Combine(Work, "a.png"), 800, 600)
         AddFiles(Work, "a.png")

@@ -295,37 +295,40 @@ Public Class Form1
             TT.Maximum = 99
             TB.Maximum = 99
         End If
-        DG.Rows(0).Selected = True
-        Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
-        If Dir(FN) <> "" Then
-            Dim MyDir As Image, MyImg As Image
-            Dim PicX As Long, PicY As Long
-            MyDir = Image.FromFile(FN)
-            PicX = MyDir.Width
-            PicY = MyDir.Height
-            MyDir.Dispose()
-            MyDir = Nothing
-            Dim PicXs As Long = PicX, PicYs As Long = PicY
-            Dim LL As Double = PicX / PicY
-            If PicXs > 560 Then
-                PicXs = 560
-                PicYs = CLng(PicXs / LL)
+        ' An empty list (a folder with no pictures) has no first row to preview.
+        If DG.Rows.Count <> 0 Then
+            DG.Rows(0).Selected = True
+            Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
+            If Dir(FN) <> "" Then
+                Dim MyDir As Image, MyImg As Image
+                Dim PicX As Long, PicY As Long
+                MyDir = Image.FromFile(FN)
+                PicX = MyDir.Width
+                PicY = MyDir.Height
+                MyDir.Dispose()
+                MyDir = Nothing
+                Dim PicXs As Long = PicX, PicYs As Long = PicY
+                Dim LL As Double = PicX / PicY
+                If PicXs > 560 Then
+                    PicXs = 560
+                    PicYs = CLng(PicXs / LL)
+                End If
+                If PicYs > 511 Then
+                    PicYs = 511
+                    PicXs = CLng(PicYs * LL)
+                End If
+                ZoomRate = PicX / PicXs
+                P.Width = PicXs
+                P.Height = PicYs
+                P.Load(FN)
+                CmdDo.Enabled = True
+                MyImg = Image.FromFile(FN)
+                Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
+                Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
+                P2.Width = P.Width
+                P2.Height = P.Height
+                P2.Load(AppPath & "Jpg.jpg")
             End If
-            If PicYs > 511 Then
-                PicYs = 511
-                PicXs = CLng(PicYs * LL)
-            End If
-            ZoomRate = PicX / PicXs
-            P.Width = PicXs
-            P.Height = PicYs
-            P.Load(FN)
-            CmdDo.Enabled = True
-            MyImg = Image.FromFile(FN)
-            Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
-            Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
-            P2.Width = P.Width
-            P2.Height = P.Height
-            P2.Load(AppPath & "Jpg.jpg")
         End If
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
