@@ -214,6 +214,26 @@ Public Class PicCutTests
     End Sub
 
     <Fact>
+    Public Sub ACancelledFolderDialogKeepsTheFolderShown()
+        Answer = "Cancel"
+        Btn("CmdIn").PerformClick()
+        Btn("CmdRead").PerformClick()
+        Assert.True(F.Enabled)
+        Dim pics As String = IO.Path.Combine(Work, "pics")
+        Picture(IO.Path.Combine(pics, "a.jpg"), 200, 100, Imaging.ImageFormat.Jpeg)
+        Answer = "OK"
+        ReadFolder(pics)
+        Answer = "Cancel"
+        Btn("CmdOut").PerformClick()
+        Answer = "OK"
+        Btn("CmdDo").PerformClick()
+        ' No output folder was chosen: the crop is not written over the picture in its own folder.
+        Using b As New Bitmap(IO.Path.Combine(pics, "a.jpg"))
+            Assert.Equal(New Size(200, 100), b.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MarginsAreKeptInsideThePictureInEachMode()
         Picture(IO.Path.Combine(Work, "a.png"), 800, 600)
         AddFiles(Work, "a.png")

@@ -131,14 +131,14 @@ Public Class Form1
 
     Private Sub CmdIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdIn.Click
         FFDG.ShowNewFolderButton = False
-        FFDG.ShowDialog()
+        If FFDG.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         LIn.Text = FFDG.SelectedPath
         CmdRead.Enabled = True
     End Sub
 
     Private Sub CmdOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOut.Click
         FFDG.ShowNewFolderButton = True
-        FFDG.ShowDialog()
+        If FFDG.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         LOut.Text = FFDG.SelectedPath
     End Sub
 
