@@ -236,6 +236,7 @@ Public Class Form1
         ' P2 is hidden and keeps an unmarked copy at the preview size. Each redraw starts from
         ' P2.Image, so the previous red rectangle is wiped.
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
+        dImg.Dispose()
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
@@ -324,6 +325,7 @@ Public Class Form1
                 CmdDo.Enabled = True
                 MyImg = Image.FromFile(FN)
                 Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
+                MyImg.Dispose()
                 Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
                 P2.Width = P.Width
                 P2.Height = P.Height
@@ -378,7 +380,8 @@ Public Class Form1
                 DG.Rows(I - 1).Selected = False
                 DG.Rows(I).Selected = True
                 Dim InFN0 As String = DG.Rows(I).Cells(2).Value & DG.Rows(I).Cells(0).Value & "." & DG.Rows(I).Cells(1).Value
-                Dim Pic As New Bitmap(InFN0)
+                ' The picture is read from memory, so its file stays free to be overwritten below.
+                Dim Pic As New Bitmap(New MemoryStream(IO.File.ReadAllBytes(InFN0)))
                 Dim PicX As Long, PicY As Long
                 PicX = Pic.Width
                 PicY = Pic.Height
@@ -568,6 +571,7 @@ Public Class Form1
         P.Load(f)
         Dim dImg As Image = Image.FromFile(f)
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
+        dImg.Dispose()
         ' Manual mode reloads the preview for each image, so ZoomRate and the rectangle follow
         ' that image's size.
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
@@ -602,6 +606,7 @@ Public Class Form1
         P.Load(FN)
         MyImg = Image.FromFile(FN)
         Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
+        MyImg.Dispose()
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
