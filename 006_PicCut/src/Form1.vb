@@ -582,6 +582,8 @@ Public Class Form1
     End Sub
 
     Private Sub DG_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        ' A header has no row (index -1) and no picture to show.
+        If e.RowIndex < 0 Then Exit Sub
         Dim FN As String = DG.Rows(e.RowIndex).Cells(2).Value & DG.Rows(e.RowIndex).Cells(0).Value & "." & DG.Rows(e.RowIndex).Cells(1).Value
         Dim MyDir As Image, MyImg As Image
         Dim PicX As Long, PicY As Long
