@@ -677,17 +677,21 @@ Public Class Form1
         If e.Button = Windows.Forms.MouseButtons.Left And DG.Rows.Count And OpF.Checked = False Then
             RW = TW.Value
             RH = TH.Value
+            ' The last move's drawing is let go once the unmarked copy replaces it.
+            Dim bmp0 As Image = P.Image
             P.Image = P2.Image
+            If bmp0 IsNot P2.Image And bmp0 IsNot Nothing Then bmp0.Dispose()
             P.Refresh()
             Dim bmp As New Bitmap(P.Width, P.Height)
             Dim g As Graphics = Graphics.FromImage(bmp)
             Dim mypen As New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            Dim bmp1 As New Bitmap(P.Width, P.Height)
+            Dim bmp1 As Bitmap
             bmp1 = P.Image
             ' Moves outside the preview are ignored with a beep, and no margin is changed.
             If e.X < 0 Or e.X > P.Width Or e.Y < 0 Or e.Y > P.Height Then
                 Beep()
+                g.Dispose() : mypen.Dispose() : bmp.Dispose()
                 Exit Sub
             End If
             ' The four branches cover the four directions the drag can take from the start point.
@@ -808,6 +812,7 @@ Public Class Form1
             TW.Value = Math.Abs(StPosX - e.X) * ZoomRate
             On Error Resume Next
             TH.Value = Math.Abs(StPosY - e.Y) * ZoomRate
+            g.Dispose() : mypen.Dispose()
             P.Image = bmp
         End If
     End Sub
