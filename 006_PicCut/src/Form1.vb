@@ -820,7 +820,7 @@ Public Class Form1
     Private Sub OpF_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpF.CheckedChanged
         FrmS.Text = "裁剪参数(单位像素):"
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         On Error Resume Next
         TW.Value = 1920
         On Error Resume Next
@@ -835,7 +835,7 @@ Public Class Form1
         On Error Resume Next
         TL_ValueChanged(sender, e)
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         TW.Enabled = True
         TH.Enabled = True
     End Sub
