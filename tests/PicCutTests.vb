@@ -190,6 +190,50 @@ Public Class PicCutTests
     End Sub
 
     <Fact>
+    Public Sub PixelMarginsFromADragUpAndToTheLeft()
+        Picture(IO.Path.Combine(Work, "a.png"), 1120, 840)
+        AddFiles(Work, "a.png")
+        Check("OPA")
+        ' Pressed at 300,250 on the preview (at half size), let go at 100,50.
+        For Each m As Object() In {({"OnMouseDown", 300, 250}), ({"OnMouseMove", 100, 50}), ({"OnMouseUp", 100, 50})}
+            GetType(Control).GetMethod(CStr(m(0)), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of PictureBox)("P"), {New MouseEventArgs(MouseButtons.Left, 1, CInt(m(1)), CInt(m(2)), 0)})
+        Next
+        Assert.Equal({200D, 520D, 100D, 340D}, {N("TL").Value, N("TR").Value, N("TT").Value, N("TB").Value})
+        Check("OPPng")
+        Assert.Equal({200, 100, 400, 400}, Cut(IO.Path.Combine(Crop(), "a.png")))
+    End Sub
+
+    <Fact>
+    Public Sub AFolderWithoutPicturesLeavesAnEmptyListAndTheWindowReady()
+        Dim empty As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(empty, "notes.txt"), "no picture")
+        ReadFolder(empty)
+        Assert.Equal(0, Grid().Rows.Count)
+        Assert.True(F.Enabled)
+        Assert.False(Btn("CmdDo").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ACancelledFolderDialogKeepsTheFolderShown()
+        Answer = "Cancel"
+        Btn("CmdIn").PerformClick()
+        Btn("CmdRead").PerformClick()
+        Assert.True(F.Enabled)
+        Dim pics As String = IO.Path.Combine(Work, "pics")
+        Picture(IO.Path.Combine(pics, "a.jpg"), 200, 100, Imaging.ImageFormat.Jpeg)
+        Answer = "OK"
+        ReadFolder(pics)
+        Answer = "Cancel"
+        Btn("CmdOut").PerformClick()
+        Answer = "OK"
+        Btn("CmdDo").PerformClick()
+        ' No output folder was chosen: the crop is not written over the picture in its own folder.
+        Using b As New Bitmap(IO.Path.Combine(pics, "a.jpg"))
+            Assert.Equal(New Size(200, 100), b.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MarginsAreKeptInsideThePictureInEachMode()
         Picture(IO.Path.Combine(Work, "a.png"), 800, 600)
         AddFiles(Work, "a.png")
@@ -253,6 +297,9 @@ Public Class PicCutTests
             Assert.Equal(Imaging.ImageFormat.Bmp.Guid, b.RawFormat.Guid)
         End Using
         Assert.Equal(2, IO.Directory.GetFiles(Work, "*.*").Count(Function(p) Not p.EndsWith("Jpg.jpg")))
+        ' The next run into a folder writes the chosen type again, not the last file's.
+        Ctl(Of CheckBox)("ChOverwrite").Checked = False
+        Assert.Equal({"a.gif", "b.gif"}, IO.Directory.GetFiles(Crop()).Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(name) name))
     End Sub
 
     <Fact>

@@ -131,14 +131,14 @@ Public Class Form1
 
     Private Sub CmdIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdIn.Click
         FFDG.ShowNewFolderButton = False
-        FFDG.ShowDialog()
+        If FFDG.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         LIn.Text = FFDG.SelectedPath
         CmdRead.Enabled = True
     End Sub
 
     Private Sub CmdOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOut.Click
         FFDG.ShowNewFolderButton = True
-        FFDG.ShowDialog()
+        If FFDG.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         LOut.Text = FFDG.SelectedPath
     End Sub
 
@@ -236,6 +236,7 @@ Public Class Form1
         ' P2 is hidden and keeps an unmarked copy at the preview size. Each redraw starts from
         ' P2.Image, so the previous red rectangle is wiped.
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
+        dImg.Dispose()
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
@@ -295,37 +296,41 @@ Public Class Form1
             TT.Maximum = 99
             TB.Maximum = 99
         End If
-        DG.Rows(0).Selected = True
-        Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
-        If Dir(FN) <> "" Then
-            Dim MyDir As Image, MyImg As Image
-            Dim PicX As Long, PicY As Long
-            MyDir = Image.FromFile(FN)
-            PicX = MyDir.Width
-            PicY = MyDir.Height
-            MyDir.Dispose()
-            MyDir = Nothing
-            Dim PicXs As Long = PicX, PicYs As Long = PicY
-            Dim LL As Double = PicX / PicY
-            If PicXs > 560 Then
-                PicXs = 560
-                PicYs = CLng(PicXs / LL)
+        ' An empty list (a folder with no pictures) has no first row to preview.
+        If DG.Rows.Count <> 0 Then
+            DG.Rows(0).Selected = True
+            Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
+            If Dir(FN) <> "" Then
+                Dim MyDir As Image, MyImg As Image
+                Dim PicX As Long, PicY As Long
+                MyDir = Image.FromFile(FN)
+                PicX = MyDir.Width
+                PicY = MyDir.Height
+                MyDir.Dispose()
+                MyDir = Nothing
+                Dim PicXs As Long = PicX, PicYs As Long = PicY
+                Dim LL As Double = PicX / PicY
+                If PicXs > 560 Then
+                    PicXs = 560
+                    PicYs = CLng(PicXs / LL)
+                End If
+                If PicYs > 511 Then
+                    PicYs = 511
+                    PicXs = CLng(PicYs * LL)
+                End If
+                ZoomRate = PicX / PicXs
+                P.Width = PicXs
+                P.Height = PicYs
+                P.Load(FN)
+                CmdDo.Enabled = True
+                MyImg = Image.FromFile(FN)
+                Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
+                MyImg.Dispose()
+                Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
+                P2.Width = P.Width
+                P2.Height = P.Height
+                P2.Load(AppPath & "Jpg.jpg")
             End If
-            If PicYs > 511 Then
-                PicYs = 511
-                PicXs = CLng(PicYs * LL)
-            End If
-            ZoomRate = PicX / PicXs
-            P.Width = PicXs
-            P.Height = PicYs
-            P.Load(FN)
-            CmdDo.Enabled = True
-            MyImg = Image.FromFile(FN)
-            Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
-            Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
-            P2.Width = P.Width
-            P2.Height = P.Height
-            P2.Load(AppPath & "Jpg.jpg")
         End If
         SBWV.Text = MaxWidth
         SBHV.Text = MaxHeight
@@ -347,6 +352,8 @@ Public Class Form1
         If DG.Rows.Count And ((LOut.Text <> "" And ChOverwrite.Checked = False) Or ChOverwrite.Checked = True) Then
             Dim FileExt As String = ""
             Dim I As Long
+            ' Overwriting sets SaveType from each file's extension; the chosen type comes back after the batch.
+            Dim ChosenType As Long = SaveType
             If ChMan.Checked Then
                 ' In manual mode every control that could change the list or the paths is
                 ' disabled, because the loop above yields to the UI while it waits on each image.
@@ -373,7 +380,8 @@ Public Class Form1
                 DG.Rows(I - 1).Selected = False
                 DG.Rows(I).Selected = True
                 Dim InFN0 As String = DG.Rows(I).Cells(2).Value & DG.Rows(I).Cells(0).Value & "." & DG.Rows(I).Cells(1).Value
-                Dim Pic As New Bitmap(InFN0)
+                ' The picture is read from memory, so its file stays free to be overwritten below.
+                Dim Pic As New Bitmap(New MemoryStream(IO.File.ReadAllBytes(InFN0)))
                 Dim PicX As Long, PicY As Long
                 PicX = Pic.Width
                 PicY = Pic.Height
@@ -509,6 +517,7 @@ Public Class Form1
                 ' are written per run.
                 If VLD = False And I >= 49 Then Exit For
             Next
+            SaveType = ChosenType
             MsgBox("处理完毕！", MsgBoxStyle.Information, "消息")
             On Error Resume Next
             DG.Rows(0).Selected = True
@@ -562,6 +571,7 @@ Public Class Form1
         P.Load(f)
         Dim dImg As Image = Image.FromFile(f)
         Dim Thumb As New Bitmap(dImg, P.Width, P.Height)
+        dImg.Dispose()
         ' Manual mode reloads the preview for each image, so ZoomRate and the rectangle follow
         ' that image's size.
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
@@ -572,6 +582,8 @@ Public Class Form1
     End Sub
 
     Private Sub DG_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        ' A header has no row (index -1) and no picture to show.
+        If e.RowIndex < 0 Then Exit Sub
         Dim FN As String = DG.Rows(e.RowIndex).Cells(2).Value & DG.Rows(e.RowIndex).Cells(0).Value & "." & DG.Rows(e.RowIndex).Cells(1).Value
         Dim MyDir As Image, MyImg As Image
         Dim PicX As Long, PicY As Long
@@ -596,6 +608,7 @@ Public Class Form1
         P.Load(FN)
         MyImg = Image.FromFile(FN)
         Dim Thumb As New Bitmap(MyImg, P.Width, P.Height)
+        MyImg.Dispose()
         Thumb.Save(AppPath & "Jpg.jpg", Imaging.ImageFormat.Jpeg)
         P2.Width = P.Width
         P2.Height = P.Height
@@ -664,17 +677,21 @@ Public Class Form1
         If e.Button = Windows.Forms.MouseButtons.Left And DG.Rows.Count And OpF.Checked = False Then
             RW = TW.Value
             RH = TH.Value
+            ' The last move's drawing is let go once the unmarked copy replaces it.
+            Dim bmp0 As Image = P.Image
             P.Image = P2.Image
+            If bmp0 IsNot P2.Image And bmp0 IsNot Nothing Then bmp0.Dispose()
             P.Refresh()
             Dim bmp As New Bitmap(P.Width, P.Height)
             Dim g As Graphics = Graphics.FromImage(bmp)
             Dim mypen As New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            Dim bmp1 As New Bitmap(P.Width, P.Height)
+            Dim bmp1 As Bitmap
             bmp1 = P.Image
             ' Moves outside the preview are ignored with a beep, and no margin is changed.
             If e.X < 0 Or e.X > P.Width Or e.Y < 0 Or e.Y > P.Height Then
                 Beep()
+                g.Dispose() : mypen.Dispose() : bmp.Dispose()
                 Exit Sub
             End If
             ' The four branches cover the four directions the drag can take from the start point.
@@ -786,7 +803,7 @@ Public Class Form1
                     TL.Value = (e.X) * ZoomRate
                     TT.Value = (e.Y) * ZoomRate
                     TR.Value = (P.Width - StPosX) * ZoomRate
-                    TB.Value = (P.Height - e.Y) * ZoomRate
+                    TB.Value = (P.Height - StPosY) * ZoomRate
                 End If
             End If
             On Error Resume Next
@@ -795,6 +812,7 @@ Public Class Form1
             TW.Value = Math.Abs(StPosX - e.X) * ZoomRate
             On Error Resume Next
             TH.Value = Math.Abs(StPosY - e.Y) * ZoomRate
+            g.Dispose() : mypen.Dispose()
             P.Image = bmp
         End If
     End Sub
@@ -802,7 +820,7 @@ Public Class Form1
     Private Sub OpF_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpF.CheckedChanged
         FrmS.Text = "裁剪参数(单位像素):"
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         On Error Resume Next
         TW.Value = 1920
         On Error Resume Next
@@ -817,7 +835,7 @@ Public Class Form1
         On Error Resume Next
         TL_ValueChanged(sender, e)
         TW.Maximum = MaxWidth
-        TH.Maximum = MaxWidth
+        TH.Maximum = MaxHeight
         TW.Enabled = True
         TH.Enabled = True
     End Sub
