@@ -68,9 +68,10 @@ Public Class YCPdf2JpgTests
             For i As Integer = 0 To count - 1
                 Dim w As IntPtr = Runtime.InteropServices.Marshal.ReadIntPtr(children, i * IntPtr.Size)
                 If XFetchName(display, w, name) <> 0 Then
-                    If Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" And job Is Nothing Then
+                    If Runtime.InteropServices.Marshal.PtrToStringAnsi(name) <> "消息" Then
+                    ElseIf job Is Nothing Then
                         earlier.Add(w)
-                    ElseIf Runtime.InteropServices.Marshal.PtrToStringAnsi(name) = "消息" And Not earlier.Contains(w) Then
+                    ElseIf Not earlier.Contains(w) Then
                         seen.Add(w)
                         ' A ClientMessage (33) of format 32: WM_PROTOCOLS, WM_DELETE_WINDOW.
                         Dim message(23) As Long

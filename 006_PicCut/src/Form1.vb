@@ -677,10 +677,9 @@ Public Class Form1
         If e.Button = Windows.Forms.MouseButtons.Left And DG.Rows.Count And OpF.Checked = False Then
             RW = TW.Value
             RH = TH.Value
-            ' The last move's drawing is let go once the unmarked copy replaces it.
-            Dim bmp0 As Image = P.Image
+            ' The drawing of the last move is dropped here, so it is released first.
+            If P.Image IsNot Nothing AndAlso P.Image IsNot P2.Image Then P.Image.Dispose()
             P.Image = P2.Image
-            If bmp0 IsNot P2.Image And bmp0 IsNot Nothing Then bmp0.Dispose()
             P.Refresh()
             Dim bmp As New Bitmap(P.Width, P.Height)
             Dim g As Graphics = Graphics.FromImage(bmp)
