@@ -4,19 +4,19 @@ Partial Class Form1
     ''' 固定代号表示UTF-8格式
     ''' </summary>
     ''' <remarks></remarks>
-    Private Const aCode As String = "UTF-8"
+    Private Const Utf8Code As String = "UTF-8"
 
     ''' <summary>
     ''' 固定代号表示GB2312格式
     ''' </summary>
     ''' <remarks></remarks>
-    Private Const BCode As String = "GB2312"
-    Function ReadFile(ByVal FileUrlSrc As String, ByVal aCode As String) As String
+    Private Const Gb2312Code As String = "GB2312"
+    Function ReadFile(ByVal FileUrlSrc As String, ByVal Charset As String) As String
 
         Dim aFileStream As Object = CreateObject("Adodb.Stream")
         aFileStream.type = 2 'adTypeText
         aFileStream.Mode = 3 'adModeReadWrite
-        aFileStream.Charset = aCode
+        aFileStream.Charset = Charset
         aFileStream.Open
         aFileStream.LoadFromFile(FileUrlSrc)
 
@@ -35,19 +35,16 @@ Partial Class Form1
         Dim iTotalLine As Integer
         Dim s As String = ""
         Dim xList() As String
-        Dim ii As Long
         Dim lDelay As Long
         Dim lRepeat As Integer
         Dim sTmpoutput As String
         Dim fRate As Single
         Dim iQM As Integer = 98
-        Dim ii64 As Long
         Dim iWidthOut As Integer = 0, iHeightOut As Integer = 0
         Dim bOut As Boolean
-        Dim e2 As Gif.Components.AnimatedGifEncoder
+        Dim oGifEncoder As Gif.Components.AnimatedGifEncoder
         Dim xTmp() As String
         Dim comms As String
-        Dim iPicsCount As Integer
         Dim oPic As Image
 
         comms = Command()
@@ -60,18 +57,9 @@ Partial Class Form1
         ' path.
         xTmp = Split(Command(), vbTab)
 
-        sTmpoutput = xTmp(0)
-       
-        s = ReadFile(sTmpoutput, BCode)
+        s = ReadFile(xTmp(0), Gb2312Code)
        
         xList = Split(s, vbNewLine)
-
-        ii = 1
-
-        '获取第几个到第几个图片数量
-        iPicsCount = xList.Length
-
-        ii64 = iPicsCount
 
         lDelay = CLng(xTmp(1))
         lRepeat = CInt(xTmp(2))   '重复次数
@@ -83,22 +71,22 @@ Partial Class Form1
 
 
         '创建GIF编码器
-        e2 = New Gif.Components.AnimatedGifEncoder
+        oGifEncoder = New Gif.Components.AnimatedGifEncoder
 
-        e2.Start(sTmpoutput)
+        oGifEncoder.Start(sTmpoutput)
 
-        e2.SetDelay(lDelay)       '设置帧延迟
-        e2.SetRepeat(lRepeat)
+        oGifEncoder.SetDelay(lDelay)       '设置帧延迟
+        oGifEncoder.SetRepeat(lRepeat)
         If fRate > 0 Then
             ' A positive rate replaces the delay set above.
-            e2.SetFrameRate(fRate)
+            oGifEncoder.SetFrameRate(fRate)
         End If
 
-        e2.SetQuality(iQM)
+        oGifEncoder.SetQuality(iQM)
 
         ' A zero in either dimension keeps the encoder's own size.
         If (iWidthOut * iHeightOut) > 0 Then
-            e2.SetSize(iWidthOut, iHeightOut)   '设置分辨率
+            oGifEncoder.SetSize(iWidthOut, iHeightOut)   '设置分辨率
         End If
 
         iCurrentLine = 0
@@ -115,21 +103,21 @@ Partial Class Form1
             ' frame that fails to load or add does.
             On Error Resume Next
             oPic = Image.FromFile(xList(iCurrentLine))
-            e2.AddFrame(oPic)
+            oGifEncoder.AddFrame(oPic)
             oPic.Dispose()
 
             If Err.Number <> 0 Then
                 Exit Do
             End If
 
-            Math.Max(Threading.Interlocked.Increment(iCurrentLine), iCurrentLine - 1)
+            iCurrentLine = iCurrentLine + 1
 
         Loop
         Dim SE As MsgBoxResult
         Do
             ' Clears Err before each retry.
             On Error Resume Next
-            e2.Finish()
+            oGifEncoder.Finish()
             ' Error 61 is disk full; success or any other error ends the retry loop.
             If Err.Number = 61 Then
                 If Not bOut Then
