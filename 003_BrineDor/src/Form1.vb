@@ -10,11 +10,11 @@ Public Class Form1
     ''' field 0 are rewritten. With UBound above 4, fields 1 to 5 go into tags 40091 to 40095 of
     ''' field 0.
     ''' </summary>
-    Private Sub Form2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim tmpPath As String
-        Dim tmpLong, Folder_at1, Folder_at2 As Long
-        Dim MyPic_at1, MyPic_at2 As System.Drawing.Image
+        Dim tmpLong, LastField, TagId As Long
+        Dim MyTargetPic, MyPic As System.Drawing.Image
         Dim TmpApp_Name, TmpExifTitle, TmpProdName As String
         Dim TmpTiff, TmpisChangeTitle, TmpBackExif, TmpMark As Boolean
         Dim BeChangePropertyItem, newItem2 As System.Drawing.Imaging.PropertyItem
@@ -52,15 +52,15 @@ Public Class Form1
             fullStr = Split(TmpValue, "|")
             TmpValue = fullStr(0)
             TmpExifTitle = fullStr(1)
-            ' Folder_at1 is the highest field index, so "a.jpg|b.jpg" gives 1 and a seven-field
+            ' LastField is the highest field index, so "a.jpg|b.jpg" gives 1 and a seven-field
             ' job gives 6.
-            Folder_at1 = UBound(fullStr)
+            LastField = UBound(fullStr)
             ' On Error Resume Next stays active for the rest of the method, so a failing step,
             ' including a save or copy, is passed over without notice.
             On Error Resume Next
-            If Not (fullStr(2) Is Nothing) And fullStr(2) <> "" And Folder_at1 < 4 Then
+            If Not (fullStr(2) Is Nothing) And fullStr(2) <> "" And LastField < 4 Then
                 TmpProdName = fullStr(2)
-            ElseIf Folder_at1 >= 6 Then
+            ElseIf LastField >= 6 Then
                 TmpProdName = fullStr(6)
                 ' Lowercased last five characters: "x.TIFF" gives ".tiff" and "x.tif" gives
                 ' "x.tif", and both contain ".tif". TIFF output is only chosen for jobs with seven
@@ -71,52 +71,52 @@ Public Class Form1
                 End If
             End If
 
-            If (Dir(TmpValue) <> "") And (Dir(TmpExifTitle) <> "") And Folder_at1 < 3 Then
+            If (Dir(TmpValue) <> "") And (Dir(TmpExifTitle) <> "") And LastField < 3 Then
                 ' Image.FromFile keeps both files open until Dispose. That is why the result goes
                 ' to a temp file first and the copy waits until both images are disposed.
-                MyPic_at2 = GdiPlus.FromFile(TmpValue)
-                MyPic_at1 = GdiPlus.FromFile(TmpExifTitle)
+                MyPic = GdiPlus.FromFile(TmpValue)
+                MyTargetPic = GdiPlus.FromFile(TmpExifTitle)
                 ' A changed PropertyItem has no effect until it is passed to SetPropertyItem.
-                For Each BeChangePropertyItem In MyPic_at2.PropertyItems
-                    Folder_at2 = BeChangePropertyItem.Id
+                For Each BeChangePropertyItem In MyPic.PropertyItems
+                    TagId = BeChangePropertyItem.Id
                     ' Tags 282 and 283 are X and Y resolution. Skipping them lets the target keep
                     ' its own.
-                    If Folder_at2 <> 282 And Folder_at2 <> 283 Then
-                        If Folder_at2 = 20530 Or Folder_at2 = 305 Then
+                    If TagId <> 282 And TagId <> 283 Then
+                        If TagId = 20530 Or TagId = 305 Then
                             ' Only Len and Value change, so the item keeps its original Type.
                             TmpArray = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TmpProdName)
                             BeChangePropertyItem.Len = TmpArray.Length
                             BeChangePropertyItem.Value = TmpArray
                             TmpisChangeTitle = True
                         End If
-                        MyPic_at1.SetPropertyItem(BeChangePropertyItem)
+                        MyTargetPic.SetPropertyItem(BeChangePropertyItem)
                     End If
                 Next
                 ' The first existing item is borrowed as a template and retargeted to tag 305. If
                 ' the image has no items, no title is added.
                 If Not TmpisChangeTitle Then
-                    For Each newItem2 In MyPic_at1.PropertyItems
+                    For Each newItem2 In MyTargetPic.PropertyItems
                         TmpArray = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TmpProdName)
                         newItem2.Id = 305 ' 新的标题
                         newItem2.Type = 2 ' 类型ASCII
                         newItem2.Len = TmpArray.Length
                         newItem2.Value = TmpArray
-                        MyPic_at1.SetPropertyItem(newItem2)
+                        MyTargetPic.SetPropertyItem(newItem2)
                         Exit For
                     Next
                 End If
                 ' This branch always encodes JPEG, whatever extension the target has. The Tmp.jpg
                 ' of an earlier job goes first, so a failed save leaves nothing to copy.
                 IO.File.Delete(tmpPath & "\Tmp.jpg")
-                GdiPlus.Save(MyPic_at1, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
-                MyPic_at2.Dispose()
-                MyPic_at1.Dispose()
-                MyPic_at1 = Nothing
+                GdiPlus.Save(MyTargetPic, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+                MyPic.Dispose()
+                MyTargetPic.Dispose()
+                MyTargetPic = Nothing
                 On Error Resume Next
                 ' Overwrites field 1, the photo that received the metadata.
                 FileCopy(tmpPath & "\Tmp.jpg", TmpExifTitle)
             ElseIf Dir(TmpValue) <> "" Then
-                If Folder_at1 < 2 Then
+                If LastField < 2 Then
                     ' Only the part before the first space has colons turned into dashes, so
                     ' "yyyy:MM:dd HH:mm:ss" becomes "yyyy-MM-dd HH:mm:ss". With no space, InStr
                     ' gives 0 and the string is tested unchanged.
@@ -125,18 +125,16 @@ Public Class Form1
                 End If
                 ' ModifyDay is set only when UBound is below 2, so jobs with UBound 2 to 4
                 ' reaching here end in Beep.
-                If IsDate(ModifyDay) Or Folder_at1 > 4 Then
-                    MyPic_at2 = GdiPlus.FromFile(TmpValue)
-                    For Each BeChangePropertyItem In MyPic_at2.PropertyItems
-                        Folder_at2 = BeChangePropertyItem.Id
+                If IsDate(ModifyDay) Or LastField > 4 Then
+                    MyPic = GdiPlus.FromFile(TmpValue)
+                    For Each BeChangePropertyItem In MyPic.PropertyItems
+                        TagId = BeChangePropertyItem.Id
                         ' exif日期
-                        If (Folder_at2 = 36867 Or Folder_at2 = 306 Or Folder_at2 = 36868 Or Folder_at2 = 36867) And Folder_at1 < 3 Then
-                            Dim MyString As String
+                        If (TagId = 36867 Or TagId = 306 Or TagId = 36868 Or TagId = 36867) And LastField < 3 Then
                             Dim EncodType As New System.Text.ASCIIEncoding
-                            MyString = TmpExifTitle
-                            TmpArray = EncodType.GetBytes(MyString)
+                            TmpArray = EncodType.GetBytes(TmpExifTitle)
                             BeChangePropertyItem.Value = TmpArray
-                            GdiPlus.SetPropertyItem(MyPic_at2, BeChangePropertyItem)
+                            GdiPlus.SetPropertyItem(MyPic, BeChangePropertyItem)
                             ' The flags are tested in reverse so each date tag hit advances the
                             ' chain by one step. The first hit sets isBackE, the second isChanged,
                             ' the third isChangedDay and the fourth TmpBackExif.
@@ -152,14 +150,14 @@ Public Class Form1
                             isBackE = True
 
                             ' -通用-标题
-                        ElseIf Folder_at2 = 20530 Or Folder_at2 = 305 Then
+                        ElseIf TagId = 20530 Or TagId = 305 Then
                             TmpArray = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TmpProdName)
                             BeChangePropertyItem.Len = TmpArray.Length
                             BeChangePropertyItem.Value = TmpArray
-                            MyPic_at2.SetPropertyItem(BeChangePropertyItem)
+                            MyPic.SetPropertyItem(BeChangePropertyItem)
                             TmpisChangeTitle = True
                             isBackOut = True
-                        ElseIf Folder_at1 >= 4 Then 'exif标题 
+                        ElseIf LastField >= 4 Then 'exif标题 
                             ' In this mode the flags mean "tag already present". A blank field
                             ' leaves the existing value untouched, but the flag is still set.
                             Dim isChange As Boolean = False
@@ -206,14 +204,14 @@ Public Class Form1
                                 TmpArray = System.Text.ASCIIEncoding.Unicode.GetBytes(TmpStr)
                                 BeChangePropertyItem.Len = TmpArray.Length
                                 BeChangePropertyItem.Value = TmpArray
-                                MyPic_at2.SetPropertyItem(BeChangePropertyItem)
+                                MyPic.SetPropertyItem(BeChangePropertyItem)
                             End If
                         End If
 
                         ' Stops scanning once every tag of interest has been seen. In date mode
                         ' this can happen before a title tag is reached; TmpisChangeTitle then
                         ' stays False and a tag 305 item is added below.
-                        If Folder_at1 > 3 Then
+                        If LastField > 3 Then
                             If isBackE And isChanged And isChangedDay And TmpBackExif And TmpMark And isBackOut Then
                                 Exit For
                             End If
@@ -226,23 +224,23 @@ Public Class Form1
                     Next
 
                     If Not TmpisChangeTitle Then
-                        For Each newItem2 In MyPic_at2.PropertyItems
+                        For Each newItem2 In MyPic.PropertyItems
                             TmpArray = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TmpProdName)
                             newItem2.Id = 305 ' 新的标题
                             newItem2.Type = 2 ' 类型ASCII
                             newItem2.Len = TmpArray.Length
                             newItem2.Value = TmpArray
-                            MyPic_at2.SetPropertyItem(newItem2)
+                            MyPic.SetPropertyItem(newItem2)
                             Exit For
                         Next
                     End If
 
                     ' Adds each of tags 40091 to 40095 that was not found above, with Type 1.
                     ' Blank fields are skipped.
-                    If Folder_at1 > 4 Then
+                    If LastField > 4 Then
                         ' The loop only supplies a template item and always exits after its first
                         ' pass. An image with no items gets none of these tags.
-                        For Each newItem2 In MyPic_at2.PropertyItems
+                        For Each newItem2 In MyPic.PropertyItems
                             Dim TmpStr As String
                             If Not isBackE Then
                                 newItem2.Type = 1
@@ -252,7 +250,7 @@ Public Class Form1
                                 newItem2.Len = TmpArray.Length
                                 newItem2.Value = TmpArray
                                 If Trim(fullStr(1)) <> "" Then
-                                    MyPic_at2.SetPropertyItem(newItem2)
+                                    MyPic.SetPropertyItem(newItem2)
                                 End If
                             End If
 
@@ -264,7 +262,7 @@ Public Class Form1
                                 newItem2.Len = TmpArray.Length
                                 newItem2.Value = TmpArray
                                 If Trim(fullStr(2)) <> "" Then
-                                    MyPic_at2.SetPropertyItem(newItem2)
+                                    MyPic.SetPropertyItem(newItem2)
                                 End If
                             End If
 
@@ -276,7 +274,7 @@ Public Class Form1
                                 newItem2.Len = TmpArray.Length
                                 newItem2.Value = TmpArray
                                 If Trim(fullStr(3)) <> "" Then
-                                    MyPic_at2.SetPropertyItem(newItem2)
+                                    MyPic.SetPropertyItem(newItem2)
                                 End If
                             End If
 
@@ -288,7 +286,7 @@ Public Class Form1
                                 newItem2.Len = TmpArray.Length
                                 newItem2.Value = TmpArray
                                 If Trim(fullStr(4)) <> "" Then
-                                    MyPic_at2.SetPropertyItem(newItem2)
+                                    MyPic.SetPropertyItem(newItem2)
                                 End If
                             End If
 
@@ -300,7 +298,7 @@ Public Class Form1
                                 newItem2.Len = TmpArray.Length
                                 newItem2.Value = TmpArray
                                 If Trim(fullStr(5)) <> "" Then
-                                    MyPic_at2.SetPropertyItem(newItem2)
+                                    MyPic.SetPropertyItem(newItem2)
                                 End If
                                 Exit For
                             Else
@@ -313,16 +311,16 @@ Public Class Form1
                     ' while loaded. The copy then replaces it, only with this job's own save.
                     If TmpTiff Then
                         IO.File.Delete(tmpPath & "\Tmp.tif")
-                        GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.tif", Drawing.Imaging.ImageFormat.Tiff)
-                        MyPic_at2.Dispose()
-                        MyPic_at2 = Nothing
+                        GdiPlus.Save(MyPic, tmpPath & "\Tmp.tif", Drawing.Imaging.ImageFormat.Tiff)
+                        MyPic.Dispose()
+                        MyPic = Nothing
                         On Error Resume Next
                         FileCopy(tmpPath & "\Tmp.tif", TmpValue)
                     Else
                         IO.File.Delete(tmpPath & "\Tmp.jpg")
-                        GdiPlus.Save(MyPic_at2, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
-                        MyPic_at2.Dispose()
-                        MyPic_at2 = Nothing
+                        GdiPlus.Save(MyPic, tmpPath & "\Tmp.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+                        MyPic.Dispose()
+                        MyPic = Nothing
                         On Error Resume Next
                         FileCopy(tmpPath & "\Tmp.jpg", TmpValue)
                     End If
