@@ -18,11 +18,11 @@ Module Main
             ' new request.
             If (Ops <> "修改成功") And (Ops <> "修改失败") Then
 
-                Dim oops() As String
+                Dim Fields() As String
                 ' Fields are joined by "MKW" in this order: for example
                 ' "a.docMKWkMKWsMKWtMKWaMKWc" gives file a.doc, keyword k, subject s, title t,
                 ' author a, comment c. At least six parts are needed.
-                oops = Split(Ops, "MKW")
+                Fields = Split(Ops, "MKW")
 
                 Dim NewSubject As String
                 Dim sFile As String
@@ -32,12 +32,12 @@ Module Main
                 Dim NewComment As String
                 Dim IsSuccess As Boolean
 
-                sFile = oops(0)
-                NewKeyword = oops(1)
-                NewSubject = oops(2)
-                NewTitle = oops(3)
-                NewAuthor = oops(4)
-                NewComment = oops(5)
+                sFile = Fields(0)
+                NewKeyword = Fields(1)
+                NewSubject = Fields(2)
+                NewTitle = Fields(3)
+                NewAuthor = Fields(4)
+                NewComment = Fields(5)
 
                 IsSuccess = ModifyFileProperties(sFile, NewKeyword, NewSubject, NewTitle, NewAuthor, NewComment)
 
