@@ -1,16 +1,16 @@
 Imports System.Text.RegularExpressions
 Public Class Form1
     Dim PicCut As Boolean, NF As Long
-    Private Function SearchStr(ByVal StrForSearch As String, ByVal SearchPattern As String, Optional ByVal IngnorCase As Boolean = True, Optional ByVal Multilines As Boolean = True) As Boolean
-        Dim pos As Long, leng As Integer, re As Regex, opts As RegexOptions, Replacement As String, FullMatch As Boolean
+    Private Function SearchStr(ByVal StrForSearch As String, ByVal SearchPattern As String, Optional ByVal IgnoreCase As Boolean = True, Optional ByVal Multilines As Boolean = True) As Boolean
+        Dim pos As Long, re As Regex, opts As RegexOptions, FullMatch As Boolean
         pos = InStrRev(StrForSearch, IO.Path.DirectorySeparatorChar)
         StrForSearch = Mid$(StrForSearch, pos + 1)
         ' 设置选项
-        If IngnorCase And Multilines Then
+        If IgnoreCase And Multilines Then
             opts = RegexOptions.IgnoreCase Or RegexOptions.Multiline
-        ElseIf IngnorCase And Not Multilines Then
+        ElseIf IgnoreCase And Not Multilines Then
             opts = RegexOptions.IgnoreCase Or RegexOptions.Singleline
-        ElseIf Not IngnorCase And Multilines Then
+        ElseIf Not IgnoreCase And Multilines Then
             opts = RegexOptions.Multiline
         Else    ' Not IngnorCase_Not Multilines
             opts = RegexOptions.None
@@ -27,12 +27,12 @@ Public Class Form1
         ' 获取该目录下所有文件及子目录
         Dim fileNames() As String = System.IO.Directory.GetFiles(folder)
         Dim subFolders() As String = System.IO.Directory.GetDirectories(folder)
-        Dim Filed As Boolean, EndF, StaF As Long
+        Dim Found As Boolean, EndF, StaF As Long
         StaF = NF : EndF = Math.Min(NF + 3, fileNames.GetUpperBound(0))
         If NF = -1 Then StaF = 0 : EndF = fileNames.GetUpperBound(0)
         For i As Long = StaF To EndF
-            Filed = SearchStr(fileNames(i), fileName, Filed)
-            If Filed Then
+            Found = SearchStr(fileNames(i), fileName, Found)
+            If Found Then
                 On Error Resume Next
                 Rename(fileNames(i), NewFile)
                 If PicCut Then
@@ -49,7 +49,7 @@ Public Class Form1
         Next
     End Sub
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim now As String, need As String, tar As String, ins As Integer
+        Dim now As String, need As String, ins As Integer
         need = GetSetting("FilesBatRename", "Default", "NeedRenF", "")
         If need = "" Then
             need = GetSetting("PicsCut", "Default", "NeedRenF", "")
@@ -84,11 +84,6 @@ Public Class Form1
             Begin = Replace(Begin, "|", "\|")
             If NF = -1 Then Begin = Replace(Begin, "?", "[^ ]") Else Begin = Replace(Begin, "?", ".")
             If NF >= 1 Then NF -= 1
-            Dim str As String
-            str = UP
-            str = Replace(UP, "\", "\\")
-            str = Replace(str, ":", "\:", 1, 1)
-            tar = str & Begin
             SearchFile(UP, Begin, now)
         End If
         End
