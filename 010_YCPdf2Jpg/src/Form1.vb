@@ -2,13 +2,13 @@ Imports Aspose.Pdf
 
 Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim UBind As String
+        Dim UCommand As String
         Dim Us() As String
         Dim pdfPath As String
         Dim ipages As Integer, i As Integer
         Dim jimg As String
         Dim npages As Long, li As Long
-        Dim dfb As Boolean
+        Dim ToTiff As Boolean
 
         Dim UConvert As New Aspose.Pdf.Facades.PdfConverter
 
@@ -20,16 +20,16 @@ Public Class Form1
 
         ' Fields are tab-separated. Field 0 is the input path, and field 1 is a mode or the output
         ' folder.
-        UBind = Command()
+        UCommand = Command()
 
         UappName = ""
 
-        If UBind = "" Then
+        If UCommand = "" Then
             Beep()
             Exit Sub
         End If
 
-        Us = Split(UBind, vbTab)
+        Us = Split(UCommand, vbTab)
         pdfPath = Us(0)
 
         If Us(1) = "pages" Then
@@ -117,9 +117,9 @@ Public Class Form1
                 '删除范围内的页
                 Dim rangepages() As String
                 Dim rangestart, rangeend As Long
-                Dim Ur As Boolean
+                Dim FromEnd As Boolean
 
-                Ur = CBool(Us(4))
+                FromEnd = CBool(Us(4))
                 rangepages = Split(up, "-")
                 ipages = UpdfDoc.Pages.Count
                 ' A 0 at either end of "a-b" stands for the last page; the ends are then ordered
@@ -136,7 +136,7 @@ Public Class Form1
                     rangeend = Val(rangepages(1))
                 End If
 
-                If Ur = True Then
+                If FromEnd = True Then
                     ' When the range is counted from the end, "2-4" on 10 pages deletes 9, 8, 7.
                     For li = ipages - rangestart + 1 To ipages - rangeend + 1 Step -1
                         On Error Resume Next
@@ -151,12 +151,12 @@ Public Class Form1
 
             ElseIf InStr(up, "-") = 0 Then
                 '删除单页
-                Dim Ur2 As Boolean
+                Dim FromEnd As Boolean
 
-                Ur2 = CBool(Us(4))
+                FromEnd = CBool(Us(4))
 
                 ipages = UpdfDoc.Pages.Count
-                If Ur2 Then
+                If FromEnd Then
                     On Error Resume Next
                     ' With Us(4) true, "2" on 10 pages deletes page 9.
                     UpdfDoc.Pages.Delete(ipages - up + 1)
@@ -169,11 +169,10 @@ Public Class Form1
 Retry:
             On Error Resume Next
             UpdfDoc.Save(UfileN)
-            ' Error 61 is "disk full". A MsgBox result of 4 is Retry, which saves again. Any other
-            ' error is shown.
+            ' Error 61 is "disk full"; Retry saves again. Any other error is shown.
             If Err.Number = 61 Then
                 Select Case MsgBox(Strings.Left(UfileN, 1) & "磁盘空间不足,请释放空间后重试保存！", vbRetryCancel, "消息")
-                    Case 4
+                    Case vbRetry
                         GoTo Retry
                 End Select
             ElseIf Err.Number <> 0 Then
@@ -205,13 +204,13 @@ Retry:
             jimg = Us(2)
             UfileN = Us(3)
 
-            dfb = CBool(Us(4))
+            ToTiff = CBool(Us(4))
             Dim upfileresult As Boolean
             ' The merged file is Us(2)\Us(3).pdf. When Us(4) is true it becomes a TIFF and the PDF
             ' is deleted once the TIFF is written.
             upfileresult = filemerge.Concatenate(files.ToArray, jimg & "\" & UfileN & ".pdf")
             If Not upfileresult Then MsgBox(jimg & "\" & UfileN & ".pdf 保存失败", vbCritical, "消息")
-            If upfileresult And dfb Then
+            If upfileresult And ToTiff Then
                 UConvert.BindPdf(jimg & "\" & UfileN & ".pdf")
                 On Error Resume Next
                 UConvert.SaveAsTIFF(jimg & "\" & UfileN & ".tiff", 0)
@@ -237,13 +236,13 @@ Retry:
         UfileN = Us(2)
         UappName = Us(3)
 
-        dfb = CBool(Us(4))
+        ToTiff = CBool(Us(4))
 
         If Dir(jimg, vbDirectory) = "" Then
             MkDir(jimg)
         End If
 
-        If dfb Then
+        If ToTiff Then
             On Error Resume Next
             ' The TIFF is written next to the folder, not inside it, so the empty folder is
             ' removed.
@@ -275,18 +274,15 @@ Resave:
                 End If
 
                 If Err.Number = 61 Then
-                    Select Case MsgBox(Strings.Left(jimg, 1) & "盘空间不足，请释放磁盘空间之后重试保存！", vbOKCancel + vbCritical + vbYesNo, "消息")
-                        Case 4
+                    Select Case MsgBox(Strings.Left(jimg, 1) & "盘空间不足，请释放磁盘空间之后重试保存！", vbRetryCancel + vbCritical, "消息")
+                        Case vbRetry
                             GoTo Resave
                         Case Else
                             Exit Do
                     End Select
                 ElseIf Err.Number <> 0 Then
                     MsgBox(jimg & "\" & UfileN & "_" & Format(im, "0000") & ".jpeg 保存失败：" & Err.Description, vbCritical, "消息")
-                Else
-                    GoTo Eerr1
                 End If
-Eerr1:
                 My.Application.DoEvents()
             Loop
             UConvert.Close()
