@@ -32,9 +32,9 @@ Public Class Form1
     Private Sub CmdScr_Click(sender As System.Object, e As System.EventArgs) Handles CmdScr.Click
 
 
-        Dim bHadDocTitle As Boolean
-        Dim bHadCreateSoftware As Boolean
-        Dim bHadComments As Boolean
+        Dim bHadAuthor As Boolean
+        Dim bHadKeywords As Boolean
+        Dim bHadSubject As Boolean
 
 
         Dim img As Image
@@ -122,9 +122,9 @@ Public Class Form1
                 '检测是否存在标题等信息
                 If p.Id = 40091 Then Byte2 = True
                 If p.Id = 40092 Then byte3 = True
-                If p.Id = 40093 Then bHadDocTitle = True
-                If p.Id = 40094 Then bHadCreateSoftware = True
-                If p.Id = 40095 Then bHadComments = True
+                If p.Id = 40093 Then bHadAuthor = True
+                If p.Id = 40094 Then bHadKeywords = True
+                If p.Id = 40095 Then bHadSubject = True
 
                 If TpProp = 1 Then
                     ' Values of 1000 bytes or more are left blank and get no row.
@@ -260,7 +260,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40092
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not bHadDocTitle Then
+            If Not bHadAuthor Then
                 DG.Rows.Add()
 
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "作者"
@@ -269,7 +269,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40093
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not bHadCreateSoftware Then
+            If Not bHadKeywords Then
                 DG.Rows.Add()
 
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "关键字"
@@ -279,7 +279,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40094
             End If
 
-            If Not bHadComments Then
+            If Not bHadSubject Then
                 DG.Rows.Add()
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "主题"
                 Application.DoEvents()
