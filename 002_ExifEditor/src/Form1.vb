@@ -38,8 +38,8 @@ Public Class Form1
 
 
         Dim img As Image
-        Dim Byte2 As Boolean
-        Dim byte3 As Boolean
+        Dim bHadTitle As Boolean
+        Dim bHadComment As Boolean
 
         Dim maxW As Long = 280
         Dim maxH As Long = 174
@@ -120,8 +120,8 @@ Public Class Form1
                 txt = "" : TpProp = p.Type
 
                 '检测是否存在标题等信息
-                If p.Id = 40091 Then Byte2 = True
-                If p.Id = 40092 Then byte3 = True
+                If p.Id = 40091 Then bHadTitle = True
+                If p.Id = 40092 Then bHadComment = True
                 If p.Id = 40093 Then bHadAuthor = True
                 If p.Id = 40094 Then bHadKeywords = True
                 If p.Id = 40095 Then bHadSubject = True
@@ -242,7 +242,7 @@ Public Class Form1
             Application.DoEvents()
 
             '检测缺少项
-            If Not Byte2 Then
+            If Not bHadTitle Then
                 ' Adds empty type-2 rows for the five summary ids that the image lacks, so they
                 ' can still be filled in and written.
                 DG.Rows.Add()
@@ -252,7 +252,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40091
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not byte3 Then
+            If Not bHadComment Then
                 DG.Rows.Add()
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "备注"
                 Application.DoEvents()
