@@ -94,7 +94,7 @@ Public Class Form1
             Dim p As PropertyItem
             Dim txt As Object
             Dim TpProp As Integer
-            Dim amount As Integer
+            Dim Pos As Integer
             Dim Prop12 As Byte
             Dim Prop2 As Byte
             Dim Prop3 As Byte
@@ -102,10 +102,10 @@ Public Class Form1
             Dim Cr, Rt As Long
             Dim XtmP, Xtmq As Single
 
-            Dim io As Integer
-            Dim Pio As Byte
-            Dim ioj As Integer
-            Dim Piojt As Byte
+            Dim Pos6 As Integer
+            Dim Prop6 As Byte
+            Dim Pos7 As Integer
+            Dim Prop7 As Byte
 
             Dim ita As Long
             Dim itb As Long
@@ -129,11 +129,11 @@ Public Class Form1
                 If TpProp = 1 Then
                     ' Values of 1000 bytes or more are left blank and get no row.
                     If p.Len < 1000 Then
-                        For amount = 0 To p.Value.Length - 2 Step 2
+                        For Pos = 0 To p.Value.Length - 2 Step 2
                             On Error Resume Next
                             ' Type 1 values are decoded as UTF-16, two bytes at a time. This
                             ' matches how CmdApply_Click writes the summary fields.
-                            If BitConverter.ToUInt16(p.Value, amount) <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, amount, 2)
+                            If BitConverter.ToUInt16(p.Value, Pos) <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, Pos, 2)
                         Next
                     End If
                 ElseIf TpProp = 2 Then
@@ -148,8 +148,8 @@ Public Class Form1
                     On Error Resume Next
                     If BitConverter.ToUInt16(p.Value, 0) <> 0 Then txt = BitConverter.ToUInt16(p.Value, 0).ToString
                     ' A tag of several numbers, such as ISO 400 and 800, shows each of them.
-                    For amount = 2 To p.Value.Length - 2 Step 2
-                        If txt <> "" Then txt &= ", " & BitConverter.ToUInt16(p.Value, amount)
+                    For Pos = 2 To p.Value.Length - 2 Step 2
+                        If txt <> "" Then txt &= ", " & BitConverter.ToUInt16(p.Value, Pos)
                     Next
 
                 ElseIf TpProp = 4 Then 'UInt32
@@ -171,23 +171,23 @@ Public Class Form1
                         txt = IIf(XtmP >= 1, XtmP, "1/" & Xtmq)
                     End If
                 ElseIf TpProp = 6 Then 'Char
-                    io = 0
+                    Pos6 = 0
                     If p.Len < 1000 Then
-                        For Each Pio In p.Value
+                        For Each Prop6 In p.Value
                             On Error Resume Next
-                            If Pio <> 0 Then txt = txt & System.Text.UnicodeEncoding.Unicode.GetString(p.Value, io, 2)
-                            io = io + 2
+                            If Prop6 <> 0 Then txt = txt & System.Text.UnicodeEncoding.Unicode.GetString(p.Value, Pos6, 2)
+                            Pos6 = Pos6 + 2
                         Next
                     End If
                 ElseIf TpProp = 7 Then 'Unknow
-                    ioj = 0
+                    Pos7 = 0
                     If p.Len < 1000 Then
-                        For Each Piojt In p.Value
+                        For Each Prop7 In p.Value
                             On Error Resume Next
                             ' Type 7 is decoded as GB2312. The 创建软件 row is written back with the
                             ' same encoding.
-                            If Piojt <> 0 Then txt = txt & System.Text.Encoding.GetEncoding("Gb2312").GetString(p.Value, ioj, 2)
-                            ioj = ioj + 2
+                            If Prop7 <> 0 Then txt = txt & System.Text.Encoding.GetEncoding("Gb2312").GetString(p.Value, Pos7, 2)
+                            Pos7 = Pos7 + 2
                         Next
                     End If
                 ElseIf TpProp = 10 Then 'Int32/Int32
