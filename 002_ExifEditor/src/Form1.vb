@@ -99,8 +99,8 @@ Public Class Form1
             Dim Prop2 As Byte
             Dim Prop3 As Byte
 
-            Dim Cr, Rt As Long
-            Dim XtmP, Xtmq As Single
+            Dim Numer, Denom As Long
+            Dim Ratio, Inverse As Single
 
             Dim Pos6 As Integer
             Dim Prop6 As Byte
@@ -157,18 +157,18 @@ Public Class Form1
                     txt = BitConverter.ToUInt32(p.Value, 0).ToString
                 ElseIf TpProp = 5 Then 'UInt32/UInt32
                     On Error Resume Next
-                    Cr = (BitConverter.ToUInt32(p.Value, 0))
+                    Numer = (BitConverter.ToUInt32(p.Value, 0))
                     On Error Resume Next
-                    Rt = (BitConverter.ToUInt32(p.Value, 4))
+                    Denom = (BitConverter.ToUInt32(p.Value, 4))
                     ' A zero numerator or denominator shows "0" instead of dividing by zero.
-                    If Cr = 0 Or Rt = 0 Then
+                    If Numer = 0 Or Denom = 0 Then
                         txt = "0"
                     Else
-                        XtmP = (Cr / Rt)
-                        Xtmq = (Rt / Cr)
+                        Ratio = (Numer / Denom)
+                        Inverse = (Denom / Numer)
                         ' Shows ratios below 1 as a reciprocal fraction. For example, 1/250 shows
                         ' as "1/250" and 28/10 shows as 2.8.
-                        txt = IIf(XtmP >= 1, XtmP, "1/" & Xtmq)
+                        txt = IIf(Ratio >= 1, Ratio, "1/" & Inverse)
                     End If
                 ElseIf TpProp = 6 Then 'Char
                     Pos6 = 0
