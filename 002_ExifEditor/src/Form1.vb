@@ -107,10 +107,10 @@ Public Class Form1
             Dim Pos7 As Integer
             Dim Prop7 As Byte
 
-            Dim ita As Long
-            Dim itb As Long
-            Dim ntab As Single
-            Dim rtab As Single
+            Dim SNumer As Long
+            Dim SDenom As Long
+            Dim SRatio As Single
+            Dim SInverse As Single
 
             Dim Lng As Integer
             Dim Goal As String
@@ -192,15 +192,15 @@ Public Class Form1
                     End If
                 ElseIf TpProp = 10 Then 'Int32/Int32
                     On Error Resume Next
-                    ita = BitConverter.ToInt32(p.Value, 0)
+                    SNumer = BitConverter.ToInt32(p.Value, 0)
                     On Error Resume Next
-                    itb = BitConverter.ToInt32(p.Value, 4)
-                    If ita = 0 Or itb = 0 Then
+                    SDenom = BitConverter.ToInt32(p.Value, 4)
+                    If SNumer = 0 Or SDenom = 0 Then
                         txt = "0"
                     Else
-                        ntab = (ita / itb)
-                        rtab = (itb / ita)
-                        txt = IIf(ntab >= 1, ntab, "1/" & rtab)
+                        SRatio = (SNumer / SDenom)
+                        SInverse = (SDenom / SNumer)
+                        txt = IIf(SRatio >= 1, SRatio, "1/" & SInverse)
                     End If
                 End If
                 ' Tags that decode to blank text get no row. Tags for which HashEx gives an empty
