@@ -113,7 +113,7 @@ Public Class Form1
             Dim SInverse As Single
 
             Dim Lng As Integer
-            Dim Goal As String
+            Dim ItemName As String
 
 
             For Each p In img.PropertyItems
@@ -208,7 +208,7 @@ Public Class Form1
                 If Trim(txt) <> "" Then
                     Lng = Len(txt)
 
-                    Goal = HashEx(p.Id)
+                    ItemName = HashEx(p.Id)
                     If p.Id = 33434 Then
                         txt = txt & " 秒"
                     ElseIf p.Id = 33437 Then
@@ -221,9 +221,9 @@ Public Class Form1
                         txt = txt & " DPI"
                     End If
 
-                    If Goal <> "" Then
+                    If ItemName <> "" Then
                         DG.Rows.Add()
-                        DG.Rows(DG.Rows.Count - 1).Cells(0).Value = Goal
+                        DG.Rows(DG.Rows.Count - 1).Cells(0).Value = ItemName
                         Application.DoEvents()
                         DG.Rows(DG.Rows.Count - 1).Cells(1).Value = txt
                         DG.Rows(DG.Rows.Count - 1).Cells(2).Value = p.Id
@@ -296,17 +296,17 @@ Public Class Form1
     ''' Only the two date rows are checked. Any other value is kept as typed.
     ''' </summary>
     Private Sub DG_CellEndEdit(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellEndEdit
-        Dim RxIe, Goal As String
+        Dim RxIe, ItemName As String
         Dim Rwo As Long
         Rwo = e.RowIndex
-        Goal = DG.Rows(Rwo).Cells(0).Value
+        ItemName = DG.Rows(Rwo).Cells(0).Value
         RxIe = DG.Rows(Rwo).Cells(1).Value
         ' Only the first two colons are replaced. This turns "yyyy:MM:dd HH:mm:ss" into
         ' "yyyy-MM-dd HH:mm:ss", which IsDate accepts.
         RxIe = Replace(RxIe, ":", "-", 1, 2)
 
         '不要输入不合时官的值
-        If (InStr("数码日期时间 原始日期时间", Goal) And Not IsDate(RxIe)) Then
+        If (InStr("数码日期时间 原始日期时间", ItemName) And Not IsDate(RxIe)) Then
             ' With MultiSelect off, SelectedCells(0) is the cell that was just edited.
             DG.SelectedCells(0).Value = OldValue
         End If
@@ -535,17 +535,17 @@ Public Class Form1
                 For Each pv In img.PropertyItems
 
                     For i2 = 0 To DG.Rows.Count - 1
-                        Dim Goal As String
-                        Goal = DG.Rows(i2).Cells(0).Value
+                        Dim ItemName As String
+                        ItemName = DG.Rows(i2).Cells(0).Value
                         ' And binds tighter than Or. Without ChSumAll or CHTitle, every editable
                         ' label qualifies. With ChSumAll, only the five summary labels do; with
                         ' CHTitle, only the title.
-                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", Goal) And Not (ChSumAll.Checked Or CHTitle.Checked) Or ChSumAll.Checked And InStr(" 主题 关键字 作者 备注 标题 ", Goal) Or CHTitle.Checked And Goal = "标题" Then
+                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", ItemName) And Not (ChSumAll.Checked Or CHTitle.Checked) Or ChSumAll.Checked And InStr(" 主题 关键字 作者 备注 标题 ", ItemName) Or CHTitle.Checked And ItemName = "标题" Then
                             pv.Id = CLng(DG.Rows(i2).Cells(2).Value)
 
 
                             '-------------------------------------------------------
-                            If InStr(" 主题 关键字 作者 备注 标题 ", Goal) > 0 Then
+                            If InStr(" 主题 关键字 作者 备注 标题 ", ItemName) > 0 Then
                                 pv.Type = 1
                                 Dim tmp As String
                                 Dim tmp2() As Byte
@@ -558,7 +558,7 @@ Public Class Form1
                                 pv.Len = tmp2.Length
                                 pv.Value = tmp2
                             Else
-                                If Goal = "创建软件" Then
+                                If ItemName = "创建软件" Then
                                     Dim tmp As Object
                                     tmp = DG.Rows(i2).Cells(1).Value
                                     Dim tmp2() As Byte
@@ -566,7 +566,7 @@ Public Class Form1
                                     pv.Type = 7
                                     pv.Len = tmp2.Length
                                     pv.Value = tmp2
-                                ElseIf InStr(" 数码日期时间 原始日期时间 ", Goal) > 0 Then
+                                ElseIf InStr(" 数码日期时间 原始日期时间 ", ItemName) > 0 Then
                                     Dim tmp As String
                                     tmp = DG.Rows(i2).Cells(1).Value
                                     Dim Aenc As New ASCIIEncoding
