@@ -296,17 +296,17 @@ Public Class Form1
     ''' Only the two date rows are checked. Any other value is kept as typed.
     ''' </summary>
     Private Sub DG_CellEndEdit(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellEndEdit
-        Dim RxIe, ItemName As String
-        Dim Rwo As Long
-        Rwo = e.RowIndex
-        ItemName = DG.Rows(Rwo).Cells(0).Value
-        RxIe = DG.Rows(Rwo).Cells(1).Value
+        Dim ValueTxt, ItemName As String
+        Dim RowIdx As Long
+        RowIdx = e.RowIndex
+        ItemName = DG.Rows(RowIdx).Cells(0).Value
+        ValueTxt = DG.Rows(RowIdx).Cells(1).Value
         ' Only the first two colons are replaced. This turns "yyyy:MM:dd HH:mm:ss" into
         ' "yyyy-MM-dd HH:mm:ss", which IsDate accepts.
-        RxIe = Replace(RxIe, ":", "-", 1, 2)
+        ValueTxt = Replace(ValueTxt, ":", "-", 1, 2)
 
         '不要输入不合时官的值
-        If (InStr("数码日期时间 原始日期时间", ItemName) And Not IsDate(RxIe)) Then
+        If (InStr("数码日期时间 原始日期时间", ItemName) And Not IsDate(ValueTxt)) Then
             ' With MultiSelect off, SelectedCells(0) is the cell that was just edited.
             DG.SelectedCells(0).Value = OldValue
         End If
@@ -329,12 +329,12 @@ Public Class Form1
     ''' Repeats the date check on the row last entered whenever a cell's state changes.
     ''' </summary>
     Private Sub DG_CellStateChanged(sender As System.Object, e As System.Windows.Forms.DataGridViewCellStateChangedEventArgs) Handles DG.CellStateChanged
-        Dim RxIe As String
-        RxIe = DG.Rows(OldIndex).Cells(1).Value
-        RxIe = Replace(RxIe, ":", "-", 1, 2)
+        Dim ValueTxt As String
+        ValueTxt = DG.Rows(OldIndex).Cells(1).Value
+        ValueTxt = Replace(ValueTxt, ":", "-", 1, 2)
 
 
-        If (InStr("数码日期时间 原始日期时间", OldTxt) And Not IsDate(RxIe)) Then
+        If (InStr("数码日期时间 原始日期时间", OldTxt) And Not IsDate(ValueTxt)) Then
             DG.Rows(OldIndex).Cells(1).Value = OldValue
         End If
 
