@@ -409,7 +409,7 @@ Public Class Form1
         Dim bHadModDate As Boolean
 
 
-        Dim FNct As Long
+        Dim Pos As Long
         Dim ItmNe As String = ""
         Dim ErrFiles As String = ""
         bHadModDate = False
@@ -422,8 +422,8 @@ Public Class Form1
             i = List1.Items.Count - 1
         End If
         ' bathmp keeps its trailing backslash.
-        FNct = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
-        bathmp = Strings.Left(Application.ExecutablePath, FNct)
+        Pos = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
+        bathmp = Strings.Left(Application.ExecutablePath, Pos)
 
         Dim AppName As String
         If Dir(bathmp & "\FilesBatRename.exe") <> "" Then
@@ -452,11 +452,11 @@ Public Class Form1
 
             '是否只是用文件名作标题，使用标准名
             If CHTitle.Checked Then
-                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
-                NewTitle = Mid(NewImgURL, FNct + 1)
-                FNct = InStrRev(NewTitle, ".")
+                Pos = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
+                NewTitle = Mid(NewImgURL, Pos + 1)
+                Pos = InStrRev(NewTitle, ".")
                 ' Takes the file name without its folder and its last extension.
-                NewTitle = Strings.Left(NewTitle, FNct - 1)
+                NewTitle = Strings.Left(NewTitle, Pos - 1)
             End If
 
 
@@ -464,17 +464,17 @@ Public Class Form1
             If ChDateNameTo.Checked Then
                 '提取文件纯名
 
-                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
-                ItmNe = Mid(NewImgURL, FNct + 1)
-                FNct = InStrRev(ItmNe, ".")
-                ItmNe = Strings.Left(ItmNe, FNct - 1)
+                Pos = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
+                ItmNe = Mid(NewImgURL, Pos + 1)
+                Pos = InStrRev(ItmNe, ".")
+                ItmNe = Strings.Left(ItmNe, Pos - 1)
                 '提取出所有数字
 
                 Dim tmp3 As String = ""
-                For FNct = 1 To Len(ItmNe)
+                For Pos = 1 To Len(ItmNe)
 
                     Dim Smk As String
-                    Smk = Mid(ItmNe, FNct, 1)
+                    Smk = Mid(ItmNe, Pos, 1)
                     If Smk >= "0" And Smk <= "9" Then tmp3 &= Smk
                 Next
 
