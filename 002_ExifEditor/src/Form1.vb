@@ -410,7 +410,7 @@ Public Class Form1
 
 
         Dim Pos As Long
-        Dim ItmNe As String = ""
+        Dim NameDate As String = ""
         Dim ErrFiles As String = ""
         bHadModDate = False
 
@@ -465,17 +465,17 @@ Public Class Form1
                 '提取文件纯名
 
                 Pos = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
-                ItmNe = Mid(NewImgURL, Pos + 1)
-                Pos = InStrRev(ItmNe, ".")
-                ItmNe = Strings.Left(ItmNe, Pos - 1)
+                NameDate = Mid(NewImgURL, Pos + 1)
+                Pos = InStrRev(NameDate, ".")
+                NameDate = Strings.Left(NameDate, Pos - 1)
                 '提取出所有数字
 
                 Dim tmp3 As String = ""
-                For Pos = 1 To Len(ItmNe)
+                For Pos = 1 To Len(NameDate)
 
-                    Dim Smk As String
-                    Smk = Mid(ItmNe, Pos, 1)
-                    If Smk >= "0" And Smk <= "9" Then tmp3 &= Smk
+                    Dim OneChar As String
+                    OneChar = Mid(NameDate, Pos, 1)
+                    If OneChar >= "0" And OneChar <= "9" Then tmp3 &= OneChar
                 Next
 
                 '从其中提取日期,如不是日期，则滚
@@ -494,12 +494,12 @@ Public Class Form1
                         ' change, so the time keeps its colons.
                         tmpDat = Replace(tmpDat, "-", ":")
                         IsOk = True
-                        ItmNe = tmpDat
+                        NameDate = tmpDat
                         Exit For
                     End If
                 Next
-                ' An empty ItmNe means no date is written from the name.
-                If Not IsOk Then ItmNe = ""
+                ' An empty NameDate means no date is written from the name.
+                If Not IsOk Then NameDate = ""
             End If
 
             ' A photo that cannot be read is passed over, in the first round too, and named at
@@ -600,11 +600,11 @@ Public Class Form1
                     Next
                     Exit For
                 Next
-                If ItmNe <> "" And Not bHadModDate Then
+                If NameDate <> "" And Not bHadModDate Then
 
                     For Each pv In img.PropertyItems
                         Dim tmp2 As String
-                        tmp2 = ItmNe
+                        tmp2 = NameDate
                         Dim Aenc As New ASCIIEncoding
                         Dim Akt() As Byte
                         Akt = Aenc.GetBytes(tmp2)
