@@ -603,11 +603,9 @@ Public Class Form1
                 If NameDate <> "" And Not bHadModDate Then
 
                     For Each pv In img.PropertyItems
-                        Dim tmp2 As String
-                        tmp2 = NameDate
                         Dim Aenc As New ASCIIEncoding
                         Dim Akt() As Byte
-                        Akt = Aenc.GetBytes(tmp2)
+                        Akt = Aenc.GetBytes(NameDate)
                         pv.Type = 2
                         pv.Len = Akt.Length
                         pv.Value = Akt
