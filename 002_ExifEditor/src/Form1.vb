@@ -398,7 +398,7 @@ Public Class Form1
     ''' file it was opened from.
     ''' </summary>
     Private Sub CmdApply_Click(sender As System.Object, e As System.EventArgs) Handles CmdApply.Click
-        Dim bathmp As String, strbatname As String
+        Dim AppPath As String, strbatname As String
 
         Dim i As Long
         Dim k As Long
@@ -421,12 +421,12 @@ Public Class Form1
             k = 0
             i = List1.Items.Count - 1
         End If
-        ' bathmp keeps its trailing backslash.
+        ' AppPath keeps its trailing backslash.
         Pos = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
-        bathmp = Strings.Left(Application.ExecutablePath, Pos)
+        AppPath = Strings.Left(Application.ExecutablePath, Pos)
 
         Dim AppName As String
-        If Dir(bathmp & "\FilesBatRename.exe") <> "" Then
+        If Dir(AppPath & "\FilesBatRename.exe") <> "" Then
             strbatname = "FilesBatRename"
             AppName = "文件批量处理百宝箱V10.0"
         Else
@@ -517,12 +517,12 @@ Public Class Form1
                 Next
                 ' The Tmp.jpg of an earlier file goes first, so a photo that cannot be read or saved
                 ' is not overwritten with it.
-                File.Delete(bathmp & "\Tmp.jpg")
-                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                File.Delete(AppPath & "\Tmp.jpg")
+                GdiPlus.Save(img, AppPath & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
-                FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
             Else
 
@@ -619,21 +619,21 @@ Public Class Form1
                 End If
 
 
-                File.Delete(bathmp & "\Tmp.jpg")
-                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                File.Delete(AppPath & "\Tmp.jpg")
+                GdiPlus.Save(img, AppPath & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
                 ' Disposing img first released the lock on NewImgURL so it can be overwritten. On
                 ' failure the preview's picture is disposed and the copy is tried once more; a
                 ' photo that still fails is named at the end.
-                FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then
 
                     PictureBox1.Image.Dispose()
                     PictureBox1.Image = Nothing
                     On Error Resume Next
-                    FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                    FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                     If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
                 End If
 
