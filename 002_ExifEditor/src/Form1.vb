@@ -570,14 +570,14 @@ Public Class Form1
                                     Dim tmp As String
                                     tmp = DG.Rows(i2).Cells(1).Value
                                     Dim Aenc As New ASCIIEncoding
-                                    Dim Akt() As Byte
+                                    Dim DateBytes() As Byte
                                     ' Date rows are written as ASCII type 2. Setting bHadModDate
                                     ' keeps the grid date from being replaced by the file-name
                                     ' date. Once set, it stays True for the remaining files.
-                                    Akt = Aenc.GetBytes(tmp)
+                                    DateBytes = Aenc.GetBytes(tmp)
                                     pv.Type = 2
-                                    pv.Len = Akt.Length
-                                    pv.Value = Akt
+                                    pv.Len = DateBytes.Length
+                                    pv.Value = DateBytes
 
 
                                     bHadModDate = True
@@ -604,11 +604,11 @@ Public Class Form1
 
                     For Each pv In img.PropertyItems
                         Dim Aenc As New ASCIIEncoding
-                        Dim Akt() As Byte
-                        Akt = Aenc.GetBytes(NameDate)
+                        Dim DateBytes() As Byte
+                        DateBytes = Aenc.GetBytes(NameDate)
                         pv.Type = 2
-                        pv.Len = Akt.Length
-                        pv.Value = Akt
+                        pv.Len = DateBytes.Length
+                        pv.Value = DateBytes
                         ' The same bytes go to both EXIF date tags, original and digitized.
                         pv.Id = 36867
                         img.SetPropertyItem(pv)
