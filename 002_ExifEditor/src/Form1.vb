@@ -11,11 +11,11 @@ Imports System.IO
 ''' </summary>
 Public Class Form1
 
+    Dim HashEx As New clsEXIFHash
     ''' <summary>
     ''' When ClkFile is not empty, CmdScr_Click reads that file and skips the open dialog. Callers
     ''' must reset it to "" afterwards.
     ''' </summary>
-    Dim HashEx As New clsEXIFHash
     Dim ClkFile As String
     ''' <summary>
     ''' OldValue, OldIndex and OldTxt are set in DG_CellEnter. The edit handlers use them to put
