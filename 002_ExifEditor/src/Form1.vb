@@ -11,11 +11,11 @@ Imports System.IO
 ''' </summary>
 Public Class Form1
 
+    Dim HashEx As New clsEXIFHash
     ''' <summary>
     ''' When ClkFile is not empty, CmdScr_Click reads that file and skips the open dialog. Callers
     ''' must reset it to "" afterwards.
     ''' </summary>
-    Dim HashEx As New clsEXIFHash
     Dim ClkFile As String
     ''' <summary>
     ''' OldValue, OldIndex and OldTxt are set in DG_CellEnter. The edit handlers use them to put
@@ -32,14 +32,14 @@ Public Class Form1
     Private Sub CmdScr_Click(sender As System.Object, e As System.EventArgs) Handles CmdScr.Click
 
 
-        Dim bHadDocTitle As Boolean
-        Dim bHadCreateSoftware As Boolean
-        Dim bHadComments As Boolean
+        Dim bHadAuthor As Boolean
+        Dim bHadKeywords As Boolean
+        Dim bHadSubject As Boolean
 
 
         Dim img As Image
-        Dim Byte2 As Boolean
-        Dim byte3 As Boolean
+        Dim bHadTitle As Boolean
+        Dim bHadComment As Boolean
 
         Dim maxW As Long = 280
         Dim maxH As Long = 174
@@ -94,46 +94,46 @@ Public Class Form1
             Dim p As PropertyItem
             Dim txt As Object
             Dim TpProp As Integer
-            Dim amount As Integer
+            Dim Pos As Integer
             Dim Prop12 As Byte
             Dim Prop2 As Byte
             Dim Prop3 As Byte
 
-            Dim Cr, Rt As Long
-            Dim XtmP, Xtmq As Single
+            Dim Numer, Denom As Long
+            Dim Ratio, Inverse As Single
 
-            Dim io As Integer
-            Dim Pio As Byte
-            Dim ioj As Integer
-            Dim Piojt As Byte
+            Dim Pos6 As Integer
+            Dim Prop6 As Byte
+            Dim Pos7 As Integer
+            Dim Prop7 As Byte
 
-            Dim ita As Long
-            Dim itb As Long
-            Dim ntab As Single
-            Dim rtab As Single
+            Dim SNumer As Long
+            Dim SDenom As Long
+            Dim SRatio As Single
+            Dim SInverse As Single
 
             Dim Lng As Integer
-            Dim Goal As String
+            Dim ItemName As String
 
 
             For Each p In img.PropertyItems
                 txt = "" : TpProp = p.Type
 
                 '检测是否存在标题等信息
-                If p.Id = 40091 Then Byte2 = True
-                If p.Id = 40092 Then byte3 = True
-                If p.Id = 40093 Then bHadDocTitle = True
-                If p.Id = 40094 Then bHadCreateSoftware = True
-                If p.Id = 40095 Then bHadComments = True
+                If p.Id = 40091 Then bHadTitle = True
+                If p.Id = 40092 Then bHadComment = True
+                If p.Id = 40093 Then bHadAuthor = True
+                If p.Id = 40094 Then bHadKeywords = True
+                If p.Id = 40095 Then bHadSubject = True
 
                 If TpProp = 1 Then
                     ' Values of 1000 bytes or more are left blank and get no row.
                     If p.Len < 1000 Then
-                        For amount = 0 To p.Value.Length - 2 Step 2
+                        For Pos = 0 To p.Value.Length - 2 Step 2
                             On Error Resume Next
                             ' Type 1 values are decoded as UTF-16, two bytes at a time. This
                             ' matches how CmdApply_Click writes the summary fields.
-                            If BitConverter.ToUInt16(p.Value, amount) <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, amount, 2)
+                            If BitConverter.ToUInt16(p.Value, Pos) <> 0 Then txt &= System.Text.UnicodeEncoding.Unicode.GetString(p.Value, Pos, 2)
                         Next
                     End If
                 ElseIf TpProp = 2 Then
@@ -148,8 +148,8 @@ Public Class Form1
                     On Error Resume Next
                     If BitConverter.ToUInt16(p.Value, 0) <> 0 Then txt = BitConverter.ToUInt16(p.Value, 0).ToString
                     ' A tag of several numbers, such as ISO 400 and 800, shows each of them.
-                    For amount = 2 To p.Value.Length - 2 Step 2
-                        If txt <> "" Then txt &= ", " & BitConverter.ToUInt16(p.Value, amount)
+                    For Pos = 2 To p.Value.Length - 2 Step 2
+                        If txt <> "" Then txt &= ", " & BitConverter.ToUInt16(p.Value, Pos)
                     Next
 
                 ElseIf TpProp = 4 Then 'UInt32
@@ -157,50 +157,50 @@ Public Class Form1
                     txt = BitConverter.ToUInt32(p.Value, 0).ToString
                 ElseIf TpProp = 5 Then 'UInt32/UInt32
                     On Error Resume Next
-                    Cr = (BitConverter.ToUInt32(p.Value, 0))
+                    Numer = (BitConverter.ToUInt32(p.Value, 0))
                     On Error Resume Next
-                    Rt = (BitConverter.ToUInt32(p.Value, 4))
+                    Denom = (BitConverter.ToUInt32(p.Value, 4))
                     ' A zero numerator or denominator shows "0" instead of dividing by zero.
-                    If Cr = 0 Or Rt = 0 Then
+                    If Numer = 0 Or Denom = 0 Then
                         txt = "0"
                     Else
-                        XtmP = (Cr / Rt)
-                        Xtmq = (Rt / Cr)
+                        Ratio = (Numer / Denom)
+                        Inverse = (Denom / Numer)
                         ' Shows ratios below 1 as a reciprocal fraction. For example, 1/250 shows
                         ' as "1/250" and 28/10 shows as 2.8.
-                        txt = IIf(XtmP >= 1, XtmP, "1/" & Xtmq)
+                        txt = IIf(Ratio >= 1, Ratio, "1/" & Inverse)
                     End If
                 ElseIf TpProp = 6 Then 'Char
-                    io = 0
+                    Pos6 = 0
                     If p.Len < 1000 Then
-                        For Each Pio In p.Value
+                        For Each Prop6 In p.Value
                             On Error Resume Next
-                            If Pio <> 0 Then txt = txt & System.Text.UnicodeEncoding.Unicode.GetString(p.Value, io, 2)
-                            io = io + 2
+                            If Prop6 <> 0 Then txt = txt & System.Text.UnicodeEncoding.Unicode.GetString(p.Value, Pos6, 2)
+                            Pos6 = Pos6 + 2
                         Next
                     End If
                 ElseIf TpProp = 7 Then 'Unknow
-                    ioj = 0
+                    Pos7 = 0
                     If p.Len < 1000 Then
-                        For Each Piojt In p.Value
+                        For Each Prop7 In p.Value
                             On Error Resume Next
                             ' Type 7 is decoded as GB2312. The 创建软件 row is written back with the
                             ' same encoding.
-                            If Piojt <> 0 Then txt = txt & System.Text.Encoding.GetEncoding("Gb2312").GetString(p.Value, ioj, 2)
-                            ioj = ioj + 2
+                            If Prop7 <> 0 Then txt = txt & System.Text.Encoding.GetEncoding("Gb2312").GetString(p.Value, Pos7, 2)
+                            Pos7 = Pos7 + 2
                         Next
                     End If
                 ElseIf TpProp = 10 Then 'Int32/Int32
                     On Error Resume Next
-                    ita = BitConverter.ToInt32(p.Value, 0)
+                    SNumer = BitConverter.ToInt32(p.Value, 0)
                     On Error Resume Next
-                    itb = BitConverter.ToInt32(p.Value, 4)
-                    If ita = 0 Or itb = 0 Then
+                    SDenom = BitConverter.ToInt32(p.Value, 4)
+                    If SNumer = 0 Or SDenom = 0 Then
                         txt = "0"
                     Else
-                        ntab = (ita / itb)
-                        rtab = (itb / ita)
-                        txt = IIf(ntab >= 1, ntab, "1/" & rtab)
+                        SRatio = (SNumer / SDenom)
+                        SInverse = (SDenom / SNumer)
+                        txt = IIf(SRatio >= 1, SRatio, "1/" & SInverse)
                     End If
                 End If
                 ' Tags that decode to blank text get no row. Tags for which HashEx gives an empty
@@ -208,7 +208,7 @@ Public Class Form1
                 If Trim(txt) <> "" Then
                     Lng = Len(txt)
 
-                    Goal = HashEx(p.Id)
+                    ItemName = HashEx(p.Id)
                     If p.Id = 33434 Then
                         txt = txt & " 秒"
                     ElseIf p.Id = 33437 Then
@@ -221,9 +221,9 @@ Public Class Form1
                         txt = txt & " DPI"
                     End If
 
-                    If Goal <> "" Then
+                    If ItemName <> "" Then
                         DG.Rows.Add()
-                        DG.Rows(DG.Rows.Count - 1).Cells(0).Value = Goal
+                        DG.Rows(DG.Rows.Count - 1).Cells(0).Value = ItemName
                         Application.DoEvents()
                         DG.Rows(DG.Rows.Count - 1).Cells(1).Value = txt
                         DG.Rows(DG.Rows.Count - 1).Cells(2).Value = p.Id
@@ -242,7 +242,7 @@ Public Class Form1
             Application.DoEvents()
 
             '检测缺少项
-            If Not Byte2 Then
+            If Not bHadTitle Then
                 ' Adds empty type-2 rows for the five summary ids that the image lacks, so they
                 ' can still be filled in and written.
                 DG.Rows.Add()
@@ -252,7 +252,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40091
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not byte3 Then
+            If Not bHadComment Then
                 DG.Rows.Add()
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "备注"
                 Application.DoEvents()
@@ -260,7 +260,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40092
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not bHadDocTitle Then
+            If Not bHadAuthor Then
                 DG.Rows.Add()
 
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "作者"
@@ -269,7 +269,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40093
                 DG.Rows(DG.Rows.Count - 1).Cells(3).Value = 2
             End If
-            If Not bHadCreateSoftware Then
+            If Not bHadKeywords Then
                 DG.Rows.Add()
 
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "关键字"
@@ -279,7 +279,7 @@ Public Class Form1
                 DG.Rows(DG.Rows.Count - 1).Cells(2).Value = 40094
             End If
 
-            If Not bHadComments Then
+            If Not bHadSubject Then
                 DG.Rows.Add()
                 DG.Rows(DG.Rows.Count - 1).Cells(0).Value = "主题"
                 Application.DoEvents()
@@ -296,17 +296,17 @@ Public Class Form1
     ''' Only the two date rows are checked. Any other value is kept as typed.
     ''' </summary>
     Private Sub DG_CellEndEdit(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellEndEdit
-        Dim RxIe, Goal As String
-        Dim Rwo As Long
-        Rwo = e.RowIndex
-        Goal = DG.Rows(Rwo).Cells(0).Value
-        RxIe = DG.Rows(Rwo).Cells(1).Value
+        Dim ValueTxt, ItemName As String
+        Dim RowIdx As Long
+        RowIdx = e.RowIndex
+        ItemName = DG.Rows(RowIdx).Cells(0).Value
+        ValueTxt = DG.Rows(RowIdx).Cells(1).Value
         ' Only the first two colons are replaced. This turns "yyyy:MM:dd HH:mm:ss" into
         ' "yyyy-MM-dd HH:mm:ss", which IsDate accepts.
-        RxIe = Replace(RxIe, ":", "-", 1, 2)
+        ValueTxt = Replace(ValueTxt, ":", "-", 1, 2)
 
         '不要输入不合时官的值
-        If (InStr("数码日期时间 原始日期时间", Goal) And Not IsDate(RxIe)) Then
+        If (InStr("数码日期时间 原始日期时间", ItemName) And Not IsDate(ValueTxt)) Then
             ' With MultiSelect off, SelectedCells(0) is the cell that was just edited.
             DG.SelectedCells(0).Value = OldValue
         End If
@@ -329,12 +329,12 @@ Public Class Form1
     ''' Repeats the date check on the row last entered whenever a cell's state changes.
     ''' </summary>
     Private Sub DG_CellStateChanged(sender As System.Object, e As System.Windows.Forms.DataGridViewCellStateChangedEventArgs) Handles DG.CellStateChanged
-        Dim RxIe As String
-        RxIe = DG.Rows(OldIndex).Cells(1).Value
-        RxIe = Replace(RxIe, ":", "-", 1, 2)
+        Dim ValueTxt As String
+        ValueTxt = DG.Rows(OldIndex).Cells(1).Value
+        ValueTxt = Replace(ValueTxt, ":", "-", 1, 2)
 
 
-        If (InStr("数码日期时间 原始日期时间", OldTxt) And Not IsDate(RxIe)) Then
+        If (InStr("数码日期时间 原始日期时间", OldTxt) And Not IsDate(ValueTxt)) Then
             DG.Rows(OldIndex).Cells(1).Value = OldValue
         End If
 
@@ -398,7 +398,7 @@ Public Class Form1
     ''' file it was opened from.
     ''' </summary>
     Private Sub CmdApply_Click(sender As System.Object, e As System.EventArgs) Handles CmdApply.Click
-        Dim bathmp As String, strbatname As String
+        Dim AppPath As String, strbatname As String
 
         Dim i As Long
         Dim k As Long
@@ -409,8 +409,8 @@ Public Class Form1
         Dim bHadModDate As Boolean
 
 
-        Dim FNct As Long
-        Dim ItmNe As String = ""
+        Dim Pos As Long
+        Dim NameDate As String = ""
         Dim ErrFiles As String = ""
         bHadModDate = False
 
@@ -421,12 +421,12 @@ Public Class Form1
             k = 0
             i = List1.Items.Count - 1
         End If
-        ' bathmp keeps its trailing backslash.
-        FNct = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
-        bathmp = Strings.Left(Application.ExecutablePath, FNct)
+        ' AppPath keeps its trailing backslash.
+        Pos = InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)
+        AppPath = Strings.Left(Application.ExecutablePath, Pos)
 
         Dim AppName As String
-        If Dir(bathmp & "\FilesBatRename.exe") <> "" Then
+        If Dir(AppPath & "\FilesBatRename.exe") <> "" Then
             strbatname = "FilesBatRename"
             AppName = "文件批量处理百宝箱V10.0"
         Else
@@ -452,11 +452,11 @@ Public Class Form1
 
             '是否只是用文件名作标题，使用标准名
             If CHTitle.Checked Then
-                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
-                NewTitle = Mid(NewImgURL, FNct + 1)
-                FNct = InStrRev(NewTitle, ".")
+                Pos = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
+                NewTitle = Mid(NewImgURL, Pos + 1)
+                Pos = InStrRev(NewTitle, ".")
                 ' Takes the file name without its folder and its last extension.
-                NewTitle = Strings.Left(NewTitle, FNct - 1)
+                NewTitle = Strings.Left(NewTitle, Pos - 1)
             End If
 
 
@@ -464,18 +464,18 @@ Public Class Form1
             If ChDateNameTo.Checked Then
                 '提取文件纯名
 
-                FNct = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
-                ItmNe = Mid(NewImgURL, FNct + 1)
-                FNct = InStrRev(ItmNe, ".")
-                ItmNe = Strings.Left(ItmNe, FNct - 1)
+                Pos = InStrRev(NewImgURL, IO.Path.DirectorySeparatorChar)
+                NameDate = Mid(NewImgURL, Pos + 1)
+                Pos = InStrRev(NameDate, ".")
+                NameDate = Strings.Left(NameDate, Pos - 1)
                 '提取出所有数字
 
                 Dim tmp3 As String = ""
-                For FNct = 1 To Len(ItmNe)
+                For Pos = 1 To Len(NameDate)
 
-                    Dim Smk As String
-                    Smk = Mid(ItmNe, FNct, 1)
-                    If Smk >= "0" And Smk <= "9" Then tmp3 &= Smk
+                    Dim OneChar As String
+                    OneChar = Mid(NameDate, Pos, 1)
+                    If OneChar >= "0" And OneChar <= "9" Then tmp3 &= OneChar
                 Next
 
                 '从其中提取日期,如不是日期，则滚
@@ -494,12 +494,12 @@ Public Class Form1
                         ' change, so the time keeps its colons.
                         tmpDat = Replace(tmpDat, "-", ":")
                         IsOk = True
-                        ItmNe = tmpDat
+                        NameDate = tmpDat
                         Exit For
                     End If
                 Next
-                ' An empty ItmNe means no date is written from the name.
-                If Not IsOk Then ItmNe = ""
+                ' An empty NameDate means no date is written from the name.
+                If Not IsOk Then NameDate = ""
             End If
 
             ' A photo that cannot be read is passed over, in the first round too, and named at
@@ -517,12 +517,12 @@ Public Class Form1
                 Next
                 ' The Tmp.jpg of an earlier file goes first, so a photo that cannot be read or saved
                 ' is not overwritten with it.
-                File.Delete(bathmp & "\Tmp.jpg")
-                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                File.Delete(AppPath & "\Tmp.jpg")
+                GdiPlus.Save(img, AppPath & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
-                FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
             Else
 
@@ -535,17 +535,17 @@ Public Class Form1
                 For Each pv In img.PropertyItems
 
                     For i2 = 0 To DG.Rows.Count - 1
-                        Dim Goal As String
-                        Goal = DG.Rows(i2).Cells(0).Value
+                        Dim ItemName As String
+                        ItemName = DG.Rows(i2).Cells(0).Value
                         ' And binds tighter than Or. Without ChSumAll or CHTitle, every editable
                         ' label qualifies. With ChSumAll, only the five summary labels do; with
                         ' CHTitle, only the title.
-                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", Goal) And Not (ChSumAll.Checked Or CHTitle.Checked) Or ChSumAll.Checked And InStr(" 主题 关键字 作者 备注 标题 ", Goal) Or CHTitle.Checked And Goal = "标题" Then
+                        If InStr(" 设备制造商  相机型号 数码日期时间 原始日期时间 创建软件 图像说明 创建软件 软件版本 主题 关键字 作者 备注 标题  ", ItemName) And Not (ChSumAll.Checked Or CHTitle.Checked) Or ChSumAll.Checked And InStr(" 主题 关键字 作者 备注 标题 ", ItemName) Or CHTitle.Checked And ItemName = "标题" Then
                             pv.Id = CLng(DG.Rows(i2).Cells(2).Value)
 
 
                             '-------------------------------------------------------
-                            If InStr(" 主题 关键字 作者 备注 标题 ", Goal) > 0 Then
+                            If InStr(" 主题 关键字 作者 备注 标题 ", ItemName) > 0 Then
                                 pv.Type = 1
                                 Dim tmp As String
                                 Dim tmp2() As Byte
@@ -558,7 +558,7 @@ Public Class Form1
                                 pv.Len = tmp2.Length
                                 pv.Value = tmp2
                             Else
-                                If Goal = "创建软件" Then
+                                If ItemName = "创建软件" Then
                                     Dim tmp As Object
                                     tmp = DG.Rows(i2).Cells(1).Value
                                     Dim tmp2() As Byte
@@ -566,18 +566,18 @@ Public Class Form1
                                     pv.Type = 7
                                     pv.Len = tmp2.Length
                                     pv.Value = tmp2
-                                ElseIf InStr(" 数码日期时间 原始日期时间 ", Goal) > 0 Then
+                                ElseIf InStr(" 数码日期时间 原始日期时间 ", ItemName) > 0 Then
                                     Dim tmp As String
                                     tmp = DG.Rows(i2).Cells(1).Value
                                     Dim Aenc As New ASCIIEncoding
-                                    Dim Akt() As Byte
+                                    Dim DateBytes() As Byte
                                     ' Date rows are written as ASCII type 2. Setting bHadModDate
                                     ' keeps the grid date from being replaced by the file-name
                                     ' date. Once set, it stays True for the remaining files.
-                                    Akt = Aenc.GetBytes(tmp)
+                                    DateBytes = Aenc.GetBytes(tmp)
                                     pv.Type = 2
-                                    pv.Len = Akt.Length
-                                    pv.Value = Akt
+                                    pv.Len = DateBytes.Length
+                                    pv.Value = DateBytes
 
 
                                     bHadModDate = True
@@ -600,17 +600,15 @@ Public Class Form1
                     Next
                     Exit For
                 Next
-                If ItmNe <> "" And Not bHadModDate Then
+                If NameDate <> "" And Not bHadModDate Then
 
                     For Each pv In img.PropertyItems
-                        Dim tmp2 As String
-                        tmp2 = ItmNe
                         Dim Aenc As New ASCIIEncoding
-                        Dim Akt() As Byte
-                        Akt = Aenc.GetBytes(tmp2)
+                        Dim DateBytes() As Byte
+                        DateBytes = Aenc.GetBytes(NameDate)
                         pv.Type = 2
-                        pv.Len = Akt.Length
-                        pv.Value = Akt
+                        pv.Len = DateBytes.Length
+                        pv.Value = DateBytes
                         ' The same bytes go to both EXIF date tags, original and digitized.
                         pv.Id = 36867
                         img.SetPropertyItem(pv)
@@ -621,21 +619,21 @@ Public Class Form1
                 End If
 
 
-                File.Delete(bathmp & "\Tmp.jpg")
-                GdiPlus.Save(img, bathmp & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                File.Delete(AppPath & "\Tmp.jpg")
+                GdiPlus.Save(img, AppPath & "\Tmp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 img.Dispose()
                 img = Nothing
                 On Error Resume Next
                 ' Disposing img first released the lock on NewImgURL so it can be overwritten. On
                 ' failure the preview's picture is disposed and the copy is tried once more; a
                 ' photo that still fails is named at the end.
-                FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                 If Err.Number <> 0 Then
 
                     PictureBox1.Image.Dispose()
                     PictureBox1.Image = Nothing
                     On Error Resume Next
-                    FileCopy(bathmp & "\Tmp.jpg", NewImgURL)
+                    FileCopy(AppPath & "\Tmp.jpg", NewImgURL)
                     If Err.Number <> 0 Then ErrFiles &= vbCrLf & NewImgURL
                 End If
 
