@@ -8,7 +8,7 @@ Public Class Form1
     Dim StPosX As Long
     Dim StPosY As Long
     Dim EndPosX As Long
-    Dim EndPoxY As Long
+    Dim EndPosY As Long
     Dim NextP As Boolean
     Dim PreImg As Image
     Dim Draw As Boolean
