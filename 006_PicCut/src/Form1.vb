@@ -149,7 +149,7 @@ Public Class Form1
         CmdDo.Enabled = True
         Dim FileExt As String, Pos As Long
         Dim FileNamePath As String
-        Dim MyDir As Image, MyImg As Image
+        Dim SizeImg As Image, MyImg As Image
         Dim FileNm As String
         Dim PicX As Long, PicY As Long
         Pos = InStrRev(FDg.FileNames(0), IO.Path.DirectorySeparatorChar)
@@ -208,11 +208,11 @@ Public Class Form1
         End If
         DG.Rows(0).Selected = True
         Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
-        MyDir = Image.FromFile(FN)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        SizeImg = Image.FromFile(FN)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
         ' The preview is fitted to at most 560 x 511 with the aspect ratio kept. A 4000 x 3000
         ' image becomes 560 x 420, so ZoomRate = 4000/560 ≈ 7.14. A 3000 x 4000 image first
@@ -301,13 +301,13 @@ Public Class Form1
             DG.Rows(0).Selected = True
             Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
             If Dir(FN) <> "" Then
-                Dim MyDir As Image, MyImg As Image
+                Dim SizeImg As Image, MyImg As Image
                 Dim PicX As Long, PicY As Long
-                MyDir = Image.FromFile(FN)
-                PicX = MyDir.Width
-                PicY = MyDir.Height
-                MyDir.Dispose()
-                MyDir = Nothing
+                SizeImg = Image.FromFile(FN)
+                PicX = SizeImg.Width
+                PicY = SizeImg.Height
+                SizeImg.Dispose()
+                SizeImg = Nothing
                 Dim PicXs As Long = PicX, PicYs As Long = PicY
                 Dim LL As Double = PicX / PicY
                 If PicXs > 560 Then
@@ -549,12 +549,12 @@ Public Class Form1
     End Sub
 
     Private Sub UpdateMe(ByVal f As String)
-        Dim PicX As Long, PicY As Long, MyDir As Image
-        MyDir = Image.FromFile(f)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        Dim PicX As Long, PicY As Long, SizeImg As Image
+        SizeImg = Image.FromFile(f)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
         Dim LL As Double = PicX / PicY
         If PicXs > 560 Then
@@ -585,13 +585,13 @@ Public Class Form1
         ' A header has no row (index -1) and no picture to show.
         If e.RowIndex < 0 Then Exit Sub
         Dim FN As String = DG.Rows(e.RowIndex).Cells(2).Value & DG.Rows(e.RowIndex).Cells(0).Value & "." & DG.Rows(e.RowIndex).Cells(1).Value
-        Dim MyDir As Image, MyImg As Image
+        Dim SizeImg As Image, MyImg As Image
         Dim PicX As Long, PicY As Long
-        MyDir = Image.FromFile(FN)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        SizeImg = Image.FromFile(FN)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
         Dim LL As Double = PicX / PicY
         If PicXs > 560 Then
