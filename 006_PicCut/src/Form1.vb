@@ -217,14 +217,14 @@ Public Class Form1
         ' The preview is fitted to at most 560 x 511 with the aspect ratio kept. A 4000 x 3000
         ' image becomes 560 x 420, so ZoomRate = 4000/560 ≈ 7.14. A 3000 x 4000 image first
         ' becomes 560 x 747, then 383 x 511, so ZoomRate ≈ 7.83.
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ' ZoomRate converts preview pixels to image pixels. Every margin in pixel mode and every
         ' TL/TT/TW/TH set from the mouse is multiplied by it.
@@ -309,14 +309,14 @@ Public Class Form1
                 SizeImg.Dispose()
                 SizeImg = Nothing
                 Dim PicXs As Long = PicX, PicYs As Long = PicY
-                Dim LL As Double = PicX / PicY
+                Dim AspectRatio As Double = PicX / PicY
                 If PicXs > 560 Then
                     PicXs = 560
-                    PicYs = CLng(PicXs / LL)
+                    PicYs = CLng(PicXs / AspectRatio)
                 End If
                 If PicYs > 511 Then
                     PicYs = 511
-                    PicXs = CLng(PicYs * LL)
+                    PicXs = CLng(PicYs * AspectRatio)
                 End If
                 ZoomRate = PicX / PicXs
                 P.Width = PicXs
@@ -556,14 +556,14 @@ Public Class Form1
         SizeImg.Dispose()
         SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ZoomRate = PicX / PicXs
         P.Width = PicXs
@@ -593,14 +593,14 @@ Public Class Form1
         SizeImg.Dispose()
         SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ZoomRate = PicX / PicXs
         P.Width = PicXs
