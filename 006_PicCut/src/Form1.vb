@@ -166,7 +166,7 @@ Public Class Form1
             ' ExistFiles holds each added full path followed by a carriage return. The terminator
             ' stops one path from matching as the prefix of a longer one, so a file already listed
             ' is skipped.
-            If InStr(ExistFiles, FDg.FileNames(I) & Chr(013)) = 0 Then
+            If InStr(ExistFiles, FDg.FileNames(I) & vbCr) = 0 Then
                 Pos = InStrRev(FDg.FileNames(I), IO.Path.DirectorySeparatorChar)
                 FileNm = Mid(FDg.FileNames(I), Pos + 1)
                 Pos = InStrRev(FileNm, ".")
@@ -185,7 +185,7 @@ Public Class Form1
                 If MaxWidth < MyImg.Width Then MaxWidth = MyImg.Width
                 MyImg.Dispose()
                 MyImg = Nothing
-                ExistFiles = ExistFiles & FDg.FileNames(I) & Chr(013)
+                ExistFiles = ExistFiles & FDg.FileNames(I) & vbCr
                 Fi += 1
                 SBFC.Text = Fi
                 Application.DoEvents()
@@ -1251,7 +1251,7 @@ Public Class Form1
         Else
             ' Only the first match is removed, compared without regard to case, so the path can be
             ' added again later.
-            ExistFiles = Replace(ExistFiles, FN & Chr(013), "", 1, 1, CompareMethod.Text)
+            ExistFiles = Replace(ExistFiles, FN & vbCr, "", 1, 1, CompareMethod.Text)
             Fi -= 1
             SBFC.Text = Fi
             Exit Sub
