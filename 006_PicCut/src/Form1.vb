@@ -157,7 +157,7 @@ Public Class Form1
         ' file serves for every row.
         FileNamePath = Microsoft.VisualBasic.Left(FDg.FileNames(0), Pos)
         Me.Enabled = False
-        Dim I As Long = 0
+        Dim I As Long
         For I = 0 To FDg.FileNames.Count - 1
             ' Progress is in percent. For example, item 3 of 8 gives 300/8 = 37.5, which is stored
             ' as 38.
@@ -281,8 +281,7 @@ Public Class Form1
         DG.Rows.Clear()
         Me.Enabled = False
         CmdDo.Enabled = False
-        Dim T As String = LIn.Text
-        SearchFile(T, DG, "", ChSub.Checked)
+        SearchFile(LIn.Text, DG, "", ChSub.Checked)
         MsgBox("文件添加完毕！", MsgBoxStyle.Information, "消息")
         PB.Value = 0
         If OPA.Checked Then
@@ -472,11 +471,9 @@ Public Class Form1
                         ' when the folder already exists.
                         My.Computer.FileSystem.CreateDirectory(SavePath)
                     End If
-                    Dim V As Long
-                    V = SaveType
                     ' SaveType follows the format radio buttons: 0 jpg, 1 png, 2 gif, 3 tiff, 4
                     ' bmp.
-                    Select Case V
+                    Select Case SaveType
                         Case 0
                             FileExt = "jpg"
                         Case 1
