@@ -661,7 +661,7 @@ Public Class Form1
                 Dim g As Graphics = Graphics.FromImage(bmp)
                 Dim mypen As New Pen(Color.Red)
                 g.DrawImage(P.Image, 0, 0)
-                Dim bmp1 As New Bitmap(P.Width, P.Height)
+                Dim bmp1 As Bitmap
                 bmp1 = P.Image
                 g.DrawRectangle(Pens.Red, e.X, e.Y, RW, RH)
                 P.Image = bmp
@@ -896,7 +896,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -949,7 +948,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             ' The box is drawn in preview pixels, so image-pixel values are divided by ZoomRate.
             PosX = TL.Value / ZoomRate
@@ -984,7 +982,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             PosX = TL.Value / ZoomRate
             PosY = TT.Value / ZoomRate
@@ -1043,7 +1040,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -1117,7 +1113,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -1188,7 +1183,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
