@@ -423,19 +423,19 @@ Public Class Form1
                 Dim Rect As New Rectangle(PosX, PosY, W, H)
                 Dim ImgCut As Bitmap = Pic.Clone(Rect, Imaging.PixelFormat.Format32bppArgb)
                 If ChExif.Checked Then
-                    Dim ppp As PropertyItem() = Pic.PropertyItems
-                    Dim ppt As PropertyItem
-                    For Each ppt In ppp
+                    Dim PropItems As PropertyItem() = Pic.PropertyItems
+                    Dim PropItem As PropertyItem
+                    For Each PropItem In PropItems
                         ' Tag 0x0131 is the Exif/TIFF Software field. Its bytes are replaced with
                         ' the brand mark encoded as GB2312, and Len must match the new byte count.
-                        If ppt.Id = &H131 Then
+                        If PropItem.Id = &H131 Then
                             Dim byt As Byte() = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TMark.Text)
-                            ppt.Len = byt.Length
-                            ppt.Value = byt
+                            PropItem.Len = byt.Length
+                            PropItem.Value = byt
                         End If
                         ' Every property of the source, including the rewritten one, is copied
                         ' onto the cropped bitmap. Without this step the crop carries no metadata.
-                        ImgCut.SetPropertyItem(ppt)
+                        ImgCut.SetPropertyItem(PropItem)
                     Next
                 End If
                 Dim SavePath As String
