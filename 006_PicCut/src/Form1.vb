@@ -355,7 +355,7 @@ Public Class Form1
             Dim ChosenType As Long = SaveType
             If ChMan.Checked Then
                 ' In manual mode every control that could change the list or the paths is
-                ' disabled, because the loop above yields to the UI while it waits on each image.
+                ' disabled, because the loop below yields to the UI while it waits on each image.
                 CmdDo.Enabled = False
                 CmdIn.Enabled = False
                 CmdOut.Enabled = False
