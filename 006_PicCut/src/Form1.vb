@@ -8,7 +8,7 @@ Public Class Form1
     Dim StPosX As Long
     Dim StPosY As Long
     Dim EndPosX As Long
-    Dim EndPoxY As Long
+    Dim EndPosY As Long
     Dim NextP As Boolean
     Dim PreImg As Image
     Dim Draw As Boolean
@@ -149,7 +149,7 @@ Public Class Form1
         CmdDo.Enabled = True
         Dim FileExt As String, Pos As Long
         Dim FileNamePath As String
-        Dim MyDir As Image, MyImg As Image
+        Dim SizeImg As Image, MyImg As Image
         Dim FileNm As String
         Dim PicX As Long, PicY As Long
         Pos = InStrRev(FDg.FileNames(0), IO.Path.DirectorySeparatorChar)
@@ -157,7 +157,7 @@ Public Class Form1
         ' file serves for every row.
         FileNamePath = Microsoft.VisualBasic.Left(FDg.FileNames(0), Pos)
         Me.Enabled = False
-        Dim I As Long = 0
+        Dim I As Long
         For I = 0 To FDg.FileNames.Count - 1
             ' Progress is in percent. For example, item 3 of 8 gives 300/8 = 37.5, which is stored
             ' as 38.
@@ -166,7 +166,7 @@ Public Class Form1
             ' ExistFiles holds each added full path followed by a carriage return. The terminator
             ' stops one path from matching as the prefix of a longer one, so a file already listed
             ' is skipped.
-            If InStr(ExistFiles, FDg.FileNames(I) & Chr(013)) = 0 Then
+            If InStr(ExistFiles, FDg.FileNames(I) & vbCr) = 0 Then
                 Pos = InStrRev(FDg.FileNames(I), IO.Path.DirectorySeparatorChar)
                 FileNm = Mid(FDg.FileNames(I), Pos + 1)
                 Pos = InStrRev(FileNm, ".")
@@ -185,7 +185,7 @@ Public Class Form1
                 If MaxWidth < MyImg.Width Then MaxWidth = MyImg.Width
                 MyImg.Dispose()
                 MyImg = Nothing
-                ExistFiles = ExistFiles & FDg.FileNames(I) & Chr(013)
+                ExistFiles = ExistFiles & FDg.FileNames(I) & vbCr
                 Fi += 1
                 SBFC.Text = Fi
                 Application.DoEvents()
@@ -208,23 +208,23 @@ Public Class Form1
         End If
         DG.Rows(0).Selected = True
         Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
-        MyDir = Image.FromFile(FN)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        SizeImg = Image.FromFile(FN)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
         ' The preview is fitted to at most 560 x 511 with the aspect ratio kept. A 4000 x 3000
         ' image becomes 560 x 420, so ZoomRate = 4000/560 ≈ 7.14. A 3000 x 4000 image first
         ' becomes 560 x 747, then 383 x 511, so ZoomRate ≈ 7.83.
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ' ZoomRate converts preview pixels to image pixels. Every margin in pixel mode and every
         ' TL/TT/TW/TH set from the mouse is multiplied by it.
@@ -281,8 +281,7 @@ Public Class Form1
         DG.Rows.Clear()
         Me.Enabled = False
         CmdDo.Enabled = False
-        Dim T As String = LIn.Text
-        SearchFile(T, DG, "", ChSub.Checked)
+        SearchFile(LIn.Text, DG, "", ChSub.Checked)
         MsgBox("文件添加完毕！", MsgBoxStyle.Information, "消息")
         PB.Value = 0
         If OPA.Checked Then
@@ -301,22 +300,22 @@ Public Class Form1
             DG.Rows(0).Selected = True
             Dim FN As String = DG.Rows(0).Cells(2).Value & DG.Rows(0).Cells(0).Value & "." & DG.Rows(0).Cells(1).Value
             If Dir(FN) <> "" Then
-                Dim MyDir As Image, MyImg As Image
+                Dim SizeImg As Image, MyImg As Image
                 Dim PicX As Long, PicY As Long
-                MyDir = Image.FromFile(FN)
-                PicX = MyDir.Width
-                PicY = MyDir.Height
-                MyDir.Dispose()
-                MyDir = Nothing
+                SizeImg = Image.FromFile(FN)
+                PicX = SizeImg.Width
+                PicY = SizeImg.Height
+                SizeImg.Dispose()
+                SizeImg = Nothing
                 Dim PicXs As Long = PicX, PicYs As Long = PicY
-                Dim LL As Double = PicX / PicY
+                Dim AspectRatio As Double = PicX / PicY
                 If PicXs > 560 Then
                     PicXs = 560
-                    PicYs = CLng(PicXs / LL)
+                    PicYs = CLng(PicXs / AspectRatio)
                 End If
                 If PicYs > 511 Then
                     PicYs = 511
-                    PicXs = CLng(PicYs * LL)
+                    PicXs = CLng(PicYs * AspectRatio)
                 End If
                 ZoomRate = PicX / PicXs
                 P.Width = PicXs
@@ -356,7 +355,7 @@ Public Class Form1
             Dim ChosenType As Long = SaveType
             If ChMan.Checked Then
                 ' In manual mode every control that could change the list or the paths is
-                ' disabled, because the loop above yields to the UI while it waits on each image.
+                ' disabled, because the loop below yields to the UI while it waits on each image.
                 CmdDo.Enabled = False
                 CmdIn.Enabled = False
                 CmdOut.Enabled = False
@@ -424,19 +423,19 @@ Public Class Form1
                 Dim Rect As New Rectangle(PosX, PosY, W, H)
                 Dim ImgCut As Bitmap = Pic.Clone(Rect, Imaging.PixelFormat.Format32bppArgb)
                 If ChExif.Checked Then
-                    Dim ppp As PropertyItem() = Pic.PropertyItems
-                    Dim ppt As PropertyItem
-                    For Each ppt In ppp
+                    Dim PropItems As PropertyItem() = Pic.PropertyItems
+                    Dim PropItem As PropertyItem
+                    For Each PropItem In PropItems
                         ' Tag 0x0131 is the Exif/TIFF Software field. Its bytes are replaced with
                         ' the brand mark encoded as GB2312, and Len must match the new byte count.
-                        If ppt.Id = &H131 Then
+                        If PropItem.Id = &H131 Then
                             Dim byt As Byte() = System.Text.Encoding.GetEncoding("Gb2312").GetBytes(TMark.Text)
-                            ppt.Len = byt.Length
-                            ppt.Value = byt
+                            PropItem.Len = byt.Length
+                            PropItem.Value = byt
                         End If
                         ' Every property of the source, including the rewritten one, is copied
                         ' onto the cropped bitmap. Without this step the crop carries no metadata.
-                        ImgCut.SetPropertyItem(ppt)
+                        ImgCut.SetPropertyItem(PropItem)
                     Next
                 End If
                 Dim SavePath As String
@@ -472,11 +471,9 @@ Public Class Form1
                         ' when the folder already exists.
                         My.Computer.FileSystem.CreateDirectory(SavePath)
                     End If
-                    Dim V As Long
-                    V = SaveType
                     ' SaveType follows the format radio buttons: 0 jpg, 1 png, 2 gif, 3 tiff, 4
                     ' bmp.
-                    Select Case V
+                    Select Case SaveType
                         Case 0
                             FileExt = "jpg"
                         Case 1
@@ -549,21 +546,21 @@ Public Class Form1
     End Sub
 
     Private Sub UpdateMe(ByVal f As String)
-        Dim PicX As Long, PicY As Long, MyDir As Image
-        MyDir = Image.FromFile(f)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        Dim PicX As Long, PicY As Long, SizeImg As Image
+        SizeImg = Image.FromFile(f)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ZoomRate = PicX / PicXs
         P.Width = PicXs
@@ -585,22 +582,22 @@ Public Class Form1
         ' A header has no row (index -1) and no picture to show.
         If e.RowIndex < 0 Then Exit Sub
         Dim FN As String = DG.Rows(e.RowIndex).Cells(2).Value & DG.Rows(e.RowIndex).Cells(0).Value & "." & DG.Rows(e.RowIndex).Cells(1).Value
-        Dim MyDir As Image, MyImg As Image
+        Dim SizeImg As Image, MyImg As Image
         Dim PicX As Long, PicY As Long
-        MyDir = Image.FromFile(FN)
-        PicX = MyDir.Width
-        PicY = MyDir.Height
-        MyDir.Dispose()
-        MyDir = Nothing
+        SizeImg = Image.FromFile(FN)
+        PicX = SizeImg.Width
+        PicY = SizeImg.Height
+        SizeImg.Dispose()
+        SizeImg = Nothing
         Dim PicXs As Long = PicX, PicYs As Long = PicY
-        Dim LL As Double = PicX / PicY
+        Dim AspectRatio As Double = PicX / PicY
         If PicXs > 560 Then
             PicXs = 560
-            PicYs = CLng(PicXs / LL)
+            PicYs = CLng(PicXs / AspectRatio)
         End If
         If PicYs > 511 Then
             PicYs = 511
-            PicXs = CLng(PicYs * LL)
+            PicXs = CLng(PicYs * AspectRatio)
         End If
         ZoomRate = PicX / PicXs
         P.Width = PicXs
@@ -664,7 +661,7 @@ Public Class Form1
                 Dim g As Graphics = Graphics.FromImage(bmp)
                 Dim mypen As New Pen(Color.Red)
                 g.DrawImage(P.Image, 0, 0)
-                Dim bmp1 As New Bitmap(P.Width, P.Height)
+                Dim bmp1 As Bitmap
                 bmp1 = P.Image
                 g.DrawRectangle(Pens.Red, e.X, e.Y, RW, RH)
                 P.Image = bmp
@@ -899,7 +896,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -952,7 +948,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             ' The box is drawn in preview pixels, so image-pixel values are divided by ZoomRate.
             PosX = TL.Value / ZoomRate
@@ -987,7 +982,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             PosX = TL.Value / ZoomRate
             PosY = TT.Value / ZoomRate
@@ -1046,7 +1040,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -1120,7 +1113,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -1191,7 +1183,6 @@ Public Class Form1
             g = Graphics.FromImage(bmp)
             mypen = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            bmp1 = New Bitmap(P.Width, P.Height)
             bmp1 = P.Image
             If OPA.Checked Then
                 PosX = TL.Value / ZoomRate
@@ -1251,7 +1242,7 @@ Public Class Form1
         Else
             ' Only the first match is removed, compared without regard to case, so the path can be
             ' added again later.
-            ExistFiles = Replace(ExistFiles, FN & Chr(013), "", 1, 1, CompareMethod.Text)
+            ExistFiles = Replace(ExistFiles, FN & vbCr, "", 1, 1, CompareMethod.Text)
             Fi -= 1
             SBFC.Text = Fi
             Exit Sub
