@@ -51,7 +51,7 @@ Public Class FMain
         End If
         DelC = 0
         ReadType = "读取文件"
-        SplitTye = CmbSplit.SelectedIndex + 1
+        SplitType = CmbSplit.SelectedIndex + 1
         For Each f As String In LFiles.Items
             SrcFile = f
             Dim outFile As String = IO.Path.Combine(LOut.Text, IO.Path.GetFileName(f))

@@ -12,7 +12,7 @@ Module 通用
                                       (ByVal DirPath As String) As Long  '创建文件夹
     Public Declare Function PathFileExists Lib "shlwapi" Alias "PathFileExistsA" (ByVal pszPath As String) As Long '判断文件或文件夹是否存在
     Public objWordP, objWordDoc As Object
-    Public SplitTye As Integer
+    Public SplitType As Integer
     Public ReturnRexStr, Strdir As String
 
     Private Declare Function LCMapString Lib "kernel32" Alias "LCMapStringA" (ByVal Locale As Int32, ByVal dwMapFlags As Int32, ByVal lpSrcStr As String, ByVal cchSrc As Int32, ByVal lpDestStr As String, ByVal cchDest As Int32) As Int32
@@ -74,7 +74,7 @@ Module 通用
 
     ''' <summary>
     ''' Pos is shared module state, reused as a string index, a MsgBox result and a byte offset in
-    ''' MySpitTxt. Its value is not meaningful between calls.
+    ''' MySplitTxt. Its value is not meaningful between calls.
     ''' </summary>
     Public Dim Fi, Cp, Rc As Long
     Public Ld, ls, L, MeRun As Boolean
@@ -115,10 +115,10 @@ Module 通用
                     End If
                     DeleteRows(HasDoneStr, SrcFile, DelC)
                 ElseIf FMain.CmbReplType.SelectedIndex = 5 Then
-                    ' MySpitTxt splits HasDoneStr, not its SourceStr argument. Split type 5 also
+                    ' MySplitTxt splits HasDoneStr, not its SourceStr argument. Split type 5 also
                     ' reopens this same file by path, so the reader is closed first.
                     objReader.Close()
-                    MySpitTxt(HasDoneStr, strFilePath, FMain.LOut.Text, SplitTye)
+                    MySplitTxt(HasDoneStr, strFilePath, FMain.LOut.Text, SplitType)
                     GoTo ReadDone
                 ElseIf FMain.CmbReplType.SelectedIndex = 7 Then
                     objReader.Close()
@@ -645,10 +645,10 @@ ReadDone:
         SaveTxt(Outdir, HasDoneStr, "Utf-8")
     End Function
     ''' <summary>
-    ''' Splits HasDoneStr, not SourceStr. SplitTpye 1 splits on a delimiter, 2 by line count, 3 by
+    ''' Splits HasDoneStr, not SourceStr. SplitType 1 splits on a delimiter, 2 by line count, 3 by
     ''' characters per file, 4 rewraps into one file, and 5 splits by raw size in KB.
     ''' </summary>
-    Public Function MySpitTxt(ByVal SourceStr As String, ByVal Filename As String, ByVal Outdir As String, Optional ByVal SplitTpye As Integer = 2) As Boolean
+    Public Function MySplitTxt(ByVal SourceStr As String, ByVal Filename As String, ByVal Outdir As String, Optional ByVal SplitType As Integer = 2) As Boolean
         Dim TxtArr() As String
         Dim h, i, k, L As Long
         Dim n As String
@@ -658,7 +658,7 @@ ReadDone:
         i = 1
         L = InStrRev(Filename, IO.Path.DirectorySeparatorChar)
         Filename = Mid(Filename, L + 1)
-        If SplitTpye = 4 Then
+        If SplitType = 4 Then
             Outdir = Outdir & "\(按字数重新分段)" & Filename
         Else
             L = InStrRev(Filename, ".")
@@ -670,13 +670,13 @@ ReadDone:
             ' after the source file.
             Outdir = Outdir & "\" & Filename & "\" & Filename & "_分割"
 
-            If Not SplitTpye = 5 And Not SplitTpye = 1 Then
+            If Not SplitType = 5 And Not SplitType = 1 Then
                 TxtArr = Split(HasDoneStr, vbCrLf)
                 L = UBound(TxtArr)
             End If
         End If
 
-        Select Case SplitTpye
+        Select Case SplitType
             Case 1 '内容段分割法
                 Pos = InStr(HasDoneStr, FMain.TSpit.Text)
                 Do Until Pos = 0
