@@ -424,24 +424,24 @@ ReadDone:
         Return True
     End Function
     ''' <summary>
-    ''' Endcodeing either picks the output encoding or names a per-line transform. Transforms keep
+    ''' Encoding either picks the output encoding or names a per-line transform. Transforms keep
     ''' Encoding.Default for output. The source is always read as Encoding.Default. No value is ever
     ''' assigned, so the result is always False.
     ''' </summary>
-    Public Function TxtConvertEncoding(ByVal SourceFile As String, ByVal OutFile As String, Optional Endcodeing As String = "Utf-8") As Boolean
+    Public Function TxtConvertEncoding(ByVal SourceFile As String, ByVal OutFile As String, Optional Encoding As String = "Utf-8") As Boolean
         Dim encodetype As System.Text.Encoding = System.Text.Encoding.Default
         Dim strText As String
-        If Endcodeing = "ANSI" Then
+        If Encoding = "ANSI" Then
             ' The system's ANSI code page (GBK on a Chinese Windows).
             encodetype = System.Text.Encoding.Default
-        ElseIf Endcodeing = "Unicode" Then
+        ElseIf Encoding = "Unicode" Then
             encodetype = System.Text.Encoding.Unicode
-        ElseIf Endcodeing = "Unicode big endian" Then
+        ElseIf Encoding = "Unicode big endian" Then
             encodetype = System.Text.Encoding.BigEndianUnicode
-        ElseIf Endcodeing = "Utf-8" Then
+        ElseIf Encoding = "Utf-8" Then
             encodetype = System.Text.Encoding.UTF8
-        ElseIf Endcodeing = "中文简体" Then
-        ElseIf Endcodeing = "中文繁体" Then
+        ElseIf Encoding = "中文简体" Then
+        ElseIf Encoding = "中文繁体" Then
         End If
 
         Dim objreader As New System.IO.StreamReader(SourceFile, System.Text.Encoding.Default)
@@ -454,17 +454,17 @@ ReadDone:
         For m = 0 To UBound(SplitedStr)
             ' Loops only to retry the write after a disk-full prompt.
             Do
-                If Endcodeing = "中文简体" Then
+                If Encoding = "中文简体" Then
                     SplitedStr(m) = StrConv(SplitedStr(m), LanguageTo.SimplifiedChinese)
-                ElseIf Endcodeing = "中文繁体" Then
+                ElseIf Encoding = "中文繁体" Then
                     SplitedStr(m) = StrConv(SplitedStr(m), LanguageTo.TraditionnalChinese)
-                ElseIf Endcodeing = "半角" Then
+                ElseIf Encoding = "半角" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbNarrow)
-                ElseIf Endcodeing = "全角" Then
+                ElseIf Encoding = "全角" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbWide)
-                ElseIf Endcodeing = "全小写" Then
+                ElseIf Encoding = "全小写" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbLowerCase)
-                ElseIf Endcodeing = "全大写" Then
+                ElseIf Encoding = "全大写" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbUpperCase)
                 End If
                 On Error Resume Next
