@@ -91,7 +91,7 @@ Module 通用
     ''' The return value is always the empty string. The processed text is left in HasDoneStr for
     ''' the caller to save. When ReadType is "导入操作列表", rows go to FMain.LV and Ops instead.
     ''' </summary>
-    Public Function ReadTxt(ByVal strFilePath As String, TempENG As String) As String
+    Public Function ReadTxt(ByVal strFilePath As String, EncodingName As String) As String
         Dim s As Integer = 0
         Dim strReadLine As String
         Dim strReadLine2 As String = ""
@@ -321,7 +321,7 @@ ReadDone:
         FMain.Text = FMain.Tag
         Return ReadTxt
     End Function
-    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, TempENG As String) As Boolean
+    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, EncodingName As String) As Boolean
         Dim strFilePath2 As String = strFilePath
         ' Dir returns "" when the path does not exist. An existing file is removed before the
         ' writer recreates it.
@@ -331,7 +331,7 @@ ReadDone:
         Dim o, L, h, R As Long
         Dim x As Integer
         '打开文本文件
-        Dim objWriter As New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(TempENG))
+        Dim objWriter As New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(EncodingName))
         ' Each element is written with WriteLine. Text ending in CRLF splits into a final empty
         ' element: "a\r\nb\r\n" is written as "a\r\nb\r\n\r\n".
         Dim SplitedStr() As String = Split(strText, vbCrLf)
