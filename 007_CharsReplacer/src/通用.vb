@@ -322,7 +322,6 @@ ReadDone:
         Return ReadTxt
     End Function
     Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, EncodingName As String) As Boolean
-        Dim strFilePath2 As String = strFilePath
         ' Dir returns "" when the path does not exist. An existing file is removed before the
         ' writer recreates it.
         If Not Dir(strFilePath) = "" Then
@@ -363,7 +362,7 @@ ReadDone:
                         ' WriteLine; Cancel abandons the remaining lines, and the writer is still
                         ' closed below.
                         If Err().Number = 61 Then
-                            Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                            Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                             If Pos = vbRetry Then
                                 Continue Do
                             Else
@@ -387,7 +386,7 @@ ReadDone:
                             On Error Resume Next
                             objWriter.WriteLine(ReturnLine)
                             If Err().Number = 61 Then
-                                Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                                Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                                 If Pos = vbRetry Then
                                     Continue Do
                                 Else
@@ -405,7 +404,7 @@ ReadDone:
                     On Error Resume Next
                     objWriter.WriteLine(SplitedStr(x))
                     If Err().Number = 61 Then
-                        Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                        Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                         If Pos = vbRetry Then
                             Continue Do
                         Else
