@@ -36,7 +36,6 @@ Module 通用
         TraditionnalChinese = &H200
     End Enum
     Public Function StrConv(inputStr As String, TargetLanguage As LanguageTo) As String
-        StrConv = String.Empty
         StrConv = ChineseStrConv.StrConv(inputStr, TargetLanguage, 1033)
     End Function
     Public Function SimpOrTradChinese(StrToConvert As String, Optional ConvertToSimpleChinese As Boolean = True) As String
