@@ -96,7 +96,7 @@ Module 通用
         Dim strReadLine2 As String = ""
         Dim o, m, j As Integer
         Dim lineNo As Long
-        Dim d, addDone, lineBreak As Boolean
+        Dim found, addDone, lineBreak As Boolean
         Dim cw As System.DateTime
         Dim objReader As System.IO.StreamReader
         ReadTxt = ""
@@ -260,9 +260,9 @@ Module 通用
                             If FMain.ChRex.Checked Then
                                 DoneSLine = tb2
                                 ' DoneSLine is loaded with the replacement before the call and
-                                ' read back as the new line only when d comes back True.
-                                Call SearchStr(strReadLine, tb1, d, Not FMain.ChCase.Checked, False, 7)
-                                If d Then
+                                ' read back as the new line only when found comes back True.
+                                Call SearchStr(strReadLine, tb1, found, Not FMain.ChCase.Checked, False, 7)
+                                If found Then
                                     strReadLine = DoneSLine
                                 End If
                             Else
