@@ -791,13 +791,13 @@ ReadDone:
         HasDoneStr = ""
         Dim cC As String
         Dim n, m, k, o, p As Long
-        Dim r2 As Boolean, Ts As String = ""
+        Dim firstDropped As Boolean, Ts As String = ""
         o = UBound(arrRows)
         If FMain.Op1.Checked Then
             For m = 0 To o
                 ' Drops only the first non-blank line; blank lines before it are kept.
-                If Not Trim(arrRows(m)) = "" And Not r2 Then
-                    r2 = True
+                If Not Trim(arrRows(m)) = "" And Not firstDropped Then
+                    firstDropped = True
                 Else
                     HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                 End If
