@@ -859,8 +859,8 @@ ReadDone:
                 HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
             Next
         ElseIf FMain.Op6.Checked Then
-            Dim aa As String
-            aa = vbCr
+            Dim deletedRows As String
+            deletedRows = vbCr
             Dim NA As Long = 0
             If FMain.ChRevert.Checked = True Then
                 For m = o To 0 Step -1
@@ -868,7 +868,7 @@ ReadDone:
                         NA += 1
                         ' Indexes are stored as "\r3\r5\r", so the CR-bounded lookup stops "1"
                         ' from matching "11".
-                        aa = aa & m & vbCr
+                        deletedRows = deletedRows & m & vbCr
                     Else
                         If NA >= Val(FMain.TDeleteRows.Text) Then
                             Exit For
@@ -876,7 +876,7 @@ ReadDone:
                     End If
                 Next
                 For m = 0 To o
-                    If InStr(aa, vbCr & m & vbCr) = 0 Then
+                    If InStr(deletedRows, vbCr & m & vbCr) = 0 Then
                         HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                     End If
                 Next
