@@ -763,18 +763,18 @@ ReadDone:
     ''' True when SubKey opens read-only under HKCU (MyUser) or otherwise under HKLM.
     ''' </summary>
     Public Function OfficeInstall(ByVal MyUser As Boolean, ByVal MyMachine As Boolean, ByVal SubKey As String) As Boolean
-        Dim Hki As Microsoft.Win32.RegistryKey
-        Dim Hki1 As Microsoft.Win32.RegistryKey
-        Dim Hki2 As Microsoft.Win32.RegistryKey
-        Dim Hki3 As Microsoft.Win32.RegistryKey
+        Dim MachineRoot As Microsoft.Win32.RegistryKey
+        Dim MachineKey As Microsoft.Win32.RegistryKey
+        Dim UserRoot As Microsoft.Win32.RegistryKey
+        Dim UserKey As Microsoft.Win32.RegistryKey
         If MyUser Then
-            Hki2 = Microsoft.Win32.Registry.CurrentUser
-            Hki3 = Hki2.OpenSubKey(SubKey, False)
-            If Not Hki3 Is Nothing Then OfficeInstall = True
+            UserRoot = Microsoft.Win32.Registry.CurrentUser
+            UserKey = UserRoot.OpenSubKey(SubKey, False)
+            If Not UserKey Is Nothing Then OfficeInstall = True
         Else
-            Hki = Microsoft.Win32.Registry.LocalMachine
-            Hki1 = Hki.OpenSubKey(SubKey, False)
-            If Not Hki1 Is Nothing Then OfficeInstall = True
+            MachineRoot = Microsoft.Win32.Registry.LocalMachine
+            MachineKey = MachineRoot.OpenSubKey(SubKey, False)
+            If Not MachineKey Is Nothing Then OfficeInstall = True
         End If
     End Function
     ''' <summary>
