@@ -75,7 +75,7 @@ Module 通用
     ''' Pos is shared module state, reused as a string index, a MsgBox result and a byte offset in
     ''' MySplitTxt. Its value is not meaningful between calls.
     ''' </summary>
-    Public Dim Fi, Cp, Rc As Long
+    Public Fi, Cp, Rc As Long
     Public Ld, ls, L, MeRun As Boolean
     Public Pos As Long
     Public ExistFiles, Ops, ReadType, SaveType, HasDoneStr, DoneSLine As String
