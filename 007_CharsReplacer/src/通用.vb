@@ -71,12 +71,12 @@ Module 通用
         If Found Then DoneSLine = Rex.Replace(Text, If(DoneSLine, ""))
     End Sub
 
+    Public Fi, Cp, Rc As Long
+    Public Ld, ls, L, MeRun As Boolean
     ''' <summary>
     ''' Pos is shared module state, reused as a string index, a MsgBox result and a byte offset in
     ''' MySplitTxt. Its value is not meaningful between calls.
     ''' </summary>
-    Public Fi, Cp, Rc As Long
-    Public Ld, ls, L, MeRun As Boolean
     Public Pos As Long
     Public ExistFiles, Ops, ReadType, SaveType, HasDoneStr, DoneSLine As String
     Public Abort, Pause As Boolean
