@@ -12,7 +12,7 @@ Module 通用
                                       (ByVal DirPath As String) As Long  '创建文件夹
     Public Declare Function PathFileExists Lib "shlwapi" Alias "PathFileExistsA" (ByVal pszPath As String) As Long '判断文件或文件夹是否存在
     Public objWordP, objWordDoc As Object
-    Public SplitTye As Integer
+    Public SplitType As Integer
     Public ReturnRexStr, Strdir As String
 
     Private Declare Function LCMapString Lib "kernel32" Alias "LCMapStringA" (ByVal Locale As Int32, ByVal dwMapFlags As Int32, ByVal lpSrcStr As String, ByVal cchSrc As Int32, ByVal lpDestStr As String, ByVal cchDest As Int32) As Int32
@@ -36,7 +36,6 @@ Module 通用
         TraditionnalChinese = &H200
     End Enum
     Public Function StrConv(inputStr As String, TargetLanguage As LanguageTo) As String
-        StrConv = String.Empty
         StrConv = ChineseStrConv.StrConv(inputStr, TargetLanguage, 1033)
     End Function
     Public Function SimpOrTradChinese(StrToConvert As String, Optional ConvertToSimpleChinese As Boolean = True) As String
@@ -72,12 +71,12 @@ Module 通用
         If Found Then DoneSLine = Rex.Replace(Text, If(DoneSLine, ""))
     End Sub
 
+    Public Fi, Cp, Rc As Long
+    Public Ld, ls, L, MeRun As Boolean
     ''' <summary>
     ''' Pos is shared module state, reused as a string index, a MsgBox result and a byte offset in
-    ''' MySpitTxt. Its value is not meaningful between calls.
+    ''' MySplitTxt. Its value is not meaningful between calls.
     ''' </summary>
-    Public Dim Fi, Cp, Rc As Long
-    Public Ld, ls, L, MeRun As Boolean
     Public Pos As Long
     Public ExistFiles, Ops, ReadType, SaveType, HasDoneStr, DoneSLine As String
     Public Abort, Pause As Boolean
@@ -91,13 +90,13 @@ Module 通用
     ''' The return value is always the empty string. The processed text is left in HasDoneStr for
     ''' the caller to save. When ReadType is "导入操作列表", rows go to FMain.LV and Ops instead.
     ''' </summary>
-    Public Function ReadTxt(ByVal strFilePath As String, TempENG As String) As String
+    Public Function ReadTxt(ByVal strFilePath As String, EncodingName As String) As String
         Dim s As Integer = 0
         Dim strReadLine As String
         Dim strReadLine2 As String = ""
         Dim o, m, j As Integer
         Dim lineNo As Long
-        Dim d, addDone, lineBreak As Boolean
+        Dim found, addDone, lineBreak As Boolean
         Dim cw As System.DateTime
         Dim objReader As System.IO.StreamReader
         ReadTxt = ""
@@ -115,10 +114,10 @@ Module 通用
                     End If
                     DeleteRows(HasDoneStr, SrcFile, DelC)
                 ElseIf FMain.CmbReplType.SelectedIndex = 5 Then
-                    ' MySpitTxt splits HasDoneStr, not its SourceStr argument. Split type 5 also
+                    ' MySplitTxt splits HasDoneStr, not its SourceStr argument. Split type 5 also
                     ' reopens this same file by path, so the reader is closed first.
                     objReader.Close()
-                    MySpitTxt(HasDoneStr, strFilePath, FMain.LOut.Text, SplitTye)
+                    MySplitTxt(HasDoneStr, strFilePath, FMain.LOut.Text, SplitType)
                     GoTo ReadDone
                 ElseIf FMain.CmbReplType.SelectedIndex = 7 Then
                     objReader.Close()
@@ -261,9 +260,9 @@ Module 通用
                             If FMain.ChRex.Checked Then
                                 DoneSLine = tb2
                                 ' DoneSLine is loaded with the replacement before the call and
-                                ' read back as the new line only when d comes back True.
-                                Call SearchStr(strReadLine, tb1, d, Not FMain.ChCase.Checked, False, 7)
-                                If d Then
+                                ' read back as the new line only when found comes back True.
+                                Call SearchStr(strReadLine, tb1, found, Not FMain.ChCase.Checked, False, 7)
+                                If found Then
                                     strReadLine = DoneSLine
                                 End If
                             Else
@@ -321,8 +320,7 @@ ReadDone:
         FMain.Text = FMain.Tag
         Return ReadTxt
     End Function
-    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, TempENG As String) As Boolean
-        Dim strFilePath2 As String = strFilePath
+    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, EncodingName As String) As Boolean
         ' Dir returns "" when the path does not exist. An existing file is removed before the
         ' writer recreates it.
         If Not Dir(strFilePath) = "" Then
@@ -331,7 +329,7 @@ ReadDone:
         Dim o, L, h, R As Long
         Dim x As Integer
         '打开文本文件
-        Dim objWriter As New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(TempENG))
+        Dim objWriter As New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(EncodingName))
         ' Each element is written with WriteLine. Text ending in CRLF splits into a final empty
         ' element: "a\r\nb\r\n" is written as "a\r\nb\r\n\r\n".
         Dim SplitedStr() As String = Split(strText, vbCrLf)
@@ -363,7 +361,7 @@ ReadDone:
                         ' WriteLine; Cancel abandons the remaining lines, and the writer is still
                         ' closed below.
                         If Err().Number = 61 Then
-                            Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                            Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                             If Pos = vbRetry Then
                                 Continue Do
                             Else
@@ -387,7 +385,7 @@ ReadDone:
                             On Error Resume Next
                             objWriter.WriteLine(ReturnLine)
                             If Err().Number = 61 Then
-                                Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                                Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                                 If Pos = vbRetry Then
                                     Continue Do
                                 Else
@@ -405,7 +403,7 @@ ReadDone:
                     On Error Resume Next
                     objWriter.WriteLine(SplitedStr(x))
                     If Err().Number = 61 Then
-                        Pos = MsgBox(Left(strFilePath2, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
+                        Pos = MsgBox(Left(strFilePath, 1) & "磁盘空间已满，请清理释放空间后重试保存！", vbExclamation + vbRetryCancel, "消息")
                         If Pos = vbRetry Then
                             Continue Do
                         Else
@@ -424,24 +422,24 @@ ReadDone:
         Return True
     End Function
     ''' <summary>
-    ''' Endcodeing either picks the output encoding or names a per-line transform. Transforms keep
+    ''' Encoding either picks the output encoding or names a per-line transform. Transforms keep
     ''' Encoding.Default for output. The source is always read as Encoding.Default. No value is ever
     ''' assigned, so the result is always False.
     ''' </summary>
-    Public Function TxtConvertEncoding(ByVal SourceFile As String, ByVal OutFile As String, Optional Endcodeing As String = "Utf-8") As Boolean
+    Public Function TxtConvertEncoding(ByVal SourceFile As String, ByVal OutFile As String, Optional Encoding As String = "Utf-8") As Boolean
         Dim encodetype As System.Text.Encoding = System.Text.Encoding.Default
         Dim strText As String
-        If Endcodeing = "ANSI" Then
+        If Encoding = "ANSI" Then
             ' The system's ANSI code page (GBK on a Chinese Windows).
             encodetype = System.Text.Encoding.Default
-        ElseIf Endcodeing = "Unicode" Then
+        ElseIf Encoding = "Unicode" Then
             encodetype = System.Text.Encoding.Unicode
-        ElseIf Endcodeing = "Unicode big endian" Then
+        ElseIf Encoding = "Unicode big endian" Then
             encodetype = System.Text.Encoding.BigEndianUnicode
-        ElseIf Endcodeing = "Utf-8" Then
+        ElseIf Encoding = "Utf-8" Then
             encodetype = System.Text.Encoding.UTF8
-        ElseIf Endcodeing = "中文简体" Then
-        ElseIf Endcodeing = "中文繁体" Then
+        ElseIf Encoding = "中文简体" Then
+        ElseIf Encoding = "中文繁体" Then
         End If
 
         Dim objreader As New System.IO.StreamReader(SourceFile, System.Text.Encoding.Default)
@@ -454,17 +452,17 @@ ReadDone:
         For m = 0 To UBound(SplitedStr)
             ' Loops only to retry the write after a disk-full prompt.
             Do
-                If Endcodeing = "中文简体" Then
+                If Encoding = "中文简体" Then
                     SplitedStr(m) = StrConv(SplitedStr(m), LanguageTo.SimplifiedChinese)
-                ElseIf Endcodeing = "中文繁体" Then
+                ElseIf Encoding = "中文繁体" Then
                     SplitedStr(m) = StrConv(SplitedStr(m), LanguageTo.TraditionnalChinese)
-                ElseIf Endcodeing = "半角" Then
+                ElseIf Encoding = "半角" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbNarrow)
-                ElseIf Endcodeing = "全角" Then
+                ElseIf Encoding = "全角" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbWide)
-                ElseIf Endcodeing = "全小写" Then
+                ElseIf Encoding = "全小写" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbLowerCase)
-                ElseIf Endcodeing = "全大写" Then
+                ElseIf Encoding = "全大写" Then
                     SplitedStr(m) = Microsoft.VisualBasic.StrConv(SplitedStr(m), vbUpperCase)
                 End If
                 On Error Resume Next
@@ -645,10 +643,10 @@ ReadDone:
         SaveTxt(Outdir, HasDoneStr, "Utf-8")
     End Function
     ''' <summary>
-    ''' Splits HasDoneStr, not SourceStr. SplitTpye 1 splits on a delimiter, 2 by line count, 3 by
+    ''' Splits HasDoneStr, not SourceStr. SplitType 1 splits on a delimiter, 2 by line count, 3 by
     ''' characters per file, 4 rewraps into one file, and 5 splits by raw size in KB.
     ''' </summary>
-    Public Function MySpitTxt(ByVal SourceStr As String, ByVal Filename As String, ByVal Outdir As String, Optional ByVal SplitTpye As Integer = 2) As Boolean
+    Public Function MySplitTxt(ByVal SourceStr As String, ByVal Filename As String, ByVal Outdir As String, Optional ByVal SplitType As Integer = 2) As Boolean
         Dim TxtArr() As String
         Dim h, i, k, L As Long
         Dim n As String
@@ -658,7 +656,7 @@ ReadDone:
         i = 1
         L = InStrRev(Filename, IO.Path.DirectorySeparatorChar)
         Filename = Mid(Filename, L + 1)
-        If SplitTpye = 4 Then
+        If SplitType = 4 Then
             Outdir = Outdir & "\(按字数重新分段)" & Filename
         Else
             L = InStrRev(Filename, ".")
@@ -670,13 +668,13 @@ ReadDone:
             ' after the source file.
             Outdir = Outdir & "\" & Filename & "\" & Filename & "_分割"
 
-            If Not SplitTpye = 5 And Not SplitTpye = 1 Then
+            If Not SplitType = 5 And Not SplitType = 1 Then
                 TxtArr = Split(HasDoneStr, vbCrLf)
                 L = UBound(TxtArr)
             End If
         End If
 
-        Select Case SplitTpye
+        Select Case SplitType
             Case 1 '内容段分割法
                 Pos = InStr(HasDoneStr, FMain.TSpit.Text)
                 Do Until Pos = 0
@@ -765,18 +763,18 @@ ReadDone:
     ''' True when SubKey opens read-only under HKCU (MyUser) or otherwise under HKLM.
     ''' </summary>
     Public Function OfficeInstall(ByVal MyUser As Boolean, ByVal MyMachine As Boolean, ByVal SubKey As String) As Boolean
-        Dim Hki As Microsoft.Win32.RegistryKey
-        Dim Hki1 As Microsoft.Win32.RegistryKey
-        Dim Hki2 As Microsoft.Win32.RegistryKey
-        Dim Hki3 As Microsoft.Win32.RegistryKey
+        Dim MachineRoot As Microsoft.Win32.RegistryKey
+        Dim MachineKey As Microsoft.Win32.RegistryKey
+        Dim UserRoot As Microsoft.Win32.RegistryKey
+        Dim UserKey As Microsoft.Win32.RegistryKey
         If MyUser Then
-            Hki2 = Microsoft.Win32.Registry.CurrentUser
-            Hki3 = Hki2.OpenSubKey(SubKey, False)
-            If Not Hki3 Is Nothing Then OfficeInstall = True
+            UserRoot = Microsoft.Win32.Registry.CurrentUser
+            UserKey = UserRoot.OpenSubKey(SubKey, False)
+            If Not UserKey Is Nothing Then OfficeInstall = True
         Else
-            Hki = Microsoft.Win32.Registry.LocalMachine
-            Hki1 = Hki.OpenSubKey(SubKey, False)
-            If Not Hki1 Is Nothing Then OfficeInstall = True
+            MachineRoot = Microsoft.Win32.Registry.LocalMachine
+            MachineKey = MachineRoot.OpenSubKey(SubKey, False)
+            If Not MachineKey Is Nothing Then OfficeInstall = True
         End If
     End Function
     ''' <summary>
@@ -793,13 +791,13 @@ ReadDone:
         HasDoneStr = ""
         Dim cC As String
         Dim n, m, k, o, p As Long
-        Dim r2 As Boolean, Ts As String = ""
+        Dim firstDropped As Boolean, Ts As String = ""
         o = UBound(arrRows)
         If FMain.Op1.Checked Then
             For m = 0 To o
                 ' Drops only the first non-blank line; blank lines before it are kept.
-                If Not Trim(arrRows(m)) = "" And Not r2 Then
-                    r2 = True
+                If Not Trim(arrRows(m)) = "" And Not firstDropped Then
+                    firstDropped = True
                 Else
                     HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                 End If
@@ -861,8 +859,8 @@ ReadDone:
                 HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
             Next
         ElseIf FMain.Op6.Checked Then
-            Dim aa As String
-            aa = vbCr
+            Dim deletedRows As String
+            deletedRows = vbCr
             Dim NA As Long = 0
             If FMain.ChRevert.Checked = True Then
                 For m = o To 0 Step -1
@@ -870,7 +868,7 @@ ReadDone:
                         NA += 1
                         ' Indexes are stored as "\r3\r5\r", so the CR-bounded lookup stops "1"
                         ' from matching "11".
-                        aa = aa & m & vbCr
+                        deletedRows = deletedRows & m & vbCr
                     Else
                         If NA >= Val(FMain.TDeleteRows.Text) Then
                             Exit For
@@ -878,7 +876,7 @@ ReadDone:
                     End If
                 Next
                 For m = 0 To o
-                    If InStr(aa, vbCr & m & vbCr) = 0 Then
+                    If InStr(deletedRows, vbCr & m & vbCr) = 0 Then
                         HasDoneStr = HasDoneStr & arrRows(m) & vbCrLf
                     End If
                 Next
