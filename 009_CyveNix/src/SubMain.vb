@@ -696,8 +696,8 @@ Module SubMain
         FileStr.Close()
     End Function
 
-    Public Function SearchStr(ByVal StrForSearch As String, ByVal SearchPattern As String, Optional ByVal IngnorCase As Boolean = True, Optional ByVal Multilines As Boolean = True, Optional ByVal Groups As Integer = 7) As String()
-        'StrForSearch是要匹配的，SearchPattern是带匹配的正则式。如<title>(.*?)</title>，IngnorCase是否忽略大小写，Multilines是是否多行
+    Public Function SearchStr(ByVal StrForSearch As String, ByVal SearchPattern As String, Optional ByVal IgnoreCase As Boolean = True, Optional ByVal Multilines As Boolean = True, Optional ByVal Groups As Integer = 7) As String()
+        'StrForSearch是要匹配的，SearchPattern是带匹配的正则式。如<title>(.*?)</title>，IgnoreCase是否忽略大小写，Multilines是是否多行
         Dim i As Integer, J As Integer
         Dim matches As MatchCollection
         Dim bools As Boolean
@@ -706,15 +706,15 @@ Module SubMain
         Dim reg As Regex
         ' Multilines True adds Multiline, so ^ and $ match at each line. With IgnoreCase and
         ' Multilines False, Singleline is used instead, so . also matches line breaks.
-        If (IngnorCase = True And Multilines = True) Then
+        If (IgnoreCase = True And Multilines = True) Then
             reg = New Regex(SearchPattern, RegexOptions.IgnoreCase Or RegexOptions.Multiline)
-        ElseIf (IngnorCase = True And Multilines = False) Then
+        ElseIf (IgnoreCase = True And Multilines = False) Then
             reg = New Regex(SearchPattern, RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-        ElseIf (IngnorCase = False And Multilines = True) Then
+        ElseIf (IgnoreCase = False And Multilines = True) Then
             reg = New Regex(SearchPattern, RegexOptions.Multiline)
         ElseIf (Multilines = True) Then
             reg = New Regex(SearchPattern, RegexOptions.Multiline)
-        ElseIf (IngnorCase = True) Then
+        ElseIf (IgnoreCase = True) Then
             reg = New Regex(SearchPattern, RegexOptions.IgnoreCase)
         Else
             reg = New Regex(SearchPattern, RegexOptions.None)
