@@ -573,15 +573,14 @@ Public Class Form1
     ''' folder that does not exist returns at once, and the return value is always an empty string.
     ''' </summary>
     Function SearchFile(ByVal folder As String)
-        Dim jkl As String
+        Dim ExtPattern As String
         Dim Files, Dirs As String()
         Dim Fl As Long
         If Not Directory.Exists(folder) Then Return String.Empty
         '设置限制格式
         Files = Directory.GetFiles(folder)
-        Dim ks As Integer = 0
-        For i As Integer = ks To Files.GetUpperBound(0)
-            jkl = ""
+        For i As Integer = 0 To Files.GetUpperBound(0)
+            ExtPattern = ""
             Fl = InStrRev(Files(i), ".")
             ' A file without a dot makes Mid fail. The error is skipped, and Err.Number then keeps
             ' that file out unless rename mode is on.
@@ -589,9 +588,9 @@ Public Class Form1
             ' The extension is turned into "*.ext" and looked up as a substring of FO.Filter. Any
             ' extension contained in a listed one also passes, for example "*.htm" inside
             ' "*.html".
-            jkl = "*" & Mid(Files(i), CInt(Fl)).ToLower
+            ExtPattern = "*" & Mid(Files(i), CInt(Fl)).ToLower
             ' In rename mode every file is accepted, whatever its extension.
-            If Not ((InStr(FO.Filter, jkl) > 0 And Err.Number = 0) Or RRename.Checked) Then
+            If Not ((InStr(FO.Filter, ExtPattern) > 0 And Err.Number = 0) Or RRename.Checked) Then
             Else
                 ' Fi is shared with BCmdAdd_Click, so reading a folder adds to the files already
                 ' listed instead of starting from zero.
@@ -606,9 +605,8 @@ Public Class Form1
         If Not ChSub.Checked Then Return String.Empty
         '======================================================================================
         Dirs = Directory.GetDirectories(folder) '取得文件夹
-        Dim ss As Integer = 0
 
-        For i As Integer = ss To Dirs.GetUpperBound(0) '查找所有的子文件夹
+        For i As Integer = 0 To Dirs.GetUpperBound(0) '查找所有的子文件夹
             SearchFile(Dirs(i)) '执行本过程:再查找下一个
             Application.DoEvents()
         Next
