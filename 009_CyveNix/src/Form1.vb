@@ -528,12 +528,10 @@ Public Class Form1
         ' The button stays disabled until all picked files are listed, so a second click cannot
         ' start another add.
         BCmdAdd.Enabled = False
-        Dim strFilter As String
-        Dim sTmp As String = ""
+        Dim strFile As String
         ' Adding files appends to the list, so picking the same file twice lists it twice.
-        For Each strFilter In FO.FileNames
-            sTmp = strFilter
-            ListBox1.Items.Add(sTmp)
+        For Each strFile In FO.FileNames
+            ListBox1.Items.Add(strFile)
             Fi += 1
             LN.Text = "文件数：" & Fi
             Application.DoEvents()
