@@ -657,9 +657,9 @@ Public Class Form1
         Abort = False
         FailFiles = ""
         FailNum = 0
-        Dim xr As Boolean, MyD As Object, O As Object, Sj As Long
+        Dim Aborted As Boolean, MyD As Object, O As Object, Sj As Long
         Dim TJ, Ext As String, Fl As Long
-        Dim blermiss As Boolean
+        Dim WordStarted As Boolean
         Dim Hsw As Integer
         DelTxt = False
         OutPath = LDir.Text & "\"
@@ -697,7 +697,7 @@ Public Class Form1
         For i As Long = 0 To Fir - 1
             iii = iii + 1
             If Abort Then
-                xr = True
+                Aborted = True
                 Exit For
             Else
                 ListBox1.SelectedIndex = i
@@ -737,12 +737,12 @@ Public Class Form1
                     ' 不是DOC格式
                     On Error Resume Next
                     ' One Word instance is created on first need and reused for the rest of the
-                    ' run. blermiss marks that it must be shut down at lfF.
+                    ' run. WordStarted marks that it must be shut down at lfF.
                     If MyD Is Nothing Then MyD = CreateObject("Word.Application")
                     If MyD Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
                     MyD.Visible = 0
                     MyD.DisplayAlerts = 0
-                    blermiss = True
+                    WordStarted = True
                     On Error Resume Next
                     O = MyD.Documents.Open(tFiles)
                     If O Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
@@ -883,7 +883,7 @@ LADD:
             GoTo lfF
         End If
         ' After a stop, the success count is based on the iterations reached, not on Fir.
-        If xr Then
+        If Aborted Then
             sTmp = CLng(iii - FailNum)
         Else
             sTmp = Fir - FailNum
@@ -917,7 +917,7 @@ LADD:
 lfF:
         ' Word is only shut down if it was started in this run. Its alerts are restored before
         ' Quit, and the shared Tmp.doc is deleted afterwards.
-        If blermiss Then
+        If WordStarted Then
             MyD.DisplayAlerts = -1
             O.Saved = True
             O.Close()
