@@ -657,7 +657,7 @@ Public Class Form1
         Abort = False
         FailFiles = ""
         FailNum = 0
-        Dim Aborted As Boolean, MyD As Object, O As Object, Sj As Long
+        Dim Aborted As Boolean, oWord As Object, oDoc As Object, Sj As Long
         Dim TJ, Ext As String, Fl As Long
         Dim WordStarted As Boolean
         Dim Hsw As Integer
@@ -738,17 +738,17 @@ Public Class Form1
                     On Error Resume Next
                     ' One Word instance is created on first need and reused for the rest of the
                     ' run. WordStarted marks that it must be shut down at lfF.
-                    If MyD Is Nothing Then MyD = CreateObject("Word.Application")
-                    If MyD Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
-                    MyD.Visible = 0
-                    MyD.DisplayAlerts = 0
+                    If oWord Is Nothing Then oWord = CreateObject("Word.Application")
+                    If oWord Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
+                    oWord.Visible = 0
+                    oWord.DisplayAlerts = 0
                     WordStarted = True
                     On Error Resume Next
-                    O = MyD.Documents.Open(tFiles)
-                    If O Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
-                    O.SaveAs(LDir.Text & "\Tmp.doc")
-                    O.Close()
-                    O = Nothing
+                    oDoc = oWord.Documents.Open(tFiles)
+                    If oDoc Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
+                    oDoc.SaveAs(LDir.Text & "\Tmp.doc")
+                    oDoc.Close()
+                    oDoc = Nothing
                     ' Every converted file reuses the same Tmp.doc, so each one overwrites the
                     ' previous copy.
                     tFiles = LDir.Text & "\Tmp.doc"
@@ -918,12 +918,12 @@ lfF:
         ' Word is only shut down if it was started in this run. Its alerts are restored before
         ' Quit, and the shared Tmp.doc is deleted afterwards.
         If WordStarted Then
-            MyD.DisplayAlerts = -1
-            O.Saved = True
-            O.Close()
-            MyD.Quit()
-            O = Nothing
-            MyD = Nothing
+            oWord.DisplayAlerts = -1
+            oDoc.Saved = True
+            oDoc.Close()
+            oWord.Quit()
+            oDoc = Nothing
+            oWord = Nothing
             On Error Resume Next
             Kill(LDir.Text & "\Tmp.doc")
         End If
