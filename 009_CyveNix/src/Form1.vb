@@ -652,13 +652,13 @@ Public Class Form1
         LIn.Text = FD.SelectedPath
     End Sub
     Private Sub BCmdDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCmdDo.Click
-        Dim sTmpf As String = "", iii As Double
+        Dim sExt As String = "", iii As Double
         Dim sTmp As String
         Abort = False
         FailFiles = ""
         FailNum = 0
         Dim Aborted As Boolean, oWord As Object, oDoc As Object, Sj As Long
-        Dim TJ, Ext As String, Fl As Long
+        Dim TJ, BaseName As String, Fl As Long
         Dim WordStarted As Boolean
         Dim Hsw As Integer
         DelTxt = False
@@ -690,7 +690,7 @@ Public Class Form1
 
         Dim tFile As String
         Dim tFiles, iName As String
-        Dim Mystr As String = ""
+        Dim SrcDir As String = ""
         ' In-place saving is locked for the whole run because every output path below depends on
         ' it.
         ChSituSave.Enabled = False
@@ -704,21 +704,21 @@ Public Class Form1
                 Me.Text = Me.Tag & "   " & "正在处理..." & i + 1 & "/" & Fir
 
                 tFiles = ListBox1.Items.Item(i)
-                ' Mystr is the source folder, including its trailing backslash, used when saving
+                ' SrcDir is the source folder, including its trailing backslash, used when saving
                 ' next to the original.
                 If ChSituSave.Checked Then
                     Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
-                    Mystr = Strings.Left(tFiles, Sj)
+                    SrcDir = Strings.Left(tFiles, Sj)
                 End If
-                ' Splits the path into its parts. For example, "D:\a\report.docx" gives Ext
-                ' "report.docx", then MyName "report", sTmpf "docx", and Ext "report".
+                ' Splits the path into its parts. For example, "D:\a\report.docx" gives BaseName
+                ' "report.docx", then MyName "report", sExt "docx", and BaseName "report".
                 Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
-                Ext = Mid(tFiles, Sj + 1)
-                Sj = InStrRev(Ext, ".")
-                If Sj = 0 Then Sj = Len(Ext) + 1
-                MyName = Strings.Left(Ext, Sj - 1)
-                sTmpf = Mid(Ext, Sj + 1).ToLower
-                Ext = Strings.Left(Ext, Sj - 1)
+                BaseName = Mid(tFiles, Sj + 1)
+                Sj = InStrRev(BaseName, ".")
+                If Sj = 0 Then Sj = Len(BaseName) + 1
+                MyName = Strings.Left(BaseName, Sj - 1)
+                sExt = Mid(BaseName, Sj + 1).ToLower
+                BaseName = Strings.Left(BaseName, Sj - 1)
 
                 If RRename.Checked Then
                     Sj = InStrRev(ListBox1.Items.Item(i), "\")
@@ -733,7 +733,7 @@ Public Class Form1
                     iName = TJ & iName & sTmp
                     On Error Resume Next
                     Rename(ListBox1.Items.Item(i), iName)
-                ElseIf (InStr(sTmpf, "doc") = 0 And InStr(sTmpf, "pdf") = 0 And InStr(sTmpf, "xls") = 0 And InStr(sTmpf, "pp") = 0 And InStr(sTmpf, "po") = 0) Then
+                ElseIf (InStr(sExt, "doc") = 0 And InStr(sExt, "pdf") = 0 And InStr(sExt, "xls") = 0 And InStr(sExt, "pp") = 0 And InStr(sExt, "po") = 0) Then
                     ' 不是DOC格式
                     On Error Resume Next
                     ' One Word instance is created on first need and reused for the rest of the
@@ -761,16 +761,16 @@ Public Class Form1
                     GetPdfDocInfos(tFiles)
                 ElseIf RBDocToPdf.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".pdf"
+                        tFile = SrcDir & BaseName & ".pdf"
                     Else
-                        tFile = LDir.Text & Ext & ".pdf"
+                        tFile = LDir.Text & BaseName & ".pdf"
                     End If
                     DocToPdf(tFiles, tFile)
                 ElseIf (RDelHFs.Checked Or RDelHeaders.Checked Or RDelFooters.Checked) Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & "." & sTmpf
+                        tFile = SrcDir & BaseName & "." & sExt
                     Else
-                        tFile = LDir.Text & Ext & "." & sTmpf
+                        tFile = LDir.Text & BaseName & "." & sExt
                     End If
                     ' With overwrite on, the output path is the listed file, also after a Word
                     ' conversion into Tmp.doc.
@@ -784,9 +784,9 @@ Public Class Form1
                     End If
                 ElseIf (RAddHFs.Checked Or RAddHeaders.Checked Or RAddFooters.Checked) Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & "." & sTmpf
+                        tFile = SrcDir & BaseName & "." & sExt
                     Else
-                        tFile = LDir.Text & Ext & "." & sTmpf
+                        tFile = LDir.Text & BaseName & "." & sExt
                     End If
                     If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RAddHFs.Checked Then
@@ -806,69 +806,69 @@ Public Class Form1
                         Directory.CreateDirectory(fn1)
                     End If
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".jpg"
+                        tFile = SrcDir & BaseName & ".jpg"
                     Else
-                        tFile = LDir.Text & Ext & ".jpg"
+                        tFile = LDir.Text & BaseName & ".jpg"
                     End If
                     DocToJpg(tFiles, LDir.Text & "\" & MyName & "\")
                 ElseIf RBDocToTiff.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".tiff"
+                        tFile = SrcDir & BaseName & ".tiff"
                     Else
-                        tFile = LDir.Text & Ext & ".tiff"
+                        tFile = LDir.Text & BaseName & ".tiff"
                     End If
                     DocToTiff(tFiles, tFile)
                 ElseIf RBDocToTxt.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".txt"
+                        tFile = SrcDir & BaseName & ".txt"
                     Else
-                        tFile = LDir.Text & Ext & ".txt"
+                        tFile = LDir.Text & BaseName & ".txt"
                     End If
                     DocToTxt(tFiles, tFile, "txt")
                 ElseIf RBDocToHtml.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".html"
+                        tFile = SrcDir & BaseName & ".html"
                     Else
-                        tFile = LDir.Text & Ext & ".html"
+                        tFile = LDir.Text & BaseName & ".html"
                     End If
                     DocToHtml(tFiles, tFile)
                 ElseIf RBDocToSwf.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".swf"
+                        tFile = SrcDir & BaseName & ".swf"
                     Else
-                        tFile = LDir.Text & Ext & ".swf"
+                        tFile = LDir.Text & BaseName & ".swf"
                     End If
                     DocToSwf(tFiles, tFile)
                 ElseIf RBDocToSvg.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".svg"
+                        tFile = SrcDir & BaseName & ".svg"
                     Else
-                        tFile = LDir.Text & Ext & ".svg"
+                        tFile = LDir.Text & BaseName & ".svg"
                     End If
                     DocToSvg(tFiles, tFile)
                 ElseIf RBDocToXps.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".xps"
+                        tFile = SrcDir & BaseName & ".xps"
                     Else
-                        tFile = LDir.Text & Ext & ".xps"
+                        tFile = LDir.Text & BaseName & ".xps"
                     End If
                     DocToXps(tFiles, tFile)
                 ElseIf RBDocDocx.Checked Then
                     ' A .doc source becomes .docx, and any other extension becomes .doc.
-                    If sTmpf = "doc" Then
+                    If sExt = "doc" Then
                         If ChSituSave.Checked Then
-                            tFile = Mystr & Ext & ".docx"
+                            tFile = SrcDir & BaseName & ".docx"
                         Else
-                            tFile = LDir.Text & Ext & ".docx"
+                            tFile = LDir.Text & BaseName & ".docx"
                         End If
                     Else
                         If ChSituSave.Checked Then
-                            tFile = Mystr & Ext & ".doc"
+                            tFile = SrcDir & BaseName & ".doc"
                         Else
-                            tFile = LDir.Text & Ext & ".doc"
+                            tFile = LDir.Text & BaseName & ".doc"
                         End If
                     End If
-                    Doc2Docx(tFiles, tFile, If(sTmpf = "doc", "docx", "doc"))
+                    Doc2Docx(tFiles, tFile, If(sExt = "doc", "docx", "doc"))
                 End If
                 Application.DoEvents()
 LADD:
