@@ -798,12 +798,10 @@ Public Class Form1
                     End If
                     AddHeadFoots(tFiles, tFile)
                 ElseIf RBDocToJpg.Checked Then
-                    Dim fn As String = LDir.Text & "\" & MyName
                     ' Each source file gets its own image folder named after its base name.
                     ' CreateDirectory makes every missing folder of the path.
-                    If Not Directory.Exists(fn) Then
-                        Dim fn1 As String = LDir.Text & "\" & MyName & "\"
-                        Directory.CreateDirectory(fn1)
+                    If Not Directory.Exists(LDir.Text & "\" & MyName) Then
+                        Directory.CreateDirectory(LDir.Text & "\" & MyName & "\")
                     End If
                     If ChSituSave.Checked Then
                         tFile = SrcDir & BaseName & ".jpg"
