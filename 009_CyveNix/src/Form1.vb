@@ -156,22 +156,22 @@ Public Class Form1
         End If
 
         '增加页眉页脚内容
-        Dim Piu As Integer '增加页眉1，增加页脚2，全增加0
+        Dim AddMode As Integer '增加页眉1，增加页脚2，全增加0
         If RAddHeaders.Checked Then
-            Piu = 1
+            AddMode = 1
         ElseIf RAddFooters.Checked Then
-            Piu = 2
+            AddMode = 2
         Else
-            Piu = 0
+            AddMode = 0
         End If
         ' MoveToHeaderFooter creates the header or footer if the current section lacks one. This
         ' is why the alignment loops further down can find these entries even for kinds that get
         ' no text.
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderFirst)
         builder.Font.Color = LColor.BackColor
-        ' Piu is 1 for headers only, 2 for footers only and 0 for both. Headers are written unless
-        ' Piu is 2, and footers are written unless Piu is 1.
-        If Piu <> 2 Then
+        ' AddMode is 1 for headers only, 2 for footers only and 0 for both. Headers are written
+        ' unless AddMode is 2, and footers are written unless AddMode is 1.
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
@@ -212,7 +212,7 @@ Public Class Form1
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderPrimary)
         builder.Font.Color = LColor.BackColor
 
-        If Piu <> 2 Then
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -252,7 +252,7 @@ Public Class Form1
             builder.Write(SHeader)
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderEven)
-        If Piu <> 2 Then
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -287,7 +287,7 @@ Public Class Form1
 
         builder.MoveToHeaderFooter(HeaderFooterType.FooterFirst)
         builder.Font.Color = LColor.BackColor
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -329,7 +329,7 @@ Public Class Form1
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.FooterPrimary)
         builder.Font.Color = LColor.BackColor
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
 
             builder.Font.Name = CmbFontname.Text
@@ -370,7 +370,7 @@ Public Class Form1
             builder.Write(SFooter)
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.FooterEven)
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
