@@ -156,22 +156,22 @@ Public Class Form1
         End If
 
         '增加页眉页脚内容
-        Dim Piu As Integer '增加页眉1，增加页脚2，全增加0
+        Dim AddMode As Integer '增加页眉1，增加页脚2，全增加0
         If RAddHeaders.Checked Then
-            Piu = 1
+            AddMode = 1
         ElseIf RAddFooters.Checked Then
-            Piu = 2
+            AddMode = 2
         Else
-            Piu = 0
+            AddMode = 0
         End If
         ' MoveToHeaderFooter creates the header or footer if the current section lacks one. This
         ' is why the alignment loops further down can find these entries even for kinds that get
         ' no text.
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderFirst)
         builder.Font.Color = LColor.BackColor
-        ' Piu is 1 for headers only, 2 for footers only and 0 for both. Headers are written unless
-        ' Piu is 2, and footers are written unless Piu is 1.
-        If Piu <> 2 Then
+        ' AddMode is 1 for headers only, 2 for footers only and 0 for both. Headers are written
+        ' unless AddMode is 2, and footers are written unless AddMode is 1.
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
@@ -212,7 +212,7 @@ Public Class Form1
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderPrimary)
         builder.Font.Color = LColor.BackColor
 
-        If Piu <> 2 Then
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -252,7 +252,7 @@ Public Class Form1
             builder.Write(SHeader)
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.HeaderEven)
-        If Piu <> 2 Then
+        If AddMode <> 2 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -287,7 +287,7 @@ Public Class Form1
 
         builder.MoveToHeaderFooter(HeaderFooterType.FooterFirst)
         builder.Font.Color = LColor.BackColor
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -329,7 +329,7 @@ Public Class Form1
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.FooterPrimary)
         builder.Font.Color = LColor.BackColor
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
 
             builder.Font.Name = CmbFontname.Text
@@ -370,7 +370,7 @@ Public Class Form1
             builder.Write(SFooter)
         End If
         builder.MoveToHeaderFooter(HeaderFooterType.FooterEven)
-        If Piu <> 1 Then
+        If AddMode <> 1 Then
             builder.Font.Size = ConvertUtil.InchToPoint(Convert.ToDouble(NFontsize.Value / 72))
             builder.Font.Name = CmbFontname.Text
             If ChCompSpace.Checked Then builder.Font.Scaling = ScaleW
@@ -528,12 +528,10 @@ Public Class Form1
         ' The button stays disabled until all picked files are listed, so a second click cannot
         ' start another add.
         BCmdAdd.Enabled = False
-        Dim strFilter As String
-        Dim sTmp As String = ""
+        Dim strFile As String
         ' Adding files appends to the list, so picking the same file twice lists it twice.
-        For Each strFilter In FO.FileNames
-            sTmp = strFilter
-            ListBox1.Items.Add(sTmp)
+        For Each strFile In FO.FileNames
+            ListBox1.Items.Add(strFile)
             Fi += 1
             LN.Text = "文件数：" & Fi
             Application.DoEvents()
@@ -573,15 +571,14 @@ Public Class Form1
     ''' folder that does not exist returns at once, and the return value is always an empty string.
     ''' </summary>
     Function SearchFile(ByVal folder As String)
-        Dim jkl As String
+        Dim ExtPattern As String
         Dim Files, Dirs As String()
         Dim Fl As Long
         If Not Directory.Exists(folder) Then Return String.Empty
         '设置限制格式
         Files = Directory.GetFiles(folder)
-        Dim ks As Integer = 0
-        For i As Integer = ks To Files.GetUpperBound(0)
-            jkl = ""
+        For i As Integer = 0 To Files.GetUpperBound(0)
+            ExtPattern = ""
             Fl = InStrRev(Files(i), ".")
             ' A file without a dot makes Mid fail. The error is skipped, and Err.Number then keeps
             ' that file out unless rename mode is on.
@@ -589,9 +586,9 @@ Public Class Form1
             ' The extension is turned into "*.ext" and looked up as a substring of FO.Filter. Any
             ' extension contained in a listed one also passes, for example "*.htm" inside
             ' "*.html".
-            jkl = "*" & Mid(Files(i), CInt(Fl)).ToLower
+            ExtPattern = "*" & Mid(Files(i), CInt(Fl)).ToLower
             ' In rename mode every file is accepted, whatever its extension.
-            If Not ((InStr(FO.Filter, jkl) > 0 And Err.Number = 0) Or RRename.Checked) Then
+            If Not ((InStr(FO.Filter, ExtPattern) > 0 And Err.Number = 0) Or RRename.Checked) Then
             Else
                 ' Fi is shared with BCmdAdd_Click, so reading a folder adds to the files already
                 ' listed instead of starting from zero.
@@ -606,9 +603,8 @@ Public Class Form1
         If Not ChSub.Checked Then Return String.Empty
         '======================================================================================
         Dirs = Directory.GetDirectories(folder) '取得文件夹
-        Dim ss As Integer = 0
 
-        For i As Integer = ss To Dirs.GetUpperBound(0) '查找所有的子文件夹
+        For i As Integer = 0 To Dirs.GetUpperBound(0) '查找所有的子文件夹
             SearchFile(Dirs(i)) '执行本过程:再查找下一个
             Application.DoEvents()
         Next
@@ -656,14 +652,14 @@ Public Class Form1
         LIn.Text = FD.SelectedPath
     End Sub
     Private Sub BCmdDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCmdDo.Click
-        Dim sTmpf As String = "", iii As Double
+        Dim sExt As String = "", iii As Double
         Dim sTmp As String
         Abort = False
         FailFiles = ""
         FailNum = 0
-        Dim xr As Boolean, MyD As Object, O As Object, Sj As Long
-        Dim TJ, Ext As String, Fl As Long
-        Dim blermiss As Boolean
+        Dim Aborted As Boolean, oWord As Object, oDoc As Object, Sj As Long
+        Dim TJ, BaseName As String, Fl As Long
+        Dim WordStarted As Boolean
         Dim Hsw As Integer
         DelTxt = False
         OutPath = LDir.Text & "\"
@@ -694,35 +690,35 @@ Public Class Form1
 
         Dim tFile As String
         Dim tFiles, iName As String
-        Dim Mystr As String = ""
+        Dim SrcDir As String = ""
         ' In-place saving is locked for the whole run because every output path below depends on
         ' it.
         ChSituSave.Enabled = False
         For i As Long = 0 To Fir - 1
             iii = iii + 1
             If Abort Then
-                xr = True
+                Aborted = True
                 Exit For
             Else
                 ListBox1.SelectedIndex = i
                 Me.Text = Me.Tag & "   " & "正在处理..." & i + 1 & "/" & Fir
 
                 tFiles = ListBox1.Items.Item(i)
-                ' Mystr is the source folder, including its trailing backslash, used when saving
+                ' SrcDir is the source folder, including its trailing backslash, used when saving
                 ' next to the original.
                 If ChSituSave.Checked Then
                     Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
-                    Mystr = Strings.Left(tFiles, Sj)
+                    SrcDir = Strings.Left(tFiles, Sj)
                 End If
-                ' Splits the path into its parts. For example, "D:\a\report.docx" gives Ext
-                ' "report.docx", then MyName "report", sTmpf "docx", and Ext "report".
+                ' Splits the path into its parts. For example, "D:\a\report.docx" gives BaseName
+                ' "report.docx", then MyName "report", sExt "docx", and BaseName "report".
                 Sj = InStrRev(tFiles, Path.DirectorySeparatorChar)
-                Ext = Mid(tFiles, Sj + 1)
-                Sj = InStrRev(Ext, ".")
-                If Sj = 0 Then Sj = Len(Ext) + 1
-                MyName = Strings.Left(Ext, Sj - 1)
-                sTmpf = Mid(Ext, Sj + 1).ToLower
-                Ext = Strings.Left(Ext, Sj - 1)
+                BaseName = Mid(tFiles, Sj + 1)
+                Sj = InStrRev(BaseName, ".")
+                If Sj = 0 Then Sj = Len(BaseName) + 1
+                MyName = Strings.Left(BaseName, Sj - 1)
+                sExt = Mid(BaseName, Sj + 1).ToLower
+                BaseName = Strings.Left(BaseName, Sj - 1)
 
                 If RRename.Checked Then
                     Sj = InStrRev(ListBox1.Items.Item(i), "\")
@@ -737,22 +733,22 @@ Public Class Form1
                     iName = TJ & iName & sTmp
                     On Error Resume Next
                     Rename(ListBox1.Items.Item(i), iName)
-                ElseIf (InStr(sTmpf, "doc") = 0 And InStr(sTmpf, "pdf") = 0 And InStr(sTmpf, "xls") = 0 And InStr(sTmpf, "pp") = 0 And InStr(sTmpf, "po") = 0) Then
+                ElseIf (InStr(sExt, "doc") = 0 And InStr(sExt, "pdf") = 0 And InStr(sExt, "xls") = 0 And InStr(sExt, "pp") = 0 And InStr(sExt, "po") = 0) Then
                     ' 不是DOC格式
                     On Error Resume Next
                     ' One Word instance is created on first need and reused for the rest of the
-                    ' run. blermiss marks that it must be shut down at lfF.
-                    If MyD Is Nothing Then MyD = CreateObject("Word.Application")
-                    If MyD Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
-                    MyD.Visible = 0
-                    MyD.DisplayAlerts = 0
-                    blermiss = True
+                    ' run. WordStarted marks that it must be shut down at lfF.
+                    If oWord Is Nothing Then oWord = CreateObject("Word.Application")
+                    If oWord Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
+                    oWord.Visible = 0
+                    oWord.DisplayAlerts = 0
+                    WordStarted = True
                     On Error Resume Next
-                    O = MyD.Documents.Open(tFiles)
-                    If O Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
-                    O.SaveAs(LDir.Text & "\Tmp.doc")
-                    O.Close()
-                    O = Nothing
+                    oDoc = oWord.Documents.Open(tFiles)
+                    If oDoc Is Nothing Then FailNum = FailNum + 1 : FailFiles = FailFiles & tFiles & vbCrLf : GoTo LADD
+                    oDoc.SaveAs(LDir.Text & "\Tmp.doc")
+                    oDoc.Close()
+                    oDoc = Nothing
                     ' Every converted file reuses the same Tmp.doc, so each one overwrites the
                     ' previous copy.
                     tFiles = LDir.Text & "\Tmp.doc"
@@ -765,16 +761,16 @@ Public Class Form1
                     GetPdfDocInfos(tFiles)
                 ElseIf RBDocToPdf.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".pdf"
+                        tFile = SrcDir & BaseName & ".pdf"
                     Else
-                        tFile = LDir.Text & Ext & ".pdf"
+                        tFile = LDir.Text & BaseName & ".pdf"
                     End If
                     DocToPdf(tFiles, tFile)
                 ElseIf (RDelHFs.Checked Or RDelHeaders.Checked Or RDelFooters.Checked) Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & "." & sTmpf
+                        tFile = SrcDir & BaseName & "." & sExt
                     Else
-                        tFile = LDir.Text & Ext & "." & sTmpf
+                        tFile = LDir.Text & BaseName & "." & sExt
                     End If
                     ' With overwrite on, the output path is the listed file, also after a Word
                     ' conversion into Tmp.doc.
@@ -788,9 +784,9 @@ Public Class Form1
                     End If
                 ElseIf (RAddHFs.Checked Or RAddHeaders.Checked Or RAddFooters.Checked) Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & "." & sTmpf
+                        tFile = SrcDir & BaseName & "." & sExt
                     Else
-                        tFile = LDir.Text & Ext & "." & sTmpf
+                        tFile = LDir.Text & BaseName & "." & sExt
                     End If
                     If ChOver.Checked Then tFile = ListBox1.Items.Item(i)
                     If RAddHFs.Checked Then
@@ -802,77 +798,75 @@ Public Class Form1
                     End If
                     AddHeadFoots(tFiles, tFile)
                 ElseIf RBDocToJpg.Checked Then
-                    Dim fn As String = LDir.Text & "\" & MyName
                     ' Each source file gets its own image folder named after its base name.
                     ' CreateDirectory makes every missing folder of the path.
-                    If Not Directory.Exists(fn) Then
-                        Dim fn1 As String = LDir.Text & "\" & MyName & "\"
-                        Directory.CreateDirectory(fn1)
+                    If Not Directory.Exists(LDir.Text & "\" & MyName) Then
+                        Directory.CreateDirectory(LDir.Text & "\" & MyName & "\")
                     End If
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".jpg"
+                        tFile = SrcDir & BaseName & ".jpg"
                     Else
-                        tFile = LDir.Text & Ext & ".jpg"
+                        tFile = LDir.Text & BaseName & ".jpg"
                     End If
                     DocToJpg(tFiles, LDir.Text & "\" & MyName & "\")
                 ElseIf RBDocToTiff.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".tiff"
+                        tFile = SrcDir & BaseName & ".tiff"
                     Else
-                        tFile = LDir.Text & Ext & ".tiff"
+                        tFile = LDir.Text & BaseName & ".tiff"
                     End If
                     DocToTiff(tFiles, tFile)
                 ElseIf RBDocToTxt.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".txt"
+                        tFile = SrcDir & BaseName & ".txt"
                     Else
-                        tFile = LDir.Text & Ext & ".txt"
+                        tFile = LDir.Text & BaseName & ".txt"
                     End If
                     DocToTxt(tFiles, tFile, "txt")
                 ElseIf RBDocToHtml.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".html"
+                        tFile = SrcDir & BaseName & ".html"
                     Else
-                        tFile = LDir.Text & Ext & ".html"
+                        tFile = LDir.Text & BaseName & ".html"
                     End If
                     DocToHtml(tFiles, tFile)
                 ElseIf RBDocToSwf.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".swf"
+                        tFile = SrcDir & BaseName & ".swf"
                     Else
-                        tFile = LDir.Text & Ext & ".swf"
+                        tFile = LDir.Text & BaseName & ".swf"
                     End If
                     DocToSwf(tFiles, tFile)
                 ElseIf RBDocToSvg.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".svg"
+                        tFile = SrcDir & BaseName & ".svg"
                     Else
-                        tFile = LDir.Text & Ext & ".svg"
+                        tFile = LDir.Text & BaseName & ".svg"
                     End If
                     DocToSvg(tFiles, tFile)
                 ElseIf RBDocToXps.Checked Then
                     If ChSituSave.Checked Then
-                        tFile = Mystr & Ext & ".xps"
+                        tFile = SrcDir & BaseName & ".xps"
                     Else
-                        tFile = LDir.Text & Ext & ".xps"
+                        tFile = LDir.Text & BaseName & ".xps"
                     End If
                     DocToXps(tFiles, tFile)
                 ElseIf RBDocDocx.Checked Then
                     ' A .doc source becomes .docx, and any other extension becomes .doc.
-                    If sTmpf = "doc" Then
+                    If sExt = "doc" Then
                         If ChSituSave.Checked Then
-                            tFile = Mystr & Ext & ".docx"
+                            tFile = SrcDir & BaseName & ".docx"
                         Else
-                            tFile = LDir.Text & Ext & ".docx"
+                            tFile = LDir.Text & BaseName & ".docx"
                         End If
                     Else
                         If ChSituSave.Checked Then
-                            tFile = Mystr & Ext & ".doc"
+                            tFile = SrcDir & BaseName & ".doc"
                         Else
-                            tFile = LDir.Text & Ext & ".doc"
+                            tFile = LDir.Text & BaseName & ".doc"
                         End If
                     End If
-                    Doc2Docx(tFiles, tFile, If(sTmpf = "doc", "docx", "doc"))
+                    Doc2Docx(tFiles, tFile, If(sExt = "doc", "docx", "doc"))
                 End If
                 Application.DoEvents()
 LADD:
@@ -887,7 +881,7 @@ LADD:
             GoTo lfF
         End If
         ' After a stop, the success count is based on the iterations reached, not on Fir.
-        If xr Then
+        If Aborted Then
             sTmp = CLng(iii - FailNum)
         Else
             sTmp = Fir - FailNum
@@ -921,13 +915,13 @@ LADD:
 lfF:
         ' Word is only shut down if it was started in this run. Its alerts are restored before
         ' Quit, and the shared Tmp.doc is deleted afterwards.
-        If blermiss Then
-            MyD.DisplayAlerts = -1
-            O.Saved = True
-            O.Close()
-            MyD.Quit()
-            O = Nothing
-            MyD = Nothing
+        If WordStarted Then
+            oWord.DisplayAlerts = -1
+            oDoc.Saved = True
+            oDoc.Close()
+            oWord.Quit()
+            oDoc = Nothing
+            oWord = Nothing
             On Error Resume Next
             Kill(LDir.Text & "\Tmp.doc")
         End If
