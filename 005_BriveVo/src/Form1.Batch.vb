@@ -33,7 +33,7 @@ Partial Public Class Form1
         Dim frH As Long
         Dim mP As Long
 
-        Dim mk0 As Image
+        Dim maskImg As Image
 
         Dim bs As String = GetSetting("PicsCut", "Default", "JpgToAvi", "")
 
@@ -75,7 +75,7 @@ Partial Public Class Form1
             End If
 
             If ChMask.Checked = True Then
-                mk0 = New Bitmap(PicMsk.Text)
+                maskImg = New Bitmap(PicMsk.Text)
             End If
 
             ' Without Chman the whole form is locked for the run; with it, CmdNext stays enabled
@@ -241,20 +241,20 @@ Partial Public Class Form1
 
                     If ChMask.Checked Then
 
-                        Dim mC As Bitmap = New Bitmap(mk0.Width, mk0.Height)
+                        Dim mC As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
                         Dim mS, mS2 As Long
 
                         ' Centres the frame on the background. Example: 800x600 behind 400x300
                         ' gives offsets 200, 150. A frame larger than the background gets negative
                         ' offsets and its edges are cut off.
-                        mS = Math.Round((mk0.Width - myP.Width) / 2)
+                        mS = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                        mS2 = Math.Round((mk0.Height - myP.Height) / 2)
+                        mS2 = Math.Round((maskImg.Height - myP.Height) / 2)
 
                         Dim DC As Graphics = Graphics.FromImage(mC)
 
-                        DC.DrawImage(mk0, 0, 0)
+                        DC.DrawImage(maskImg, 0, 0)
 
                         DC.DrawImage(T, mS, mS2)
 
@@ -366,17 +366,17 @@ Partial Public Class Form1
 
                 ElseIf ChMask.Checked = True Then
 
-                    Dim b0 As Bitmap = New Bitmap(mk0.Width, mk0.Height)
+                    Dim b0 As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
                     Dim [to], to1 As Long
 
-                    [to] = Math.Round((mk0.Width - myP.Width) / 2)
+                    [to] = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                    to1 = Math.Round((mk0.Height - myP.Height) / 2)
+                    to1 = Math.Round((maskImg.Height - myP.Height) / 2)
 
                     Dim d0 As Graphics = Graphics.FromImage(b0)
 
-                    d0.DrawImage(mk0, 0, 0)
+                    d0.DrawImage(maskImg, 0, 0)
 
                     d0.DrawImage(myP, [to], to1)
 
@@ -671,10 +671,10 @@ Partial Public Class Form1
         End If
 
         ' This cleanup runs on every path, including the validation messages. Error trapping
-        ' covers mk0 never having been created.
+        ' covers maskImg never having been created.
         On Error Resume Next
         If ChMask.Checked = True Then
-            mk0.Dispose()
+            maskImg.Dispose()
         End If
 
         If ChTxt.Checked = True Then
@@ -704,7 +704,7 @@ Partial Public Class Form1
 
         NextP = True
 
-        mk0 = Nothing
+        maskImg = Nothing
 
         InRun = False
     End Sub
