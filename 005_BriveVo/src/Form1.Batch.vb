@@ -29,8 +29,8 @@ Partial Public Class Form1
 
         Dim ss As String
 
-        Dim mJR As Long
-        Dim frH As Long
+        Dim srcW As Long
+        Dim srcH As Long
         Dim mP As Long
 
         Dim maskImg As Image
@@ -153,9 +153,9 @@ Partial Public Class Form1
 
                 Dim tP As Bitmap = New Bitmap(sr)
 
-                mJR = tP.Width
+                srcW = tP.Width
 
-                frH = tP.Height
+                srcH = tP.Height
 
                 If Chman.Checked Then
                     '选中帧
@@ -189,7 +189,7 @@ Partial Public Class Form1
                 '背景图截取
                 Dim myRect As Rectangle = New Rectangle(MsL, MsT, cutW, cutH)
 
-                Dim bK As Bitmap = New Bitmap(tP, CInt(mJR * ZoomR2), CInt(frH * ZoomR2))
+                Dim bK As Bitmap = New Bitmap(tP, CInt(srcW * ZoomR2), CInt(srcH * ZoomR2))
 
                 Dim myP As Bitmap
                 myP = bK.Clone(myRect, Imaging.PixelFormat.Format32bppArgb)
