@@ -31,7 +31,7 @@ Partial Public Class Form1
 
         Dim srcW As Long
         Dim srcH As Long
-        Dim mP As Long
+        Dim frameCount As Long
 
         Dim maskImg As Image
 
@@ -278,7 +278,7 @@ Partial Public Class Form1
                             Else
                                 If ChHighJPG.Checked = True Then
                                     ' Video frames are named by the 1-based row position padded to
-                                    ' nine digits, e.g. 000000001.bmp, matching the frame count mP
+                                    ' nine digits, e.g. 000000001.bmp, matching the frame count frameCount
                                     ' passed to JpgToAvi.exe.
                                     sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".bmp"
                                     On Error Resume Next
@@ -458,9 +458,9 @@ Partial Public Class Form1
                 tP.Dispose()
                 tP = Nothing
 
-                ' mP counts the frames actually written; it becomes the frame count for
+                ' frameCount counts the frames actually written; it becomes the frame count for
                 ' JpgToAvi.exe and the HighJPG total.
-                mP += 1
+                frameCount += 1
 
                 ' When both Reg and VLD are False, the loop stops after row index 11, i.e. 12
                 ' frames.
@@ -484,9 +484,9 @@ Partial Public Class Form1
             If ChHighJPG.Checked = True Then
                 If ChCutOnly.Checked = True Then
                     ' The value format is "count|folder", with "|ONLY" appended in cut-only mode.
-                    SaveSetting("PicsCut", "Default", "HighJPG", mP & "|" & LOut.Text & "|ONLY")
+                    SaveSetting("PicsCut", "Default", "HighJPG", frameCount & "|" & LOut.Text & "|ONLY")
                 Else
-                    SaveSetting("PicsCut", "Default", "HighJPG", mP & "|" & sp)
+                    SaveSetting("PicsCut", "Default", "HighJPG", frameCount & "|" & sp)
                 End If
 
                 Me.Text = Me.Tag & "  高清转换中..."
@@ -495,9 +495,9 @@ Partial Public Class Form1
                     Application.DoEvents()
                     ss = GetSetting("PicsCut", "Default", "HighJPG", "")
                     ' Val reads only the leading number, e.g. "37|C:\JpgToAvi" shows 37.
-                    Me.Text = Me.Tag & "  高清转换中..." & Val(ss) & "/" & mP
+                    Me.Text = Me.Tag & "  高清转换中..." & Val(ss) & "/" & frameCount
                     On Error Resume Next
-                    PB.Value = (Val(ss) * 100) / mP
+                    PB.Value = (Val(ss) * 100) / frameCount
                     Application.DoEvents()
                 Loop Until GetSetting("PicsCut", "Default", "HighJPG", "") = ""
 
@@ -520,9 +520,9 @@ Partial Public Class Form1
                     ' the rate 10/PlayDur, the width, the height and the output path. For example,
                     ' PlayDur 5 gives 2. With a background, the frame size is MsW x MsH instead of
                     ' TW x TH.
-                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & mP & " " & (New Decimal(10) / PlayDur.Value) & " " & MsW & " " & MsH & " " & sp & "\Avi.avi"
+                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & frameCount & " " & (New Decimal(10) / PlayDur.Value) & " " & MsW & " " & MsH & " " & sp & "\Avi.avi"
                 Else
-                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & mP & " " & (New Decimal(10) / PlayDur.Value) & " " & TW.Value & " " & TH.Value & " " & sp & "\Avi.avi"
+                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & frameCount & " " & (New Decimal(10) / PlayDur.Value) & " " & TW.Value & " " & TH.Value & " " & sp & "\Avi.avi"
                 End If
 
                 ht = sp + "\Avi.avi"
@@ -551,9 +551,9 @@ Partial Public Class Form1
 
                 Dim nR As Long
 
-                ' One progress unit per 100 frames, as a Long. Example: mP 300 gives tR 3, so each
+                ' One progress unit per 100 frames, as a Long. Example: frameCount 300 gives tR 3, so each
                 ' second adds about 33.
-                tR = mP / 100
+                tR = frameCount / 100
 
                 Do
                     Application.DoEvents()
@@ -591,7 +591,7 @@ Partial Public Class Form1
                     End Select
 
                     ' Estimated seconds for the conversion, e.g. 120 frames at PlayDur 5 gives 10.
-                    tR = (mP * PlayDur.Value) / 60
+                    tR = (frameCount * PlayDur.Value) / 60
 
                     nR = 2
 
