@@ -243,20 +243,20 @@ Partial Public Class Form1
 
                         Dim mC As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
-                        Dim mS, mS2 As Long
+                        Dim offX, offY As Long
 
                         ' Centres the frame on the background. Example: 800x600 behind 400x300
                         ' gives offsets 200, 150. A frame larger than the background gets negative
                         ' offsets and its edges are cut off.
-                        mS = Math.Round((maskImg.Width - myP.Width) / 2)
+                        offX = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                        mS2 = Math.Round((maskImg.Height - myP.Height) / 2)
+                        offY = Math.Round((maskImg.Height - myP.Height) / 2)
 
                         Dim DC As Graphics = Graphics.FromImage(mC)
 
                         DC.DrawImage(maskImg, 0, 0)
 
-                        DC.DrawImage(T, mS, mS2)
+                        DC.DrawImage(T, offX, offY)
 
                         '保存
                         Do
@@ -368,17 +368,17 @@ Partial Public Class Form1
 
                     Dim b0 As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
-                    Dim [to], to1 As Long
+                    Dim offX, offY As Long
 
-                    [to] = Math.Round((maskImg.Width - myP.Width) / 2)
+                    offX = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                    to1 = Math.Round((maskImg.Height - myP.Height) / 2)
+                    offY = Math.Round((maskImg.Height - myP.Height) / 2)
 
                     Dim d0 As Graphics = Graphics.FromImage(b0)
 
                     d0.DrawImage(maskImg, 0, 0)
 
-                    d0.DrawImage(myP, [to], to1)
+                    d0.DrawImage(myP, offX, offY)
 
                     '保存
                     d0.Save()
