@@ -547,19 +547,19 @@ Partial Public Class Form1
 
 
                 Dim Drun As Long
-                Dim tR As Long
+                Dim estSecs As Long
 
-                Dim nR As Long
+                Dim waitSecs As Long
 
-                ' One progress unit per 100 frames, as a Long. Example: frameCount 300 gives tR 3, so each
+                ' One progress unit per 100 frames, as a Long. Example: frameCount 300 gives estSecs 3, so each
                 ' second adds about 33.
-                tR = frameCount / 100
+                estSecs = frameCount / 100
 
                 Do
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(1000)
-                    nR += 1
-                    PB.Value = (nR * 100) / tR
+                    waitSecs += 1
+                    PB.Value = (waitSecs * 100) / estSecs
                 Loop Until myPro.HasExited
 
                 PB.Value = 100
@@ -591,11 +591,11 @@ Partial Public Class Form1
                     End Select
 
                     ' Estimated seconds for the conversion, e.g. 120 frames at PlayDur 5 gives 10.
-                    tR = (frameCount * PlayDur.Value) / 60
+                    estSecs = (frameCount * PlayDur.Value) / 60
 
-                    nR = 2
+                    waitSecs = 2
 
-                    PB.Value = (nR * 100) / tR
+                    PB.Value = (waitSecs * 100) / estSecs
 
                     ' Waits at most 2000 ms for the process; the loop below handles the rest.
                     Shell(ComboJpgtoavi, vbHide, True, 2000)
@@ -604,8 +604,8 @@ Partial Public Class Form1
                     Do
                         Application.DoEvents()
                         System.Threading.Thread.Sleep(1000)
-                        nR += 1
-                        PB.Value = (nR * 100) / tR
+                        waitSecs += 1
+                        PB.Value = (waitSecs * 100) / estSecs
                     Loop Until Process.GetProcessesByName("CutMedia").Length = 0
 
                     PB.Value = 100
