@@ -511,7 +511,7 @@ Partial Public Class Form1
 
                 '构建一个Startinfo
 
-                Dim myMinerInfo As ProcessStartInfo = New ProcessStartInfo("cmd.exe")
+                Dim startInfo As ProcessStartInfo = New ProcessStartInfo("cmd.exe")
 
                 Dim ComboJpgtoavi As String
 
@@ -529,16 +529,16 @@ Partial Public Class Form1
 
                 Application.DoEvents()
 
-                myMinerInfo.UseShellExecute = False
+                startInfo.UseShellExecute = False
 
-                myMinerInfo.RedirectStandardOutput = True
+                startInfo.RedirectStandardOutput = True
 
                 '不显示命令行窗口 
 
-                myMinerInfo.CreateNoWindow = True
+                startInfo.CreateNoWindow = True
                 ' cmd /c strips the outer pair of quotes, so the quoted exe path inside survives.
-                myMinerInfo.Arguments = "/c """ & ComboJpgtoavi & """"
-                myPro.StartInfo = myMinerInfo
+                startInfo.Arguments = "/c """ & ComboJpgtoavi & """"
+                myPro.StartInfo = startInfo
 
                 myPro.Start()
                 ' This blocks the UI for up to two minutes; the polling loop below then waits for
