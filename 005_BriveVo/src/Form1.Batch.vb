@@ -13,7 +13,7 @@ Partial Public Class Form1
     Private Sub CmdDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDo.Click
         Dim ys As Integer
 
-        Dim ht As String
+        Dim videoFile As String
         Dim al As String = ""
 
         Dim cutH As Long
@@ -278,7 +278,7 @@ Partial Public Class Form1
                             Else
                                 If ChHighJPG.Checked = True Then
                                     ' Video frames are named by the 1-based row position padded to
-                                    ' nine digits, e.g. 000000001.bmp, matching the frame count frameCount
+                                    ' nine digits, e.g. 000000001.bmp, matching frameCount, the frame count
                                     ' passed to JpgToAvi.exe.
                                     sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".bmp"
                                     On Error Resume Next
@@ -525,7 +525,7 @@ Partial Public Class Form1
                     ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & frameCount & " " & (New Decimal(10) / PlayDur.Value) & " " & TW.Value & " " & TH.Value & " " & sp & "\Avi.avi"
                 End If
 
-                ht = sp + "\Avi.avi"
+                videoFile = sp + "\Avi.avi"
 
                 Application.DoEvents()
 
@@ -573,21 +573,21 @@ Partial Public Class Form1
 
                     Me.Text = Me.Tag & "  视频转换中..."
 
-                    ' SaveType 1 to 4 selects MP4, WMV, ASF or FLV; ht follows so the copy below
+                    ' SaveType 1 to 4 selects MP4, WMV, ASF or FLV; videoFile follows so the copy below
                     ' takes the converted file.
                     Select Case SaveType
                         Case 1
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -f mp4 -acodec copy -vcodec mpeg4 -y -mbd 2 -cmp 2 -subcmp 2 -q:v 0 -y " + sp + "\Avi.mp4"
-                            ht = sp + "\Avi.mp4"
+                            videoFile = sp + "\Avi.mp4"
                         Case 2
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -q:v 0 -y " + sp + "\Avi.wmv"
-                            ht = sp + "\Avi.wmv"
+                            videoFile = sp + "\Avi.wmv"
                         Case 3
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -q:v 0 -y " + sp + "\Avi.asf"
-                            ht = sp + "\Avi.asf"
+                            videoFile = sp + "\Avi.asf"
                         Case 4
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -ab 56 -ar 44100 -b 200 -r 15  -q:v 0 -f flv -y " + sp + "\Avi.flv"
-                            ht = sp + "\Avi.flv"
+                            videoFile = sp + "\Avi.flv"
                     End Select
 
                     ' Estimated seconds for the conversion, e.g. 120 frames at PlayDur 5 gives 10.
@@ -613,16 +613,16 @@ Partial Public Class Form1
                     On Error Resume Next
                     ' In video mode LOut holds the destination file name, so the result is copied
                     ' to that name.
-                    FileCopy(ht, LOut.Text)
+                    FileCopy(videoFile, LOut.Text)
 
                 Else
                     On Error Resume Next
-                    FileCopy(ht, LOut.Text)
+                    FileCopy(videoFile, LOut.Text)
                 End If
 
                 ' A video that cannot be copied is reported, and the work folder that holds it is
                 ' kept.
-                If Err.Number <> 0 Then MsgBox("视频保存失败：" & ht & " -> " & LOut.Text & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : GoTo 33
+                If Err.Number <> 0 Then MsgBox("视频保存失败：" & videoFile & " -> " & LOut.Text & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : GoTo 33
             End If
 
 
