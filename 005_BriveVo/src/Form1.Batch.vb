@@ -64,7 +64,7 @@ Partial Public Class Form1
             ' wider than 224 when P is 560 wide. Answering Yes leaves before any control is
             ' disabled.
             If (LS.Width > P.Width * 0.4 Or LS.Height > P.Height * 0.4) And ChTxt.Checked = True Then
-                Select Case MsgBox("字体大小是否过大？", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                Select Case MsgBox("字体大小是否过大？", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "消息")
                     Case MsgBoxResult.Yes
                         CmbFontSize.SelectAll()
                         Exit Sub
@@ -295,7 +295,7 @@ Partial Public Class Form1
                             ' not read or too small for the crop leaves nothing to save) is shown; a crop
                             ' goes on with the next picture, a video, which needs every frame, ends there.
                             If Err.Number = 61 Then
-                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                     Case MsgBoxResult.Retry
                                     Case Else
                                         Exit Do
@@ -339,7 +339,7 @@ Partial Public Class Form1
 
 
                             If Err.Number = 61 Then
-                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                     Case MsgBoxResult.Retry
                                     Case Else
                                         Exit Do
@@ -393,7 +393,7 @@ Partial Public Class Form1
                         b0.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
 
                         If Err.Number = 61 Then
-                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                 Case MsgBoxResult.Retry
                                 Case Else
                                     Exit Do
@@ -426,7 +426,7 @@ Partial Public Class Form1
                         myP.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
 
                         If Err.Number = 61 Then
-                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                 Case MsgBoxResult.Retry
                                 Case Else
                                     Exit Do

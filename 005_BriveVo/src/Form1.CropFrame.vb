@@ -57,7 +57,7 @@ Partial Public Class Form1
         ' And is bitwise here: True is -1, so Count And True equals Count, which is nonzero only
         ' when the list has rows and the right button was released.
         If DG.Rows.Count And e.Button = Windows.Forms.MouseButtons.Right Then
-            c = MsgBox("清空列表?", vbCritical + vbQuestion + vbOKCancel, "消息")
+            c = MsgBox("清空列表?", vbExclamation + vbOKCancel, "消息")
             If c = vbOK Then
                 ' Returns the form to its empty-list state: counters, maximum sizes, status labels
                 ' and crop controls.
