@@ -64,14 +64,14 @@ Partial Public Class Form1
         LoadMe = False
         TW.Enabled = True
         TH.Enabled = True
-        Dim Zz As InstalledFontCollection = New InstalledFontCollection
-        Dim Pic() As FontFamily
-        Pic = Zz.Families
+        Dim fontCollection As InstalledFontCollection = New InstalledFontCollection
+        Dim families() As FontFamily
+        families = fontCollection.Families
         Dim PCount As Integer
-        PCount = Pic.Length
+        PCount = families.Length
         Dim x As Long = 0
         Do While x < PCount
-            CmbFont.Items.Add(Pic(x).Name)
+            CmbFont.Items.Add(families(x).Name)
             x = x + 1
         Loop
         ' Offers font sizes 8 through 99.
