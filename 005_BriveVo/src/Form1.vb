@@ -76,7 +76,7 @@ Partial Public Class Form1
     Dim StPosX As Long
     Dim StPosY As Long
     Dim EndPosX As Long
-    Dim EndPoxY As Long
+    Dim EndPosY As Long
     ''' <summary>
     ''' PreImg and myFont are Nothing until assigned.
     ''' </summary>
