@@ -54,7 +54,7 @@ Module Module1
 
         ' Rotating clockwise moves the lower-left corner to x = -h*sin, so this shift keeps it
         ' inside the bitmap.
-        g.TranslateTransform(CSng((img.Height * sin_v)), 0)
+        g.TranslateTransform(CSng(img.Height * sin_v), 0)
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
         g.Dispose()
@@ -76,7 +76,7 @@ Module Module1
 
         ' Moves the leftmost corner (x = -dbHeight) and the topmost corner (y = -h*sin a) onto the
         ' edges.
-        g.TranslateTransform(CSng((dbHeight)), CSng((img.Height * sin_v)))
+        g.TranslateTransform(CSng(dbHeight), CSng(img.Height * sin_v))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
         g.Dispose()
@@ -96,7 +96,7 @@ Module Module1
         Dim g As Graphics = Graphics.FromImage(bmpOut)
 
         ' After a half-turn the corner (w,0) lands at x = -w*cos a and (w,h) at y = -dbHeight.
-        g.TranslateTransform(CSng((img.Width * cos_v)), CSng((dbHeight)))
+        g.TranslateTransform(CSng(img.Width * cos_v), CSng(dbHeight))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
         g.Dispose()
@@ -117,7 +117,7 @@ Module Module1
 
         ' The leftmost corner already sits at x = 0; only (w,0), at y = -w*cos a, needs moving
         ' down.
-        g.TranslateTransform(CSng((0)), CSng((img.Width * cos_v)))
+        g.TranslateTransform(0, CSng(img.Width * cos_v))
         g.RotateTransform(degree)
         g.DrawImage(img, New Rectangle(0, 0, img.Width, img.Height))
         g.Dispose()
