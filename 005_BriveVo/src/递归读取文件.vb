@@ -39,7 +39,7 @@ Module 递归读取文件
                     Fi += 1
                     ' Percent of the current folder only: the 3rd of 4 files gives 75.
                     Form1.PB.Value = ((gx + 1) * 100) / (allfile.GetUpperBound(0) + 1)
-                    CType(Form1, System.Windows.Forms.Form).Text = Form1.Tag & "  正在载入文件中..." & gx + 1 & "/" & i3
+                    Form1.Text = Form1.Tag & "  正在载入文件中..." & gx + 1 & "/" & i3
                     Form1.SBFC.Text = Fi
 
                     n = InStrRev(allfile(gx), IO.Path.DirectorySeparatorChar)
