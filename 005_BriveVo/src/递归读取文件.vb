@@ -9,10 +9,10 @@ Module 递归读取文件
         Dim tt As Image
         Dim tem As String
 
-        Dim i3 As Long
+        Dim fileCount As Long
         Dim Row As Long
 
-        i3 = allfile.Length
+        fileCount = allfile.Length
         Row = Form1.DG.Rows.Count
         If allfile.Length > 0 Then
             ' All files from one GetFiles call share a folder, so the first file's path up to its
@@ -39,7 +39,7 @@ Module 递归读取文件
                     Fi += 1
                     ' Percent of the current folder only: the 3rd of 4 files gives 75.
                     Form1.PB.Value = ((gx + 1) * 100) / (allfile.GetUpperBound(0) + 1)
-                    Form1.Text = Form1.Tag & "  正在载入文件中..." & gx + 1 & "/" & i3
+                    Form1.Text = Form1.Tag & "  正在载入文件中..." & gx + 1 & "/" & fileCount
                     Form1.SBFC.Text = Fi
 
                     n = InStrRev(allfile(gx), IO.Path.DirectorySeparatorChar)
