@@ -118,7 +118,6 @@ Partial Public Class Form1
                 g = Graphics.FromImage(Src)
                 MyP = New Pen(Color.Red)
                 g.DrawImage(P.Image, 0, 0)
-                Dest = New Bitmap(P.Width, P.Height)
                 Dest = P.Image
                 g.DrawRectangle(Pens.Red, e.X, e.Y, WW, HH)
                 P.Image = Src
@@ -373,7 +372,6 @@ Partial Public Class Form1
             g = Graphics.FromImage(Src)
             MyP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
-            Dest = New Bitmap(P.Width, P.Height)
             Dest = P.Image
             If OPA.Checked Then       '以终为准-----
                 On Error Resume Next
@@ -445,7 +443,6 @@ Partial Public Class Form1
                 g = Graphics.FromImage(Src)
                 MyP = New Pen(Color.Red)
                 g.DrawImage(P.Image, 0, 0)
-                Dest = New Bitmap(P.Width, P.Height)
                 Dest = P.Image
                 On Error Resume Next
                 ' Converts the source-pixel fields back to preview pixels for drawing; TL 700 at a
@@ -501,7 +498,6 @@ Partial Public Class Form1
                 g = Graphics.FromImage(Src)
                 MyP = New Pen(Color.Red)
                 g.DrawImage(P.Image, 0, 0)
-                Dest = New Bitmap(P.Width, P.Height)
                 Dest = P.Image
                 On Error Resume Next
                 StX = (TL.Value / (ZoomRate * ZoomR2))

@@ -82,7 +82,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             ' x, y and the frame size are Long, so each quotient is rounded to a whole pixel
@@ -186,7 +185,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             If OPA.Checked = True Then
@@ -282,7 +280,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             If OPA.Checked = True Then
