@@ -633,11 +633,11 @@ Partial Public Class Form1
             SaveSetting("PicsCut", "Default", "HighJPG", "")
 
             If ChCutOnly.Checked = True Then
-                Shell("explorer.exe """ & LOut.Text & """", 1)
+                Shell("explorer.exe """ & LOut.Text & """", vbNormalFocus)
             Else
                 ' /select opens the containing folder with the video highlighted, whereas cut-only
                 ' opens the output folder itself.
-                Shell("explorer.exe /select,""" & LOut.Text & """", 1)
+                Shell("explorer.exe /select,""" & LOut.Text & """", vbNormalFocus)
             End If
 
             ' The work folder is removed only after the result has been copied to LOut.
