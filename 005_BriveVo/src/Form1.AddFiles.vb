@@ -30,10 +30,10 @@ Partial Public Class Form1
             ' Percent done for this file; for example, file 3 of 4 gives 75.
             PB.Value = CInt(((f + 1) * 100) / FDg.FileNames.Count())
             Me.Text = Tag & "  正在载入文件..." & f + 1 & "/" & FDg.FileNames.Count()
-            ' ExistFiles is a list of paths, each ending in Chr(13). Searching for the path plus
+            ' ExistFiles is a list of paths, each ending in vbCr. Searching for the path plus
             ' that terminator skips files already listed and stops one path from matching a longer
             ' one that starts with it.
-            If InStr(递归读取文件.ExistFiles, FDg.FileNames(f) & Chr(13)) = 0 Then
+            If InStr(递归读取文件.ExistFiles, FDg.FileNames(f) & vbCr) = 0 Then
                 TemP = InStrRev(FDg.FileNames(f), IO.Path.DirectorySeparatorChar)
                 temName = Mid(FDg.FileNames(f), TemP + 1)
                 TemP = InStrRev(temName, ".")
@@ -57,7 +57,7 @@ Partial Public Class Form1
                 '结束
                 nai.Dispose()
                 nai = Nothing
-                ExistFiles = ExistFiles & FDg.FileNames(f) & Chr(13)
+                ExistFiles = ExistFiles & FDg.FileNames(f) & vbCr
                 Fi = Fi + 1
                 SBFC.Text = Fi
                 Application.DoEvents()

@@ -380,8 +380,8 @@ Partial Public Class Form1
         ' If removal fails, the whole list and every dependent control and counter are reset to
         ' empty instead.
         If Err().Number = 0 Then
-            ' Drops only the first Chr(13)-terminated entry that matches F, ignoring case.
-            ExistFiles = Replace(ExistFiles, F & Chr(13), "", 1, 1, CompareMethod.Text)
+            ' Drops only the first vbCr-terminated entry that matches F, ignoring case.
+            ExistFiles = Replace(ExistFiles, F & vbCr, "", 1, 1, CompareMethod.Text)
             Fi = Fi - 1
             SBFC.Text = Fi
         Else
