@@ -379,7 +379,7 @@ Partial Public Class Form1
         DG.Rows.RemoveAt(I)
         ' If removal fails, the whole list and every dependent control and counter are reset to
         ' empty instead.
-        If Err().Number = 0 Then
+        If Err.Number = 0 Then
             ' Drops only the first vbCr-terminated entry that matches F, ignoring case.
             ExistFiles = Replace(ExistFiles, F & vbCr, "", 1, 1, CompareMethod.Text)
             Fi = Fi - 1
