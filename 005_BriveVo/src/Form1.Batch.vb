@@ -13,7 +13,7 @@ Partial Public Class Form1
     Private Sub CmdDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDo.Click
         Dim ys As Integer
 
-        Dim ht As String
+        Dim videoFile As String
         Dim al As String = ""
 
         Dim cutH As Long
@@ -29,11 +29,11 @@ Partial Public Class Form1
 
         Dim ss As String
 
-        Dim mJR As Long
-        Dim frH As Long
-        Dim mP As Long
+        Dim srcW As Long
+        Dim srcH As Long
+        Dim frameCount As Long
 
-        Dim mk0 As Image
+        Dim maskImg As Image
 
         Dim bs As String = GetSetting("PicsCut", "Default", "JpgToAvi", "")
 
@@ -64,7 +64,7 @@ Partial Public Class Form1
             ' wider than 224 when P is 560 wide. Answering Yes leaves before any control is
             ' disabled.
             If (LS.Width > P.Width * 0.4 Or LS.Height > P.Height * 0.4) And ChTxt.Checked = True Then
-                Select Case MsgBox("字体大小是否过大？", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                Select Case MsgBox("字体大小是否过大？", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "消息")
                     Case MsgBoxResult.Yes
                         CmbFontSize.SelectAll()
                         Exit Sub
@@ -75,7 +75,7 @@ Partial Public Class Form1
             End If
 
             If ChMask.Checked = True Then
-                mk0 = New Bitmap(PicMsk.Text)
+                maskImg = New Bitmap(PicMsk.Text)
             End If
 
             ' Without Chman the whole form is locked for the run; with it, CmdNext stays enabled
@@ -153,9 +153,9 @@ Partial Public Class Form1
 
                 Dim tP As Bitmap = New Bitmap(sr)
 
-                mJR = tP.Width
+                srcW = tP.Width
 
-                frH = tP.Height
+                srcH = tP.Height
 
                 If Chman.Checked Then
                     '选中帧
@@ -189,7 +189,7 @@ Partial Public Class Form1
                 '背景图截取
                 Dim myRect As Rectangle = New Rectangle(MsL, MsT, cutW, cutH)
 
-                Dim bK As Bitmap = New Bitmap(tP, CInt(mJR * ZoomR2), CInt(frH * ZoomR2))
+                Dim bK As Bitmap = New Bitmap(tP, CInt(srcW * ZoomR2), CInt(srcH * ZoomR2))
 
                 Dim myP As Bitmap
                 myP = bK.Clone(myRect, Imaging.PixelFormat.Format32bppArgb)
@@ -241,22 +241,22 @@ Partial Public Class Form1
 
                     If ChMask.Checked Then
 
-                        Dim mC As Bitmap = New Bitmap(mk0.Width, mk0.Height)
+                        Dim mC As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
-                        Dim mS, mS2 As Long
+                        Dim offX, offY As Long
 
                         ' Centres the frame on the background. Example: 800x600 behind 400x300
                         ' gives offsets 200, 150. A frame larger than the background gets negative
                         ' offsets and its edges are cut off.
-                        mS = Math.Round((mk0.Width - myP.Width) / 2)
+                        offX = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                        mS2 = Math.Round((mk0.Height - myP.Height) / 2)
+                        offY = Math.Round((maskImg.Height - myP.Height) / 2)
 
                         Dim DC As Graphics = Graphics.FromImage(mC)
 
-                        DC.DrawImage(mk0, 0, 0)
+                        DC.DrawImage(maskImg, 0, 0)
 
-                        DC.DrawImage(T, mS, mS2)
+                        DC.DrawImage(T, offX, offY)
 
                         '保存
                         Do
@@ -278,7 +278,7 @@ Partial Public Class Form1
                             Else
                                 If ChHighJPG.Checked = True Then
                                     ' Video frames are named by the 1-based row position padded to
-                                    ' nine digits, e.g. 000000001.bmp, matching the frame count mP
+                                    ' nine digits, e.g. 000000001.bmp, matching frameCount, the frame count
                                     ' passed to JpgToAvi.exe.
                                     sr = sp + IO.Path.DirectorySeparatorChar + Format(i + 1, "000000000") + ".bmp"
                                     On Error Resume Next
@@ -295,7 +295,7 @@ Partial Public Class Form1
                             ' not read or too small for the crop leaves nothing to save) is shown; a crop
                             ' goes on with the next picture, a video, which needs every frame, ends there.
                             If Err.Number = 61 Then
-                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                     Case MsgBoxResult.Retry
                                     Case Else
                                         Exit Do
@@ -339,7 +339,7 @@ Partial Public Class Form1
 
 
                             If Err.Number = 61 Then
-                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                                Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                     Case MsgBoxResult.Retry
                                     Case Else
                                         Exit Do
@@ -366,19 +366,19 @@ Partial Public Class Form1
 
                 ElseIf ChMask.Checked = True Then
 
-                    Dim b0 As Bitmap = New Bitmap(mk0.Width, mk0.Height)
+                    Dim b0 As Bitmap = New Bitmap(maskImg.Width, maskImg.Height)
 
-                    Dim [to], to1 As Long
+                    Dim offX, offY As Long
 
-                    [to] = Math.Round((mk0.Width - myP.Width) / 2)
+                    offX = Math.Round((maskImg.Width - myP.Width) / 2)
 
-                    to1 = Math.Round((mk0.Height - myP.Height) / 2)
+                    offY = Math.Round((maskImg.Height - myP.Height) / 2)
 
                     Dim d0 As Graphics = Graphics.FromImage(b0)
 
-                    d0.DrawImage(mk0, 0, 0)
+                    d0.DrawImage(maskImg, 0, 0)
 
-                    d0.DrawImage(myP, [to], to1)
+                    d0.DrawImage(myP, offX, offY)
 
                     '保存
                     d0.Save()
@@ -393,7 +393,7 @@ Partial Public Class Form1
                         b0.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
 
                         If Err.Number = 61 Then
-                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                 Case MsgBoxResult.Retry
                                 Case Else
                                     Exit Do
@@ -426,7 +426,7 @@ Partial Public Class Form1
                         myP.Save(sr, Drawing.Imaging.ImageFormat.Jpeg)
 
                         If Err.Number = 61 Then
-                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "消息")
+                            Select Case MsgBox(Strings.Left(sr, 1) & "磁盘空间用完！请释放空间后重试保存！", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "消息")
                                 Case MsgBoxResult.Retry
                                 Case Else
                                     Exit Do
@@ -458,9 +458,9 @@ Partial Public Class Form1
                 tP.Dispose()
                 tP = Nothing
 
-                ' mP counts the frames actually written; it becomes the frame count for
+                ' frameCount counts the frames actually written; it becomes the frame count for
                 ' JpgToAvi.exe and the HighJPG total.
-                mP += 1
+                frameCount += 1
 
                 ' When both Reg and VLD are False, the loop stops after row index 11, i.e. 12
                 ' frames.
@@ -484,9 +484,9 @@ Partial Public Class Form1
             If ChHighJPG.Checked = True Then
                 If ChCutOnly.Checked = True Then
                     ' The value format is "count|folder", with "|ONLY" appended in cut-only mode.
-                    SaveSetting("PicsCut", "Default", "HighJPG", mP & "|" & LOut.Text & "|ONLY")
+                    SaveSetting("PicsCut", "Default", "HighJPG", frameCount & "|" & LOut.Text & "|ONLY")
                 Else
-                    SaveSetting("PicsCut", "Default", "HighJPG", mP & "|" & sp)
+                    SaveSetting("PicsCut", "Default", "HighJPG", frameCount & "|" & sp)
                 End If
 
                 Me.Text = Me.Tag & "  高清转换中..."
@@ -495,9 +495,9 @@ Partial Public Class Form1
                     Application.DoEvents()
                     ss = GetSetting("PicsCut", "Default", "HighJPG", "")
                     ' Val reads only the leading number, e.g. "37|C:\JpgToAvi" shows 37.
-                    Me.Text = Me.Tag & "  高清转换中..." & Val(ss) & "/" & mP
+                    Me.Text = Me.Tag & "  高清转换中..." & Val(ss) & "/" & frameCount
                     On Error Resume Next
-                    PB.Value = (Val(ss) * 100) / mP
+                    PB.Value = (Val(ss) * 100) / frameCount
                     Application.DoEvents()
                 Loop Until GetSetting("PicsCut", "Default", "HighJPG", "") = ""
 
@@ -511,7 +511,7 @@ Partial Public Class Form1
 
                 '构建一个Startinfo
 
-                Dim myMinerInfo As ProcessStartInfo = New ProcessStartInfo("cmd.exe")
+                Dim startInfo As ProcessStartInfo = New ProcessStartInfo("cmd.exe")
 
                 Dim ComboJpgtoavi As String
 
@@ -520,25 +520,25 @@ Partial Public Class Form1
                     ' the rate 10/PlayDur, the width, the height and the output path. For example,
                     ' PlayDur 5 gives 2. With a background, the frame size is MsW x MsH instead of
                     ' TW x TH.
-                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & mP & " " & (New Decimal(10) / PlayDur.Value) & " " & MsW & " " & MsH & " " & sp & "\Avi.avi"
+                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & frameCount & " " & (New Decimal(10) / PlayDur.Value) & " " & MsW & " " & MsH & " " & sp & "\Avi.avi"
                 Else
-                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & mP & " " & (New Decimal(10) / PlayDur.Value) & " " & TW.Value & " " & TH.Value & " " & sp & "\Avi.avi"
+                    ComboJpgtoavi = """" & AppPath & "\JpgToAvi.exe"" " & sp & "\ " & frameCount & " " & (New Decimal(10) / PlayDur.Value) & " " & TW.Value & " " & TH.Value & " " & sp & "\Avi.avi"
                 End If
 
-                ht = sp + "\Avi.avi"
+                videoFile = sp + "\Avi.avi"
 
                 Application.DoEvents()
 
-                myMinerInfo.UseShellExecute = False
+                startInfo.UseShellExecute = False
 
-                myMinerInfo.RedirectStandardOutput = True
+                startInfo.RedirectStandardOutput = True
 
                 '不显示命令行窗口 
 
-                myMinerInfo.CreateNoWindow = True
+                startInfo.CreateNoWindow = True
                 ' cmd /c strips the outer pair of quotes, so the quoted exe path inside survives.
-                myMinerInfo.Arguments = "/c """ & ComboJpgtoavi & """"
-                myPro.StartInfo = myMinerInfo
+                startInfo.Arguments = "/c """ & ComboJpgtoavi & """"
+                myPro.StartInfo = startInfo
 
                 myPro.Start()
                 ' This blocks the UI for up to two minutes; the polling loop below then waits for
@@ -547,19 +547,19 @@ Partial Public Class Form1
 
 
                 Dim Drun As Long
-                Dim tR As Long
+                Dim estSecs As Long
 
-                Dim nR As Long
+                Dim waitSecs As Long
 
-                ' One progress unit per 100 frames, as a Long. Example: mP 300 gives tR 3, so each
+                ' One progress unit per 100 frames, as a Long. Example: frameCount 300 gives estSecs 3, so each
                 ' second adds about 33.
-                tR = mP / 100
+                estSecs = frameCount / 100
 
                 Do
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(1000)
-                    nR += 1
-                    PB.Value = (nR * 100) / tR
+                    waitSecs += 1
+                    PB.Value = (waitSecs * 100) / estSecs
                 Loop Until myPro.HasExited
 
                 PB.Value = 100
@@ -573,29 +573,29 @@ Partial Public Class Form1
 
                     Me.Text = Me.Tag & "  视频转换中..."
 
-                    ' SaveType 1 to 4 selects MP4, WMV, ASF or FLV; ht follows so the copy below
+                    ' SaveType 1 to 4 selects MP4, WMV, ASF or FLV; videoFile follows so the copy below
                     ' takes the converted file.
                     Select Case SaveType
                         Case 1
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -f mp4 -acodec copy -vcodec mpeg4 -y -mbd 2 -cmp 2 -subcmp 2 -q:v 0 -y " + sp + "\Avi.mp4"
-                            ht = sp + "\Avi.mp4"
+                            videoFile = sp + "\Avi.mp4"
                         Case 2
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -q:v 0 -y " + sp + "\Avi.wmv"
-                            ht = sp + "\Avi.wmv"
+                            videoFile = sp + "\Avi.wmv"
                         Case 3
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -q:v 0 -y " + sp + "\Avi.asf"
-                            ht = sp + "\Avi.asf"
+                            videoFile = sp + "\Avi.asf"
                         Case 4
                             ComboJpgtoavi = "CutMedia.exe -ss 00:00:00 -i " + sp + "\Avi.avi -ab 56 -ar 44100 -b 200 -r 15  -q:v 0 -f flv -y " + sp + "\Avi.flv"
-                            ht = sp + "\Avi.flv"
+                            videoFile = sp + "\Avi.flv"
                     End Select
 
                     ' Estimated seconds for the conversion, e.g. 120 frames at PlayDur 5 gives 10.
-                    tR = (mP * PlayDur.Value) / 60
+                    estSecs = (frameCount * PlayDur.Value) / 60
 
-                    nR = 2
+                    waitSecs = 2
 
-                    PB.Value = (nR * 100) / tR
+                    PB.Value = (waitSecs * 100) / estSecs
 
                     ' Waits at most 2000 ms for the process; the loop below handles the rest.
                     Shell(ComboJpgtoavi, vbHide, True, 2000)
@@ -604,8 +604,8 @@ Partial Public Class Form1
                     Do
                         Application.DoEvents()
                         System.Threading.Thread.Sleep(1000)
-                        nR += 1
-                        PB.Value = (nR * 100) / tR
+                        waitSecs += 1
+                        PB.Value = (waitSecs * 100) / estSecs
                     Loop Until Process.GetProcessesByName("CutMedia").Length = 0
 
                     PB.Value = 100
@@ -613,16 +613,16 @@ Partial Public Class Form1
                     On Error Resume Next
                     ' In video mode LOut holds the destination file name, so the result is copied
                     ' to that name.
-                    FileCopy(ht, LOut.Text)
+                    FileCopy(videoFile, LOut.Text)
 
                 Else
                     On Error Resume Next
-                    FileCopy(ht, LOut.Text)
+                    FileCopy(videoFile, LOut.Text)
                 End If
 
                 ' A video that cannot be copied is reported, and the work folder that holds it is
                 ' kept.
-                If Err.Number <> 0 Then MsgBox("视频保存失败：" & ht & " -> " & LOut.Text & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : GoTo 33
+                If Err.Number <> 0 Then MsgBox("视频保存失败：" & videoFile & " -> " & LOut.Text & vbCrLf & Err.Description, MsgBoxStyle.Critical, "消息") : GoTo 33
             End If
 
 
@@ -633,11 +633,11 @@ Partial Public Class Form1
             SaveSetting("PicsCut", "Default", "HighJPG", "")
 
             If ChCutOnly.Checked = True Then
-                Shell("explorer.exe """ & LOut.Text & """", 1)
+                Shell("explorer.exe """ & LOut.Text & """", vbNormalFocus)
             Else
                 ' /select opens the containing folder with the video highlighted, whereas cut-only
                 ' opens the output folder itself.
-                Shell("explorer.exe /select,""" & LOut.Text & """", 1)
+                Shell("explorer.exe /select,""" & LOut.Text & """", vbNormalFocus)
             End If
 
             ' The work folder is removed only after the result has been copied to LOut.
@@ -671,10 +671,10 @@ Partial Public Class Form1
         End If
 
         ' This cleanup runs on every path, including the validation messages. Error trapping
-        ' covers mk0 never having been created.
+        ' covers maskImg never having been created.
         On Error Resume Next
         If ChMask.Checked = True Then
-            mk0.Dispose()
+            maskImg.Dispose()
         End If
 
         If ChTxt.Checked = True Then
@@ -704,7 +704,7 @@ Partial Public Class Form1
 
         NextP = True
 
-        mk0 = Nothing
+        maskImg = Nothing
 
         InRun = False
     End Sub

@@ -82,7 +82,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             ' x, y and the frame size are Long, so each quotient is rounded to a whole pixel
@@ -186,7 +185,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             If OPA.Checked = True Then
@@ -282,7 +280,6 @@ Partial Public Class Form1
             mP = New Pen(Color.Red)
             g.DrawImage(P.Image, 0, 0)
 
-            myImage = New Bitmap(P.Width, P.Height)
             myImage = P.Image
 
             If OPA.Checked = True Then
@@ -382,9 +379,9 @@ Partial Public Class Form1
         DG.Rows.RemoveAt(I)
         ' If removal fails, the whole list and every dependent control and counter are reset to
         ' empty instead.
-        If Err().Number = 0 Then
-            ' Drops only the first Chr(13)-terminated entry that matches F, ignoring case.
-            ExistFiles = Replace(ExistFiles, F & Chr(13), "", 1, 1, CompareMethod.Text)
+        If Err.Number = 0 Then
+            ' Drops only the first vbCr-terminated entry that matches F, ignoring case.
+            ExistFiles = Replace(ExistFiles, F & vbCr, "", 1, 1, CompareMethod.Text)
             Fi = Fi - 1
             SBFC.Text = Fi
         Else
