@@ -618,7 +618,7 @@ Public Class Form1
         ' click on a non-empty list.
         If DG.Rows.Count And e.Button = Windows.Forms.MouseButtons.Right Then
             Dim T As MsgBoxResult
-            T = MsgBox("清空列表?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.Critical, "消息")
+            T = MsgBox("清空列表?", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "消息")
             If T = MsgBoxResult.Ok Then
                 DG.Rows.Clear()
                 Fi = 0
