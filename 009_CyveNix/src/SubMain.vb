@@ -640,7 +640,7 @@ Module SubMain
     ''' appending to a missing file with FailInfo False. With FailInfo True, a failure-list title
     ''' line precedes every write.
     ''' </summary>
-    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, Optional ByVal TempENG As String = "Utf8", Optional ByVal Append As Boolean = True) As Boolean
+    Public Function SaveTxt(ByVal strFilePath As String, ByVal strText As String, Optional ByVal EncodingName As String = "Utf8", Optional ByVal Append As Boolean = True) As Boolean
         Dim FileStr As StreamWriter
         Dim sReadTitle As String
         Dim NeedTitle As Boolean
@@ -654,9 +654,9 @@ Module SubMain
         End If
         ' The writer is opened before any On Error, so a locked or unreachable path raises to the
         ' caller. Encoding names are compared case-insensitively.
-        If TempENG.ToLower = "utf8" Then
+        If EncodingName.ToLower = "utf8" Then
             FileStr = New StreamWriter(strFilePath, Append, System.Text.Encoding.UTF8)
-        ElseIf (TempENG.ToLower = "gb2312") Or (TempENG.ToLower = "ansi") Or (TempENG.ToLower = "ascii") Then
+        ElseIf (EncodingName.ToLower = "gb2312") Or (EncodingName.ToLower = "ansi") Or (EncodingName.ToLower = "ascii") Then
 
             ' "gb2312", "ansi" and "ascii" all map to the system ANSI code page, not to a fixed
             ' encoding.
